@@ -1,0 +1,79 @@
+Friend Class clsTools
+    ''' <summary>
+    ''' Formats with the current culture, so the decimal mark follows the user's settings; e.g. 12.5
+    ''' gives "12,5" under a Polish culture.
+    ''' </summary>
+    Friend Shared Function fDecimalToString(ByVal decValue As Decimal) As String
+        Dim strResult As String
+        strResult = decValue.ToString
+
+        Return strResult
+    End Function
+
+    ''' <summary>
+    ''' Every non-digit, separators and signs included, becomes the current decimal separator before
+    ''' CDec. Input should hold digits and at most one decimal mark: "12.50" becomes "12,50" under a
+    ''' comma culture and yields 12.5. Empty or null input throws.
+    ''' </summary>
+    Friend Shared Function fStringToDecimal(ByVal strValue As String) As Decimal
+        Dim strPatern As String = "[^0-9]"
+        Dim objRegex As New System.Text.RegularExpressions.Regex(strPatern, System.Text.RegularExpressions.RegexOptions.Compiled _
+            Or System.Text.RegularExpressions.RegexOptions.RightToLeft)
+        Dim decResult As Decimal
+
+        decResult = CDec(objRegex.Replace( _
+            strValue, System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
+
+        Return decResult
+    End Function
+
+    'na razie: jedna z 2 metod typu overloading
+    Friend Shared Function fStringToDate(ByVal strValue As String) As DateTime
+        Dim dtResult As DateTime
+
+        'domyślna wartość: 1900-1-1 00:00:00
+        dtResult = fStringToDate(strValue, New DateTime(1900, 1, 1, 0, 0, 0))
+
+        Return dtResult
+    End Function
+
+    ''' <summary>
+    ''' Takes the first date-like run and the first hh:mm[:ss] anywhere in the text, then parses
+    ''' them with DateTime.Parse in the current culture, so day/month order follows that culture. A
+    ''' time without a date is ignored, and any failure, null input included, returns dtDefault.
+    ''' </summary>
+    Friend Shared Function fStringToDate(ByVal strValue As String, _
+       ByVal dtDefault As DateTime) As DateTime
+        Dim dtResult As DateTime = dtDefault
+
+        Dim strPaternDate As String = "[0-9]{2,4}[\.\-\\\/]{1}[0-9]{2}[\.\-\\\/]{1}[0-9]{2,4}"
+        Dim strPaternTime As String = "[0-9]{2}:[0-9]{2}(:[0-9]{2})?"
+
+        Dim objRegexDate As New System.Text.RegularExpressions.Regex( _
+            strPaternDate, System.Text.RegularExpressions.RegexOptions.Compiled)
+        Dim objRegexTime As New System.Text.RegularExpressions.Regex( _
+            strPaternTime, System.Text.RegularExpressions.RegexOptions.Compiled)
+
+        Dim dtResultTemp As DateTime = dtDefault
+
+        Try
+            Dim objMatchDate As Text.RegularExpressions.Match = objRegexDate.Match(strValue)
+
+            If objMatchDate.Success Then
+                Dim objMatchTime As Text.RegularExpressions.Match = objRegexTime.Match(strValue)
+
+                If objMatchTime.Success Then
+                    dtResultTemp = DateTime.Parse(objMatchDate.Value & " " & objMatchTime.Value)
+                Else
+                    dtResultTemp = DateTime.Parse(objMatchDate.Value)
+                End If
+            End If
+        Catch ex As Exception
+            'nic nie rób
+        End Try
+
+        dtResult = dtResultTemp
+
+        Return dtResult
+    End Function
+End Class

@@ -1,0 +1,1223 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Runtime.CompilerServices;
+using System.Runtime.InteropServices;
+using System.Windows.Forms;
+
+
+namespace nol_wrapper
+{
+    public partial class clsNolWrapper : IDisposable
+    {
+
+        public enum enuOrderType
+        {
+            NewOrder = 0,
+            ModOrder = 1,
+            DelOrder = 2,
+            StatOrder = 3,
+            Undef = -1,
+        }
+
+        public enum enuTypeOfList
+        {
+            UndefList = -1,
+            Symbol = 1,
+            ISIN = 2,
+            CFI = 3,
+            MarketCode = 4,
+            All = 0,
+        }
+
+        // callbacks that are called from unmanaged code
+        // to get event notifications.
+        [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
+        private unsafe delegate void GetAccountCallbackDelegate(NOL3Client._NolAggrStatement_* state);
+
+        [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
+        private delegate void GetOutlookCallbackDelegate(IntPtr news);
+
+        [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
+        private unsafe delegate void GetOrderCallbackDelegate(NOL3Client._NolOrderReport_* order);
+
+        [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
+        private unsafe delegate void GetOnlineCallbackDelegate(NOL3Client._NolRecentInfo_* info);
+
+        [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
+        private delegate void GetStatusCallbackDelegate(int status);
+
+        /// <summary>
+        /// The delegates are kept in instance fields so the garbage collector cannot reclaim them
+        /// while unmanaged code still holds the pointers in d1 to d5. A pointer from
+        /// GetFunctionPointerForDelegate stays valid only as long as its delegate is alive.
+        /// </summary>
+        private GetAccountCallbackDelegate fp;
+        private GetOutlookCallbackDelegate oc;
+        private GetOrderCallbackDelegate ordc;
+        private GetOnlineCallbackDelegate odc;
+
+        private GetStatusCallbackDelegate statuscallback;
+
+        // function pointers of the delegates handed to unmanaged code
+        private IntPtr d1;
+        private IntPtr d2;
+        private IntPtr d3;
+        private IntPtr d4;
+        private IntPtr d5;
+
+        public const int INIT_STATUS_DEFAULT = -1;
+
+        public const int INIT_STATUS_OK = 0;
+
+        public const int INIT_STATUS_OK_5OFFERS = 5;
+
+        public const int INIT_STATUS_OK_ALL = 20;
+
+        public const int INIT_STATUS_SYNC_NOT_CONNECT = -4;
+
+        public const int INIT_STATUS_UNKNOWN_USER = -75;
+
+        public const int STATUS_TICKER_ERR = -34;
+
+        public const int STATUS_TICKER_MAX_ERR = -33;
+
+        public const int STATUS_TICKER_OK = 6;
+
+        /// <summary>
+        /// While false, most catch blocks swallow their exception without raising evtEventLog, so
+        /// failures show up only as default return values or default fields.
+        /// </summary>
+        private static bool IsDebugMode = false;
+
+        #region Events
+
+        public delegate void LogEventHandler
+        (
+            int p0,
+            string p1
+        );
+
+        /// <summary>
+        /// The events are static and shared by every clsNolWrapper instance. Subscribers receive
+        /// callbacks regardless of which instance registered them.
+        /// </summary>
+        public static event LogEventHandler evtEventLog;
+
+        protected static void raise_evtEventLog
+        (
+            int value0,
+            string value1
+        )
+        {
+            // The event is copied to a local before the null check, so a handler unsubscribing on
+            // another thread between the check and the call cannot cause a NullReferenceException.
+            // This copy-then-check pattern repeats in every raise_ method below.
+            LogEventHandler handler = clsNolWrapper.evtEventLog;
+            if (handler != null)
+            {
+                handler(value0, value1);
+            }
+        }
+        public delegate void OutlookEventHandler
+        (
+            string p0
+        );
+
+        public static event OutlookEventHandler evtOutlookMessage;
+
+        protected static void raise_evtOutlookMessage
+        (
+            string value0
+        )
+        {
+            OutlookEventHandler handler = clsNolWrapper.evtOutlookMessage;
+            if (handler != null)
+            {
+                handler(value0);
+            }
+        }
+        public delegate void QuotesOnlineEventHandler
+        (
+            clsNolWrapper.clsRecentInfo p0
+        );
+
+        public static event QuotesOnlineEventHandler evtQuotesOnline;
+
+        protected static void raise_evtQuotesOnline
+        (
+            clsNolWrapper.clsRecentInfo value0
+        )
+        {
+            QuotesOnlineEventHandler handler = clsNolWrapper.evtQuotesOnline;
+            if (handler != null)
+            {
+                handler(value0);
+            }
+        }
+        public delegate void StatementEventHandler
+        (
+            clsNolWrapper.clsStatementCollection p0
+        );
+
+        public static event StatementEventHandler evtStatement;
+
+        protected static void raise_evtStatement
+        (
+            clsNolWrapper.clsStatementCollection value0
+        )
+        {
+            StatementEventHandler handler = clsNolWrapper.evtStatement;
+            if (handler != null)
+            {
+                handler(value0);
+            }
+        }
+
+        public delegate void OrderReportEventHandler
+        (
+            clsNolWrapper.clsOrderReport p0
+        );
+        public static event OrderReportEventHandler evtOrderReport;
+
+        protected static void raise_evtOrderReport
+        (
+            clsNolWrapper.clsOrderReport value0
+        )
+        {
+            OrderReportEventHandler handler = clsNolWrapper.evtOrderReport;
+            if (handler != null)
+            {
+                handler(value0);
+            }
+        }
+        public delegate void ConnectionStatusHandler
+        (
+            int p0
+        );
+
+        public static event ConnectionStatusHandler evtConnectionStatus;
+
+        protected static void raise_evtConnectionStatus
+        (
+            int value0
+        )
+        {
+            ConnectionStatusHandler handler = clsNolWrapper.evtConnectionStatus;
+            if (handler != null)
+            {
+                handler(value0);
+            }
+        }
+        #endregion
+
+        /// <summary>
+        /// Every callback entered from unmanaged code catches all exceptions, so none propagates
+        /// back across the native boundary. Errors are reported through evtEventLog instead.
+        /// </summary>
+        private static void fOutlookCallback(IntPtr news)
+        {
+            try
+            {
+                // PtrToStringAnsi returns null for a zero pointer, so subscribers can receive a
+                // null message.
+                raise_evtOutlookMessage(Marshal.PtrToStringAnsi(news));
+            }
+            catch (Exception myerr)
+            {
+                raise_evtEventLog(2, "clsNolWrapper::fOutlookCallback: " + myerr.ToString());
+            }
+        }
+
+        /// <summary>
+        /// A new clsOrderReport is built per callback, so subscribers may keep the object without
+        /// it being overwritten by later reports.
+        /// </summary>
+        private static unsafe void fOrderCallback(NOL3Client._NolOrderReport_* order)
+        {
+            try
+            {
+                clsOrderReport pOrder = new clsOrderReport();
+                fOrderReportUTM(order, pOrder);
+                raise_evtOrderReport(pOrder);
+            }
+            catch (Exception myerr)
+            {
+                raise_evtEventLog(2, "clsNolWrapper::fOrderCallback: " + myerr.ToString());
+            }
+        }
+
+        private static void fStatusCallback(int status)
+        {
+            try
+            {
+                raise_evtConnectionStatus(status);
+            }
+            catch (Exception myerr)
+            {
+                raise_evtEventLog(2, "clsNolWrapper::fStatusCallback: " + myerr.ToString());
+            }
+        }
+
+
+        /// <summary>
+        /// Returns a pointer into HGlobal memory from StringToHGlobalAnsi, which stays valid until
+        /// Marshal.FreeHGlobal is called on it. Characters outside the ANSI code page are replaced
+        /// during conversion.
+        /// </summary>
+        private unsafe sbyte* fStringToChar(string strValue)
+        {
+            IntPtr p;
+            p = Marshal.StringToHGlobalAnsi(strValue);
+            return (sbyte*)p.ToPointer();
+        }
+
+        /// <summary>
+        /// Delegates to the two-argument overload, so the same buffer preconditions apply. The
+        /// zeroTermIdentifier flag does not change the result.
+        /// </summary>
+        private unsafe void fStringToCharArray(sbyte* t, string strValue, [MarshalAs(UnmanagedType.U1)] bool zeroTermIdentifier)
+        {
+            try
+            {
+                fStringToCharArray(t, strValue);
+                sbyte* end = t;
+                while (*end != 0)
+                {
+                    end++;
+                }
+                *end = 0;
+            }
+            catch (Exception myerr)
+            {
+                if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::fStringToCharArray: " + myerr.ToString());
+            }
+        }
+
+        /// <summary>
+        /// Overwrites the start of t with strValue, one byte per char, then cuts off any longer
+        /// text already in the buffer. For a buffer holding "ABCDEF" and strValue "XY", the copy
+        /// gives "XYCDEF" and the loop writes a zero at index 2, leaving "XY".
+        /// </summary>
+        private unsafe void fStringToCharArray(sbyte* t, string strValue)
+        {
+            try
+            {
+                int index = 0;
+                while (index < strValue.Length)
+                {
+                    t[index] = (sbyte)Convert.ToByte(strValue[index]);
+                    index++;
+                }
+                sbyte* end = t;
+                while (*end != 0)
+                {
+                    end++;
+                }
+                if (end - t > strValue.Length)
+                {
+                    int length = strValue.Length;
+                    int offset = 0;
+                    while (true)
+                    {
+                        sbyte* current = t;
+                        while (*current != 0)
+                        {
+                            current++;
+                        }
+                        // The length is rescanned on every pass. After the first zero is written
+                        // at offset + length, the string length equals length, so the loop ends on
+                        // the next check.
+                        if (offset >= (int)(current - t) - length)
+                        {
+                            break;
+                        }
+                        t[offset + length] = 0;
+                        offset++;
+                    }
+                }
+            }
+            catch (Exception myerr)
+            {
+                if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::fStringToCharArray: " + myerr.ToString());
+            }
+        }
+
+        /// <summary>
+        /// If creating a delegate throws, the constructor returns early and the remaining delegate
+        /// fields and pointers stay unset.
+        /// </summary>
+        public unsafe clsNolWrapper()
+        {
+            try
+            {
+                fp = new GetAccountCallbackDelegate(fAccountCallback);
+                d1 = Marshal.GetFunctionPointerForDelegate(fp);
+                oc = new GetOutlookCallbackDelegate(fOutlookCallback);
+                d2 = Marshal.GetFunctionPointerForDelegate(oc);
+                ordc = new GetOrderCallbackDelegate(fOrderCallback);
+                d3 = Marshal.GetFunctionPointerForDelegate(ordc);
+                statuscallback = new GetStatusCallbackDelegate(fStatusCallback);
+                d5 = Marshal.GetFunctionPointerForDelegate(statuscallback);
+            }
+            catch (Exception myerr)
+            {
+                if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::clsNolWrapper: " + myerr.ToString());
+                return;
+            }
+        }
+
+        #region classes
+
+        public class clsNolTicker
+        {
+            public string Isin;
+
+            public string Name;
+
+            public string MarketCode;
+
+            public string CFI;
+
+            public string Group;
+
+            /// <summary>
+            /// Fields start as empty strings rather than null. They can still become null when
+            /// filled from a zero native pointer.
+            /// </summary>
+            public clsNolTicker()
+            {
+                try
+                {
+                    string str;
+                    str = "";
+                    this.Isin = str;
+                    this.Name = str;
+                    this.MarketCode = str;
+                    this.CFI = str;
+                    this.Group = str;
+                }
+                catch (Exception myex)
+                {
+                    if (IsDebugMode)
+                        raise_evtEventLog(2, "clsNolWrapper::clsNolTicker::clsNolTicker: " + myex.ToString());
+
+                    return;
+                }
+            }
+        }
+
+        /// <summary>
+        /// A typed wrapper over CollectionBase. fAdd returns the index at which the ticker was
+        /// stored.
+        /// </summary>
+        public class clsNolTickerCollection : CollectionBase
+        {
+            public clsNolTickerCollection()
+            {
+            }
+
+            public int fAdd(clsNolWrapper.clsNolTicker t)
+            {
+                return this.List.Add(t);
+            }
+
+            /// <summary>
+            /// IndexerName makes the indexer's metadata name pItem instead of the default Item.
+            /// That is the name callers in other .NET languages see.
+            /// </summary>
+            [IndexerName("pItem")]
+            public clsNolWrapper.clsNolTicker this[int intIndex]
+            {
+                get
+                {
+                    return (clsNolWrapper.clsNolTicker)this.List[intIndex];
+                }
+            }
+        }
+
+        /// <summary>
+        /// Size is kept separately from TickersList.Count and is filled in by fTickersListUTM.
+        /// </summary>
+        public class clsNolTickers
+        {
+
+            public clsNolWrapper.clsNolTickerCollection TickersList;
+
+            public int Size;
+
+            public clsNolTickers()
+            {
+                try
+                {
+                    this.TickersList = new clsNolWrapper.clsNolTickerCollection();
+                    this.Size = 0;
+                }
+                catch (Exception myex)
+                {
+                    if (IsDebugMode)
+                        raise_evtEventLog(2, "clsNolWrapper::clsNolTickers::clsNolTickers: " + myex.ToString());
+
+                    return;
+                }
+            }
+        }
+
+        public class clsNolBidAskTbl
+        {
+            public int Depth;
+
+            public int Side;
+
+            public double Price;
+
+            public int Size;
+
+            public int Amount;
+
+
+            public clsNolBidAskTbl()
+            {
+                try
+                {
+                    this.Depth = 0;
+                    this.Side = 0;
+                    this.Price = 0;
+                    this.Size = 0;
+                    this.Amount = 0;
+                }
+                catch (Exception myex)
+                {
+                    if (IsDebugMode)
+                        raise_evtEventLog(2, "clsNolWrapper::clsNolBidAskTbl::clsNolBidAskTbl: " + myex.ToString());
+                    return;
+                }
+            }
+        }
+
+        public class clsOffersCollection : CollectionBase
+        {
+            public clsOffersCollection()
+            {
+            }
+
+            public int fAdd(clsNolWrapper.clsNolBidAskTbl t)
+            {
+                return this.List.Add(t);
+            }
+
+            [IndexerName("pItem")]
+            public clsNolWrapper.clsNolBidAskTbl this[int intIndex]
+            {
+                get
+                {
+                    return (clsNolWrapper.clsNolBidAskTbl)this.List[intIndex];
+                }
+            }
+        }
+
+        /// <summary>
+        /// Offersize is a separate field and is not derived from OffersCollection.Count.
+        /// </summary>
+        public class clsNolOffers
+        {
+
+            public int Offersize;
+
+            public clsNolWrapper.clsOffersCollection OffersCollection;
+
+            public clsNolOffers()
+            {
+                try
+                {
+                    this.Offersize = 0;
+                    this.OffersCollection = new clsNolWrapper.clsOffersCollection();
+                }
+                catch (Exception myex)
+                {
+                    if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::clsNolOffers::clsNolOffers: " + myex.ToString());
+                    return;
+                }
+            }
+        }
+
+        public class clsRecentInfo
+        {
+
+            public int BitMask;
+
+            public clsNolWrapper.clsNolTicker ticker;
+
+            public double ValoLT;
+
+            public int VoLT;
+
+            public string ToLT;
+
+            public double Open;
+
+            public double High;
+
+            public double Low;
+
+            public double Close;
+
+            public double Bid;
+
+            public double Ask;
+
+            public int BidSize;
+
+            public int AskSize;
+
+            public int TotalVolume;
+
+            public double TotalValue;
+
+            public int OpenInterest;
+
+            public string Phase;
+
+            public string Status;
+
+            public int BidAmount;
+
+            public int AskAmount;
+
+            public double OpenValue;
+
+            public double CloseValue;
+
+            public double ReferPrice;
+
+            public clsNolWrapper.clsNolOffers Offers;
+
+            public int Error;
+
+            /// <summary>
+            /// The nested ticker and Offers objects are created here, so they are non-null on a
+            /// freshly built instance.
+            /// </summary>
+            public clsRecentInfo()
+            {
+                try
+                {
+                    this.BitMask = 0;
+                    this.ticker = new clsNolWrapper.clsNolTicker();
+                    this.ValoLT = 0;
+                    this.VoLT = 0;
+                    string str;
+                    str = "";
+                    this.ToLT = str;
+                    this.Open = 0;
+                    this.High = 0;
+                    this.Low = 0;
+                    this.Close = 0;
+                    this.Bid = 0;
+                    this.Ask = 0;
+                    this.BidSize = 0;
+                    this.AskSize = 0;
+                    this.TotalVolume = 0;
+                    this.TotalValue = 0;
+                    this.OpenInterest = 0;
+                    this.Phase = str;
+                    this.Status = str;
+                    this.BidAmount = 0;
+                    this.AskAmount = 0;
+                    this.OpenValue = 0;
+                    this.CloseValue = 0;
+                    this.ReferPrice = 0;
+                    this.Offers = new clsNolWrapper.clsNolOffers();
+                    this.Error = 0;
+                }
+                catch (Exception myex)
+                {
+                    if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::clsRecentInfo::clsRecentInfo: " + myex.ToString());
+                    return;
+                }
+            }
+        }
+
+        public class clsOrderReport
+        {
+            public long BitMask;
+
+            public int ID;
+
+            public string OrdID;
+
+            public string OrdID2;
+
+            public string StatReqID;
+
+            public string ExecID;
+
+            public sbyte ExecTyp;
+
+            public sbyte Stat;
+
+            public int RejRsn;
+
+            public string Acct;
+
+            public clsNolWrapper.clsNolTicker ticker;
+
+            public string Side;
+
+            public int Qty;
+
+            public string OrdTyp;
+
+            public float Px;
+
+            public float StopPx;
+
+            public string Ccy;
+
+            public string TmInForce;
+
+            public string ExpireDt;
+
+            public float LastPx;
+
+            public int LastQty;
+
+            public int LeavesQty;
+
+            public int CumQty;
+
+            public string TxnTm;
+
+            public float Comm;
+
+            public float NetMny;
+
+            public int MinQty;
+
+            public int DisplayQty;
+
+            public float TrgrPx;
+
+            public string DefPayTyp;
+
+            public sbyte BizRejRsn;
+
+            public string Txt;
+
+            public string ExpireTm;
+
+
+            /// <summary>
+            /// The constructor creates the nested ticker, so fOrderReportUTM can write ticker
+            /// fields directly without a null check.
+            /// </summary>
+            public clsOrderReport()
+            {
+                string str;
+                try
+                {
+                    this.BitMask = (long)0;
+                    this.ID = 0;
+                    string str1 = "";
+                    this.OrdID = str1;
+                    this.OrdID2 = str1;
+                    this.StatReqID = str1;
+                    this.ExecID = str1;
+                    this.RejRsn = 0;
+                    this.Acct = str1;
+                    this.ticker = new clsNolWrapper.clsNolTicker();
+                    str = "";
+                    this.Side = str;
+                    this.Qty = 0;
+                    this.OrdTyp = str;
+                    this.Px = (float)0;
+                    this.StopPx = (float)0;
+                    this.Ccy = str;
+                    this.TmInForce = str;
+                    this.ExpireDt = str;
+                    this.LastPx = (float)0;
+                    this.LastQty = 0;
+                    this.LeavesQty = 0;
+                    this.CumQty = 0;
+                    this.TxnTm = str;
+                    this.Comm = (float)0;
+                    this.NetMny = (float)0;
+                    this.MinQty = 0;
+                    this.DisplayQty = 0;
+                    this.TrgrPx = (float)0;
+                    this.DefPayTyp = str;
+                    this.Txt = str;
+                    this.ExpireTm = str;
+                }
+                catch (Exception myex)
+                {
+                    if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::clsOrderReport::clsOrderReport: " + myex.ToString());
+                    return;
+                }
+            }
+        }
+
+        public class clsOrderRequest
+        {
+            public int BitMask;
+
+            public string OrigID;
+
+            public string OrdID;
+
+            public string OrdID2;
+
+            public string Acct;
+
+            public int MinQty;
+
+            public int DisplayQty;
+
+            public clsNolWrapper.clsNolTicker ticker;
+
+            public string Side;
+
+            public int Qty;
+
+            public string OrdTyp;
+
+            public float Px;
+
+            public float StopPx;
+
+            public string Ccy;
+
+            public string TmInForce;
+
+            public string ExpireDt;
+
+            public float TrgrPx;
+
+            public string DefPayTyp;
+
+            public string SessionDt;
+
+            public string ExpireTm;
+
+
+            public clsOrderRequest()
+            {
+                string str;
+                try
+                {
+                    this.BitMask = 0;
+                    string str1 = "";
+                    this.OrigID = str1;
+                    this.OrdID = str1;
+                    this.OrdID2 = str1;
+                    this.Acct = str1;
+                    this.MinQty = 0;
+                    this.DisplayQty = 0;
+                    this.ticker = new clsNolWrapper.clsNolTicker();
+                    str = "";
+                    this.Side = str;
+                    this.Qty = 0;
+                    this.OrdTyp = str;
+                    this.Px = (float)0;
+                    this.StopPx = (float)0;
+                    this.Ccy = str;
+                    this.TmInForce = str;
+                    this.ExpireDt = str;
+                    this.TrgrPx = (float)0;
+                    this.DefPayTyp = str;
+                    this.SessionDt = str;
+                    this.ExpireTm = str;
+                }
+                catch (Exception myex)
+                {
+                    if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::clsOrderRequest::clsOrderRequest: " + myex.ToString());
+                    return;
+                }
+            }
+        }
+
+        public class clsFund
+        {
+            public string name;
+
+            public string value;
+
+            public clsFund()
+            {
+                string str = "";
+                this.name = str;
+                this.value = str;
+            }
+        }
+
+        public class clsPos
+        {
+
+            public clsNolWrapper.clsNolTicker ticker;
+
+            public int acc110;
+
+            public int acc120;
+
+            public clsPos()
+            {
+                this.ticker = new clsNolWrapper.clsNolTicker();
+                this.acc110 = 0;
+                this.acc120 = 0;
+            }
+        }
+
+        public class clsFundCollection : CollectionBase
+        {
+            public clsFundCollection()
+            {
+            }
+
+            public int fAdd(clsNolWrapper.clsFund t)
+            {
+                return this.List.Add(t);
+            }
+
+            [IndexerName("pItem")]
+            public clsNolWrapper.clsFund this[int intIndex]
+            {
+                get
+                {
+                    return (clsNolWrapper.clsFund)this.List[intIndex];
+                }
+            }
+        }
+
+        public class clsPosCollection : CollectionBase
+        {
+            public clsPosCollection()
+            {
+            }
+
+            public int fAdd(clsNolWrapper.clsPos t)
+            {
+                return this.List.Add(t);
+            }
+
+            [IndexerName("pItem")]
+            public clsNolWrapper.clsPos this[int intIndex]
+            {
+                get
+                {
+                    return (clsNolWrapper.clsPos)this.List[intIndex];
+                }
+            }
+        }
+
+        /// <summary>
+        /// sizefund and sizepos are stored separately from the counts of ptrFund and ptrPos and
+        /// start at 0.
+        /// </summary>
+        public class clsStatement
+        {
+            public string name;
+
+            public string ike;
+
+            public string type;
+
+            public clsNolWrapper.clsFundCollection ptrFund;
+
+            public int sizefund;
+
+            public clsNolWrapper.clsPosCollection ptrPos;
+
+            public int sizepos;
+
+
+            public clsStatement()
+            {
+                string str = "";
+                this.name = str;
+                this.type = str;
+                this.ike = str;
+                this.ptrFund = new clsNolWrapper.clsFundCollection();
+                this.sizefund = 0;
+                this.ptrPos = new clsNolWrapper.clsPosCollection();
+                this.sizepos = 0;
+            }
+        }
+        public class clsStatementCollection : CollectionBase
+        {
+            public clsStatementCollection()
+            {
+            }
+
+            public int fAdd(clsNolWrapper.clsStatement t)
+            {
+                return this.List.Add(t);
+            }
+
+            [IndexerName("pItem")]
+            public clsNolWrapper.clsStatement this[int intIndex]
+            {
+                get
+                {
+                    return (clsNolWrapper.clsStatement)this.List[intIndex];
+                }
+            }
+        }
+
+        #endregion
+
+        static bool accLoad = false;
+        static int initStatus = -1;
+        /// <summary>
+        /// The flags are cleared only after Shutdown returns without throwing. On failure they keep
+        /// their values and the message is logged regardless of IsDebugMode.
+        /// </summary>
+        public void fDisconnect()
+        {
+            Exception Ex = null;
+            try
+            {
+                Module1.Shutdown();
+
+                blnSetOnlineCallback = false;
+                blnOnline = false;
+            }
+            catch (Exception exception1)
+            {
+                Ex = exception1;
+                raise_evtEventLog(2, Ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Reads a static flag, so every instance reports the same online state.
+        /// </summary>
+        [return: MarshalAs(UnmanagedType.U1)]
+        public bool fIsOnline()
+        {
+            return blnOnline;
+        }
+
+        static bool blnOnline = false;
+        /// <summary>
+        /// Static, so one registration covers all instances. fDisconnect clears it so the callback
+        /// is set up again after the next connection.
+        /// </summary>
+        static bool blnSetOnlineCallback = false;
+        /// <summary>
+        /// The online callback is registered lazily on the first call. If fSetOnlineCallback
+        /// returns false, the next call tries again.
+        /// </summary>
+        public unsafe int fAddToFilter(string strTickers, [MarshalAs(UnmanagedType.U1)] bool blnTickerIsName)
+        {
+            Exception Ex = null;
+
+            // Returns -1 when an exception is caught. Otherwise it returns whatever
+            // Module1.AddToFilter reports.
+            int _R_ = -1;
+            try
+            {
+                if (!blnSetOnlineCallback)
+                {
+                    blnSetOnlineCallback = fSetOnlineCallback();
+                }
+                _R_ = Module1.AddToFilter(fStringToChar(strTickers), blnTickerIsName);
+            }
+            catch (Exception exception2)
+            {
+                Ex = exception2;
+                if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::fAddToFilter: " + Ex.ToString());
+            }
+            return _R_;
+        }
+
+        /// <summary>
+        /// Returns -1 when an exception is caught, and the error is logged only in debug mode.
+        /// </summary>
+        public unsafe int fRemoveFromFilter(string strTickers, [MarshalAs(UnmanagedType.U1)] bool blnTickerIsName)
+        {
+            int _R_ = -1;
+
+            try
+            {
+                _R_ = Module1.RemFromFilter(fStringToChar(strTickers), blnTickerIsName);
+            }
+            catch (Exception exception1)
+            {
+                if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::fRemoveFromFilter: " + exception1.ToString());
+            }
+
+
+            return _R_;
+        }
+
+        /// <summary>
+        /// Same failure rule as fRemoveFromFilter: -1 on a caught exception, logged only in debug
+        /// mode.
+        /// </summary>
+        public int fRemoveFromFilterAll()
+        {
+            int _R_ = -1;
+
+            try
+            {
+                _R_ = Module1.ClearFilter();
+            }
+            catch (Exception exception1)
+            {
+                if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::fRemoveFromFilterAll: " + exception1.ToString());
+            }
+
+            return _R_;
+        }
+
+
+        /// <summary>
+        /// Unlike the filter methods, a caught exception here returns 0 rather than -1 and is
+        /// logged even when IsDebugMode is false.
+        /// </summary>
+        public int fSetTradingSess([MarshalAs(UnmanagedType.U1)] bool pisTradingSess)
+        {
+            int _R_ = 0;
+            try
+            {
+                _R_ = Module1.SetTradingSess(pisTradingSess);
+            }
+            catch (Exception myerr)
+            {
+                raise_evtEventLog(2, "clsNolWrapper::fSetTradingSess: " + myerr.Message);
+            }
+            return _R_;
+        }
+
+
+        /// <summary>
+        /// Copies a native order report into pOrder by reading fixed byte offsets, so every offset
+        /// here must match the unmanaged struct layout exactly. A shift in any one field silently
+        /// misreads all the fields after it.
+        /// </summary>
+        private static unsafe void fOrderReportUTM(NOL3Client._NolOrderReport_* report, clsOrderReport pOrder)
+        {
+            IntPtr order = (IntPtr)report;
+            try
+            {
+                pOrder.BitMask = Marshal.ReadInt64(order);
+                pOrder.ID = Marshal.ReadInt32(order, 8);
+                // String fields are zero-terminated char arrays inside the struct, and each one's
+                // size is the gap to the next offset. OrdID at 12 and OrdID2 at 27 give a 15-byte
+                // array, and Isin at 100 with Name at 113 gives 13 bytes.
+                pOrder.OrdID = Marshal.PtrToStringAnsi(new IntPtr((long)12 + order.ToInt64()));
+                pOrder.OrdID2 = Marshal.PtrToStringAnsi(new IntPtr((long)27 + order.ToInt64()));
+                pOrder.StatReqID = Marshal.PtrToStringAnsi(new IntPtr((long)42 + order.ToInt64()));
+                pOrder.ExecID = Marshal.PtrToStringAnsi(new IntPtr((long)57 + order.ToInt64()));
+                // ExecTyp and Stat are single bytes at 72 and 73, cast to sbyte, so stored values
+                // above 127 come out negative. RejRsn starts at 76, so bytes 74 and 75 are never
+                // read.
+                pOrder.ExecTyp = (sbyte)Marshal.ReadByte(order, 72);
+                pOrder.Stat = (sbyte)Marshal.ReadByte(order, 73);
+                pOrder.RejRsn = Marshal.ReadInt32(order, 76);
+                pOrder.Acct = Marshal.PtrToStringAnsi(new IntPtr((long)80 + order.ToInt64()));
+                pOrder.ticker.Isin = Marshal.PtrToStringAnsi(new IntPtr((long)100 + order.ToInt64()));
+                pOrder.ticker.Name = Marshal.PtrToStringAnsi(new IntPtr((long)113 + order.ToInt64()));
+                pOrder.ticker.MarketCode = Marshal.PtrToStringAnsi(new IntPtr((long)134 + order.ToInt64()));
+                pOrder.Side = Marshal.PtrToStringAnsi(new IntPtr((long)152 + order.ToInt64()));
+                pOrder.Qty = Marshal.ReadInt32(order, 156);
+                pOrder.OrdTyp = Marshal.PtrToStringAnsi(new IntPtr((long)160 + order.ToInt64()));
+                pOrder.Px = (float)Marshal.PtrToStructure(new IntPtr((long)164 + order.ToInt64()), Type.GetType("System.Single"));
+                pOrder.StopPx = (float)Marshal.PtrToStructure(new IntPtr((long)168 + order.ToInt64()), Type.GetType("System.Single"));
+                pOrder.Ccy = Marshal.PtrToStringAnsi(new IntPtr((long)172 + order.ToInt64()));
+                pOrder.TmInForce = Marshal.PtrToStringAnsi(new IntPtr((long)178 + order.ToInt64()));
+                pOrder.ExpireDt = Marshal.PtrToStringAnsi(new IntPtr((long)180 + order.ToInt64()));
+                pOrder.LastPx = (float)Marshal.PtrToStructure(new IntPtr((long)192 + order.ToInt64()), Type.GetType("System.Single"));
+                pOrder.LastQty = Marshal.ReadInt32(order, 196);
+                pOrder.LeavesQty = Marshal.ReadInt32(order, 200);
+                pOrder.CumQty = Marshal.ReadInt32(order, 204);
+                pOrder.TxnTm = Marshal.PtrToStringAnsi(new IntPtr((long)208 + order.ToInt64()));
+                pOrder.Comm = (float)Marshal.PtrToStructure(new IntPtr((long)228 + order.ToInt64()), Type.GetType("System.Single"));
+                pOrder.NetMny = (float)Marshal.PtrToStructure(new IntPtr((long)232 + order.ToInt64()), Type.GetType("System.Single"));
+                pOrder.MinQty = Marshal.ReadInt32(order, 236);
+                pOrder.DisplayQty = Marshal.ReadInt32(order, 240);
+                pOrder.TrgrPx = (float)Marshal.PtrToStructure(new IntPtr((long)244 + order.ToInt64()), Type.GetType("System.Single"));
+                pOrder.DefPayTyp = Marshal.PtrToStringAnsi(new IntPtr((long)248 + order.ToInt64()));
+                pOrder.BizRejRsn = (sbyte)Marshal.ReadByte(order, 250);
+                pOrder.Txt = Marshal.PtrToStringAnsi(new IntPtr((long)251 + order.ToInt64()));
+                pOrder.ExpireTm = Marshal.PtrToStringAnsi(new IntPtr((long)411 + order.ToInt64()));
+            }
+            catch (Exception myerr)
+            {
+                if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::fOrderReportUTM: " + myerr.ToString());
+                return;
+            }
+        }
+
+        /// <summary>
+        /// The native list is an Int32 array pointer at offset 0 followed by an Int32 count at
+        /// offset 4. The pointer is read as 32 bits, so this layout only holds for a 32-bit
+        /// process.
+        /// </summary>
+        private static unsafe clsNolWrapper.clsNolTickers fTickersListUTM(NOL3Client._NolTickers_* tickersList)
+        {
+            IntPtr NolTickers = (IntPtr)tickersList;
+            int index = 0;
+            clsNolWrapper.clsNolTicker ticker = null;
+            clsNolWrapper.clsNolTickers tickers = new clsNolWrapper.clsNolTickers();
+            try
+            {
+                index = 0;
+                while (index < Marshal.ReadInt32(NolTickers, 4))
+                {
+                    ticker = new clsNolWrapper.clsNolTicker();
+                    // Each entry is 52 bytes: Isin at 0, Name at 13, MarketCode at 34, CFI at 37
+                    // and Group at 44. For index 2 the entry starts 104 bytes into the array, so
+                    // its Name is read at array + 117.
+                    int offset = index * 52;
+                    ticker.Isin = Marshal.PtrToStringAnsi(new IntPtr(offset + Marshal.ReadInt32(NolTickers)));
+                    ticker.Name = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadInt32(NolTickers) + offset + 13));
+                    ticker.MarketCode = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadInt32(NolTickers) + offset + 34));
+                    ticker.CFI = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadInt32(NolTickers) + offset + 37));
+                    ticker.Group = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadInt32(NolTickers) + offset + 44));
+                    tickers.TickersList.fAdd(ticker);
+                    index = index + 1;
+                }
+                // Size is written only after the loop finishes. If a read throws part way,
+                // TickersList may hold some entries while Size stays 0.
+                tickers.Size = Marshal.ReadInt32(NolTickers, 4);
+            }
+            catch (Exception myerr)
+            {
+                if (IsDebugMode)
+                    raise_evtEventLog(2, "clsNolWrapper::fTickersListUTM: " + myerr.ToString());
+                return tickers;
+            }
+            return tickers;
+        }
+
+        #region IDisposable Members
+
+        protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
+        {
+        }
+
+        /// <summary>
+        /// SuppressFinalize keeps the finalizer from running after an explicit Dispose.
+        /// </summary>
+        public void Dispose()
+        {
+            this.Dispose(true);
+            GC.SuppressFinalize(this);
+        }
+
+        #endregion
+    }
+
+}
