@@ -19,7 +19,7 @@ Friend Class clsOrderConditions
             Dim blnResult As Boolean = False
             Dim intX As Integer = 0
             While intX < List.Count AndAlso Not blnResult
-                If Me.pItem(intX).Type <> clsOrderCondition.enuConditionType.NONE Then
+                If Me.pItem(intX).Type <> clsOrderCondition.enuConditionDependency.ABSENCE Then
                     blnResult = True
                 End If
                 intX += 1

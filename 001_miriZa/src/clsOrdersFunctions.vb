@@ -64,10 +64,10 @@ Friend Class clsOrdersFunctions
         ' leave both unset, so their mask bits stay clear.
         Select Case Order.pTimeInForce
             Case clsOrder.enuTimeInForce.RANGE
-                OrderRequest.ExpireDt = Format(Order.pDateTimeEnd(), "yyyyMMdd")
+                OrderRequest.ExpireDt = Format(Order.pDateTimeEnd, "yyyyMMdd")
 
             Case clsOrder.enuTimeInForce.GOOD_TILL_TIME
-                OrderRequest.ExpireTm = Format(Order.pDateTimeEnd(), "HH:mm")
+                OrderRequest.ExpireTm = Format(Order.pDateTimeEnd, "HH:mm")
         End Select
 
         Select Case Order.pOrderType
@@ -88,7 +88,7 @@ Friend Class clsOrdersFunctions
                 If (Order.pTransactionAmountMin > 0) Then OrderRequest.MinQty = Order.pTransactionAmountMin
                 If (Order.pTransactionAmountDisplay > 0) Then OrderRequest.DisplayQty = Order.pTransactionAmountDisplay
 
-                OrderRequest.SessionDt = Format(Order.pDateTimeBegin(), "yyyyMMdd")
+                OrderRequest.SessionDt = Format(Order.pDateTimeBegin, "yyyyMMdd")
 
             Case clsOrder.enuOrderType.STOP_LOSS 'Stop Loss
                 OrderRequest.OrdTyp = "3"
@@ -102,7 +102,7 @@ Friend Class clsOrdersFunctions
                 ' This is assigned even when zero, but the mask skips DisplayQty unless it is
                 ' above zero.
                 OrderRequest.DisplayQty = Order.pTransactionAmountDisplay
-                OrderRequest.SessionDt = Format(Order.pDateTimeBegin(), "yyyyMMdd")
+                OrderRequest.SessionDt = Format(Order.pDateTimeBegin, "yyyyMMdd")
 
             Case clsOrder.enuOrderType.PCR 'Zlecenie PCR
                 OrderRequest.OrdTyp = "K"
@@ -125,12 +125,12 @@ Friend Class clsOrdersFunctions
                     OrderRequest.StopPx = CType(Order.pPriceLimit, Single)
                 End If
 
-                OrderRequest.SessionDt = Format(Order.pDateTimeBegin(), "yyyyMMdd")
+                OrderRequest.SessionDt = Format(Order.pDateTimeBegin, "yyyyMMdd")
         End Select
 
         ' This must run after every field is set, because the mask is taken from the final values.
         Me.fSetOrderRequestBitMask(OrderRequest)
-        intRC = NOLWrapper.fNewOrder(OrderRequest, OrderReport, IIf(Order.pOrdId.Trim.Length > 0 AndAlso Order.pOrdID2.Trim.Length > 0, clsNolWrapper.enuOrderType.ORD_CHANGE, clsNolWrapper.enuOrderType.ORD_NEW))
+        intRC = NOLWrapper.fNewOrder(OrderRequest, OrderReport, IIf(Order.pOrdId.Trim.Length > 0 AndAlso Order.pOrdID2.Trim.Length > 0, clsNolWrapper.enuOrderType.ModOrder, clsNolWrapper.enuOrderType.NewOrder))
 
         Return intRC
     End Function
@@ -153,7 +153,7 @@ Friend Class clsOrdersFunctions
         OrderRequest.ticker.Isin = Order.pIsin
 
         Me.fSetOrderRequestBitMask(OrderRequest)
-        intRC = NolWrapper.fNewOrder(OrderRequest, OrderReport, clsNolWrapper.enuOrderType.ORD_CANCEL)
+        intRC = NolWrapper.fNewOrder(OrderRequest, OrderReport, clsNolWrapper.enuOrderType.DelOrder)
 
         Return intRC
     End Function

@@ -45,7 +45,7 @@ Friend Class clsSecListUpdate
             ' Cleared at the start so that an earlier fBreak does not stop this run.
             _blnBreak = False
             RaiseEvent evtStatus("Pobieranie danych z serwera...")
-            _NolWrapper.fGetTickers(NolTickers, nol_wrapper.clsNolWrapper.enuTypeOfList.Catalogue, Nothing)
+            _NolWrapper.fGetTickers(NolTickers, nol_wrapper.clsNolWrapper.enuTypeOfList.All, Nothing)
 
             ' A break requested while the tickers were being fetched skips the whole update.
             If _blnBreak = False Then

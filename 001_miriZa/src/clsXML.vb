@@ -21,7 +21,7 @@ Public Class clsXML
             Return CType(_xmlRoot, XmlElement)
         End Get
     End Property
-    Friend Function fAddChildElement(ByVal strName As String, ByVal strValue As String, ByVal Attributes() As clsAttribute) As XmlElement
+    Friend Function fAddChildElement(ByVal strName As String, ByVal strValue As String, ByVal ParamArray Attributes() As clsAttribute) As XmlElement
         Dim _XmlElement As Xml.XmlElement = Nothing
         ' Element names are uppercased but attribute names are not, so fCountTag needs the
         ' uppercase name because tag lookup is case-sensitive.

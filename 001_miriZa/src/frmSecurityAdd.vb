@@ -117,7 +117,7 @@ Friend Class frmSecurityAdd
         Dim objTickers As New nol_wrapper.clsNolWrapper.clsNolTickers
         Dim objTicker As New nol_wrapper.clsNolWrapper.clsNolTicker
         objTicker.Name = strSymbol
-        _NolWrapper.fGetTickers(objTickers, nol_wrapper.clsNolWrapper.enuTypeOfList.verbose, objTicker)
+        _NolWrapper.fGetTickers(objTickers, nol_wrapper.clsNolWrapper.enuTypeOfList.Symbol, objTicker)
         If objTickers.TickersList.Count > 0 Then
             'znaleziono przynajmniej jeden walor - bierzemy pierwszy z brzegu
             ISIN = objTickers.TickersList.pItem(0).Isin

@@ -1161,9 +1161,8 @@ namespace nol_wrapper
         }
 
         /// <summary>
-        /// The native list is an Int32 array pointer at offset 0 followed by an Int32 count at
-        /// offset 4. The pointer is read as 32 bits, so this layout only holds for a 32-bit
-        /// process.
+        /// The native list is a pointer to the array at offset 0 followed by an Int32 count at
+        /// offset IntPtr.Size. The pointer is read at the process's own pointer size.
         /// </summary>
         private static unsafe clsNolWrapper.clsNolTickers fTickersListUTM(NOL3Client._NolTickers_* tickersList)
         {
@@ -1174,24 +1173,24 @@ namespace nol_wrapper
             try
             {
                 index = 0;
-                while (index < Marshal.ReadInt32(NolTickers, 4))
+                while (index < Marshal.ReadInt32(NolTickers, IntPtr.Size))
                 {
                     ticker = new clsNolWrapper.clsNolTicker();
                     // Each entry is 52 bytes: Isin at 0, Name at 13, MarketCode at 34, CFI at 37
                     // and Group at 44. For index 2 the entry starts 104 bytes into the array, so
                     // its Name is read at array + 117.
                     int offset = index * 52;
-                    ticker.Isin = Marshal.PtrToStringAnsi(new IntPtr(offset + Marshal.ReadInt32(NolTickers)));
-                    ticker.Name = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadInt32(NolTickers) + offset + 13));
-                    ticker.MarketCode = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadInt32(NolTickers) + offset + 34));
-                    ticker.CFI = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadInt32(NolTickers) + offset + 37));
-                    ticker.Group = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadInt32(NolTickers) + offset + 44));
+                    ticker.Isin = Marshal.PtrToStringAnsi(new IntPtr(offset + Marshal.ReadIntPtr(NolTickers).ToInt64()));
+                    ticker.Name = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadIntPtr(NolTickers).ToInt64() + offset + 13));
+                    ticker.MarketCode = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadIntPtr(NolTickers).ToInt64() + offset + 34));
+                    ticker.CFI = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadIntPtr(NolTickers).ToInt64() + offset + 37));
+                    ticker.Group = Marshal.PtrToStringAnsi(new IntPtr(Marshal.ReadIntPtr(NolTickers).ToInt64() + offset + 44));
                     tickers.TickersList.fAdd(ticker);
                     index = index + 1;
                 }
                 // Size is written only after the loop finishes. If a read throws part way,
                 // TickersList may hold some entries while Size stays 0.
-                tickers.Size = Marshal.ReadInt32(NolTickers, 4);
+                tickers.Size = Marshal.ReadInt32(NolTickers, IntPtr.Size);
             }
             catch (Exception myerr)
             {
