@@ -120,8 +120,12 @@ Friend Class clsComboBoxIconItem
     End Property
     Private _pIconIndex As Integer = -1
 
+    Friend Enum enuIcons
+        _NONE = -1
+    End Enum
+
     Public Sub New(ByVal intID As Integer, ByVal strValue As String, _
-        ByVal intIconIndex As Integer)
+        Optional ByVal intIconIndex As Integer = enuIcons._NONE)
         _pID = intID
         _pValue = strValue
         _pIconIndex = intIconIndex

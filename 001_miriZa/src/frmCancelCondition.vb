@@ -40,7 +40,7 @@ Friend Class frmCancelCondition
         ' -1 means this order has no stored condition yet, and OK will create one.
         _ElementIndex = _OrderCancelConditions.fIndexOf(_IDOrder)
         If _ElementIndex <> -1 Then
-            With _OrderCancelConditions.Item(_ElementIndex)
+            With _OrderCancelConditions.pItem(_ElementIndex)
                 ' Setting SelectedIndex raises SelectedIndexChanged, which refills the element,
                 ' operator and value lists and clears their text, so it must come before the saved
                 ' values below are put back. The saved Type is used as a list position here, so
@@ -67,7 +67,7 @@ Friend Class frmCancelCondition
         Dim arConditionDependencyTypes As New clsConditionDependencyTypes
 
         cmbCancelElement.Text = ""
-        Select Case arConditionDependencyTypes.Item(cmbCancelDependencyType.SelectedIndex).ID
+        Select Case arConditionDependencyTypes.pItem(cmbCancelDependencyType.SelectedIndex).ID
             Case clsOrderCondition.enuConditionDependency.ABSENCE
                 cmbCancelElement.SelectedIndex = -1
                 cmbCancelValue.Items.Clear()
@@ -130,7 +130,7 @@ Friend Class frmCancelCondition
                 cmbCancelValue.DropDownStyle = ComboBoxStyle.DropDownList
                 arOrderState = New clsOrderState
                 For intIndex As Integer = 0 To arOrderState.Count - 1
-                    cmbCancelValue.Items.Add(arOrderState.Item(intIndex).Name)
+                    cmbCancelValue.Items.Add(arOrderState.pItem(intIndex).Name)
                 Next
                 cmbCancelValue.Enabled = True
         End Select
@@ -145,7 +145,7 @@ Friend Class frmCancelCondition
         Dim arConditionDependencyTypes As New clsConditionDependencyTypes
         Dim blnIsCorrect As Boolean = True
         Dim strValue As String = ""
-        Select Case arConditionDependencyTypes.Item(cmbCancelDependencyType.SelectedIndex).ID
+        Select Case arConditionDependencyTypes.pItem(cmbCancelDependencyType.SelectedIndex).ID
             Case clsOrderCondition.enuConditionDependency.SECURITY
                 If cmbCancelElement.SelectedIndex = -1 Then
                     blnIsCorrect = False
@@ -187,7 +187,7 @@ Friend Class frmCancelCondition
                     ' An existing condition for this order is filled in again. Otherwise a new one
                     ' gets this order's ID.
                     If _ElementIndex >= 0 Then
-                        oOrderCancelCondition = _OrderCancelConditions.Item(_ElementIndex)
+                        oOrderCancelCondition = _OrderCancelConditions.pItem(_ElementIndex)
                     Else
                         oOrderCancelCondition.IDOrder = _IDOrder
                     End If
@@ -214,7 +214,7 @@ Friend Class frmCancelCondition
                                 Dim arOrderState As New clsOrderState
                                 ' SelectedIndex is not -1 here because fCheckCondition rejects
                                 ' that case first.
-                                oOrderCancelCondition.Value = arOrderState.Item(cmbCancelValue.SelectedIndex).ID
+                                oOrderCancelCondition.Value = arOrderState.pItem(cmbCancelValue.SelectedIndex).ID
                         End Select
                         ' The collection is only updated when the file save reports success, but
                         ' the dialog still closes with OK either way.

@@ -118,22 +118,22 @@ Friend Class frmExecutorConfig
 
         For lIndex = 0 To _OrderExecutorConfigTmp.Count - 1
             Select Case _OrderExecutorConfigTmp(lIndex).ID
-                Case clsOrderExecutorElements.enuConfig_GrupaNumerKonta
+                Case clsOrderExecutorElement.enuExecutorElements.ACCOUNT
                     ' The separator is added only once the sample text is non-blank, so the first
                     ' element gets none. For account then quantity with ";", this gives
                     ' "00-11-123456;1".
                     sExample &= IIf(sExample.Trim.Length > 0, _OrderExecutorConfigTmp.SeparatorChar, "") & "00-11-123456"
-                Case clsOrderExecutorElements.enuConfig_IloscWysyłanych
+                Case clsOrderExecutorElement.enuExecutorElements.AMOUNT
                     sExample &= IIf(sExample.Trim.Length > 0, _OrderExecutorConfigTmp.SeparatorChar, "") & "1"
-                Case clsOrderExecutorElements.enuConfig_Limit
+                Case clsOrderExecutorElement.enuExecutorElements.ORDER_TYPE
                     sExample &= IIf(sExample.Trim.Length > 0, _OrderExecutorConfigTmp.SeparatorChar, "") & "LIMIT"
-                Case clsOrderExecutorElements.enuConfig_Rachunek_sesjaNo3001
+                Case clsOrderExecutorElement.enuExecutorElements.PRICE_LIMIT
                     sExample &= IIf(sExample.Trim.Length > 0, _OrderExecutorConfigTmp.SeparatorChar, "") & "3001"
-                Case clsOrderExecutorElements.enuConfig_Rachunek_sesjaNo3005
+                Case clsOrderExecutorElement.enuExecutorElements.PRICE_ACTIVATION
                     sExample &= IIf(sExample.Trim.Length > 0, _OrderExecutorConfigTmp.SeparatorChar, "") & "3005"
-                Case clsOrderExecutorElements.enuConfig_SymbolInstrumentu
+                Case clsOrderExecutorElement.enuExecutorElements.SECURITY_NAME
                     sExample &= IIf(sExample.Trim.Length > 0, _OrderExecutorConfigTmp.SeparatorChar, "") & "WIG20"
-                Case clsOrderExecutorElements.enuConfig_Transakcja
+                Case clsOrderExecutorElement.enuExecutorElements.SIDE
                     sExample &= IIf(sExample.Trim.Length > 0, _OrderExecutorConfigTmp.SeparatorChar, "") & "K" 'kupno
             End Select
         Next

@@ -50,4 +50,38 @@ Partial Class frmMain
     Friend WithEvents cmnuOrders As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents IDShowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents IDShowCopyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProgramConfigToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tsb1Offer As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb2Offers As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb3Offers As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb4Offers As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb5Offers As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents OneOfferToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TwoOffersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ThreeOffersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FourOffersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FiveOffersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmrBlink As System.Windows.Forms.Timer
+    Friend WithEvents tmrReconnect As System.Windows.Forms.Timer
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
 End Class

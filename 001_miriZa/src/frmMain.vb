@@ -3,7 +3,7 @@ Partial Public Class frmMain
 
 #Region "Events"
 
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' The flag stays set through every startup step below, including the executor restart,
             ' and is cleared only at the end of the Try.

@@ -1,4 +1,4 @@
-Imports IRemoteBTPRO.IRemoteBTPRO
+Imports clsOrderParams = IRemoteBTPRO.IRemoteBTPRO.clsOrderParams
 
 Partial Friend Class frmNewOrder
     Inherits System.Windows.Forms.Form
@@ -10,6 +10,16 @@ Partial Friend Class frmNewOrder
 
     Friend Event evtGetSecuritiesList As evtGetSecuritiesListEventHandler
     Friend Event evtGetSecurityInfo As evtGetSecurityInfoEventHandler
+
+    Friend Delegate Sub evtGetSecuritiesListEventHandler(ByRef arList As ArrayList)
+    Friend Delegate Sub evtGetSecurityInfoEventHandler(ByVal strSecurityName As String, ByRef Security As clsSecurity)
+    Friend Delegate Sub evtGetActiveOrdersListEventHandler(ByRef arList As ArrayList)
+    Friend Delegate Sub evtAddModProgramOrderEventHandler(ByVal Order As clsOrder)
+    Friend Delegate Sub evtModWarsetOrderEventHandler(ByVal Order As clsOrder, ByRef blnResult As Boolean)
+    Friend Delegate Sub evtOrderCancelEventHandler(ByVal Order As clsOrder, ByVal blnProgramOrder As Boolean, ByVal blnAskQuestion As Boolean)
+    Friend Delegate Sub evtUpdateOrderConditionFlagEventHandler(ByVal intID As Long, ByVal blnExecutionCondition As Boolean, ByVal blnCancelCondition As Boolean)
+    Private Delegate Sub fGetAccountInfoDelegate()
+    Private Delegate Sub fUpdateQuotesDelegate(ByVal RecentInfo As nol_wrapper.clsNolWrapper.clsRecentInfo)
 
 #End Region
 

@@ -39,7 +39,7 @@ Partial Friend Class frmNewOrder
                     Dim lintIndex As Integer = _Orders.fIndexOf(objOrder.ID)
                     ' An order that is not already in the list is not added here.
                     If lintIndex >= 0 Then
-                        _Orders.Item(lintIndex) = objOrder
+                        _Orders.pItem(lintIndex) = objOrder
                     End If
                     blnUpdate = True
                 End If
@@ -48,7 +48,7 @@ Partial Friend Class frmNewOrder
             If objOrder.fXMLSave Then
                 Dim lintIndex As Integer = _Orders.fIndexOf(objOrder.ID)
                 If lintIndex >= 0 Then
-                    _Orders.Item(lintIndex) = objOrder
+                    _Orders.pItem(lintIndex) = objOrder
                 End If
                 If objOrder.pIsin.Trim.Length = 0 Then
                     objOrder.pIsin = _strIsin

@@ -64,9 +64,9 @@ Partial Friend Class frmNewOrder
         '
         '==============================================================
         If (intIndex <> -1) Then
-            If Not _Orders.Item(intIndex).pExecutionConditions.pHasCondition Then
+            If Not _Orders.pItem(intIndex).pExecutionConditions.pHasCondition Then
                 ' Label text must be numeric, or CDec throws.
-                _Orders.Item(intIndex).fPriceChanged(CDec(lblLastPrice.Text))
+                _Orders.pItem(intIndex).fPriceChanged(CDec(lblLastPrice.Text))
             End If
         End If
 
@@ -123,7 +123,7 @@ Partial Friend Class frmNewOrder
                     intIndex = _Orders.fIndexOf(Order.ID)
 
                     If (intIndex >= 0) Then
-                        _Orders.Item(intIndex) = Order
+                        _Orders.pItem(intIndex) = Order
                     End If
 
                     If Order.pIsin.Trim.Length = 0 Then Order.pIsin = _strIsin

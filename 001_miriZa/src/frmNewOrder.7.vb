@@ -328,7 +328,7 @@ Partial Friend Class frmNewOrder
                         strErrorMessage = strError
                     End If
 
-                ElseIf objOrder.pSLOrderType = clsSLOrder.enuSLOrderType.UNDEFINED Then
+                ElseIf objOrder.pSLOrderType = clsOrder.enuOrderType.UNKNOWN Then
                     blnParamsOK = False
                     strError = "Wybierz typ zlecenia realizującego Trailing Stop."
                     If Not blnSilentMode Then
@@ -419,7 +419,7 @@ Partial Friend Class frmNewOrder
                         strErrorMessage = strError
                     End If
 
-                ElseIf objOrder.pSLOrderType = clsSLOrder.enuSLOrderType.UNDEFINED Then
+                ElseIf objOrder.pSLOrderType = clsOrder.enuOrderType.UNKNOWN Then
                     blnParamsOK = False
                     strError = "Wybierz typ zlecenia realizującego Stop Loss."
                     If Not blnSilentMode Then
@@ -439,7 +439,7 @@ Partial Friend Class frmNewOrder
                         strErrorMessage = strError
                     End If
 
-                ElseIf objOrder.pTPOrderType = clsTPOrder.enuTPOrderType.UNDEFINED Then
+                ElseIf objOrder.pTPOrderType = clsOrder.enuOrderType.UNKNOWN Then
                     blnParamsOK = False
                     strError = "Wybierz typ zlecenia realizującego Take Profit."
                     If Not blnSilentMode Then
@@ -530,7 +530,7 @@ Partial Friend Class frmNewOrder
                         strErrorMessage = strError
                     End If
 
-                ElseIf objOrder.pSLOrderType = clsSLOrder.enuSLOrderType.UNDEFINED Then
+                ElseIf objOrder.pSLOrderType = clsOrder.enuOrderType.UNKNOWN Then
                     blnParamsOK = False
                     strError = "Wybierz typ zlecenia realizującego Stop Loss."
                     If Not blnSilentMode Then
@@ -550,7 +550,7 @@ Partial Friend Class frmNewOrder
                         strErrorMessage = strError
                     End If
 
-                ElseIf objOrder.pTPOrderType = clsTPOrder.enuTPOrderType.UNDEFINED Then
+                ElseIf objOrder.pTPOrderType = clsOrder.enuOrderType.UNKNOWN Then
                     blnParamsOK = False
                     strError = "Wybierz typ zlecenia realizującego Take Profit."
                     If Not blnSilentMode Then

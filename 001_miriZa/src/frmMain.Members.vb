@@ -1,0 +1,373 @@
+Imports System.Runtime.Remoting
+Imports System.Runtime.Remoting.Channels
+Imports System.Runtime.Remoting.Channels.Tcp
+
+Partial Public Class frmMain
+
+#Region "Declarations"
+
+    ''' <summary>
+    ''' dgvOrders' columns, in the order frmMain_Load adds them.
+    ''' </summary>
+    Friend Enum enuDgvOrdersColumns
+        colID
+        colOrderType
+        colIcon
+        colName
+        colCurrentPrice
+        colExecutionCondition
+        colCancelCondition
+        colSide
+        colStopLoss
+        colTakeProfit
+        colPriceLimit
+        colPriceAct
+        colAmountAll
+        colAmountRest
+        colAmountMin
+        colAmountDisplay
+        colPackageAmount
+        colDelay
+        colDateBegin
+        colDateEnd
+    End Enum
+
+    Private _blnStartingProcedure As Boolean = False
+    Private _blnIsOnline As Boolean = False
+    Private _fntSecuritiesTable As New Font("Microsoft Sans Serif", 8.25!)
+    Private _Logger As clsLogger
+    Private WithEvents _OrderExecutor As clsOrderExecutor
+    Private WithEvents _OrderCancelConditions As clsOrderCancelConditions
+    Private WithEvents _OrdersActive As New clsOrders
+    Private _OrdersArchive As New clsOrdersArchive
+    Private WithEvents _Securities As New clsSecurities
+    Private _LastSettings As New clsLastSettings
+    Private WithEvents _NolWrapper As New nol_wrapper.clsNolWrapper
+    ''' <summary>The last statement of each account, kept for the order windows.</summary>
+    Private _arAccountData As New nol_wrapper.clsNolWrapper.clsStatementCollection
+    Private WithEvents _RemoteBTPRO As RemoteBTPRO.RemoteBTPRO
+
+#End Region
+
+#Region "Lists"
+
+    ''' <summary>
+    ''' Adds the order's row to dgvOrders, or refreshes it when the order is listed already.
+    ''' </summary>
+    Friend Sub fAddOrderToList(ByVal Order As clsOrder)
+        Dim Row As DataGridViewRow = Nothing
+        For Each r As DataGridViewRow In dgvOrders.Rows
+            If CLng(r.Cells(enuDgvOrdersColumns.colID).Value) = Order.ID Then Row = r
+        Next
+        If Row Is Nothing Then
+            Row = dgvOrders.Rows(dgvOrders.Rows.Add())
+            Row.Cells(enuDgvOrdersColumns.colIcon) = New DataGridViewImageCell
+        End If
+        Dim blnProgramOrder As Boolean = Order.pOrderType >= clsOrder.enuOrderType.TRAILING_STOP OrElse Order.pExecutionConditions.pHasCondition
+        Dim blnCancelCondition As Boolean = _OrderCancelConditions IsNot Nothing AndAlso _OrderCancelConditions.fIndexOf(Order.ID) <> -1
+        Row.SetValues(Order.ID, CInt(Order.pOrderType), imlIcons.Images(If(blnProgramOrder, 0, 1)), Order.pName,
+                      fPriceToString(Order.pCurrentPrice, "#0.00##"),
+                      If(Order.pExecutionConditions.pHasCondition, clsTexts._frmMain_dgvOrdersActive_ExecCondition, ""),
+                      If(blnCancelCondition, clsTexts._frmMain_dgvOrdersActive_CancelCondition, ""),
+                      If(Order.pDirection = clsOrder.enuTransactionDirection.T_LONG, "K", "S"),
+                      fPriceToString(Order.pStopLossLevel, "#0.00##"), fPriceToString(Order.pTakeProfitLevel, "#0.00##"),
+                      fPriceToString(Order.pPriceLimit, "#0.00##"), fPriceToString(Order.pPriceActivation, "#0.00##"),
+                      Order.pTransactionAmount, Order.pAmountRest, Order.pTransactionAmountMin, Order.pTransactionAmountDisplay,
+                      Order.pPackageAmount, Order.pTimeDelaySeconds,
+                      Format(Order.pDateTimeBegin, "yyyy-MM-dd HH:mm:ss"), Format(Order.pDateTimeEnd, "yyyy-MM-dd HH:mm:ss"))
+    End Sub
+
+    ''' <summary>
+    ''' One row per selected security, in the columns frmMain_Load adds: name, symbol, ISIN,
+    ''' group and the number of offers shown.
+    ''' </summary>
+    Friend Sub fShowSecurities()
+        dgvSecurities.Rows.Clear()
+        For intIndex As Integer = 0 To _Securities.Count - 1
+            Dim Security As clsSecurity = _Securities(intIndex)
+            If Security.Selected Then
+                Dim Row As DataGridViewRow = dgvSecurities.Rows(dgvSecurities.Rows.Add())
+                Row.Cells(3).Value = Security.Name
+                Row.Cells(19).Value = Security.ISIN
+                Row.Cells(24).Value = CInt(Security.Group)
+                Row.Cells(25).Value = Security.Offers
+            End If
+        Next
+        If _NolWrapper.fIsOnline Then fAddToNolFilter("")
+    End Sub
+
+    ''' <summary>
+    ''' Fills dgvOrdersArchive from _OrdersArchive; called from a pool thread, so it runs on the
+    ''' UI thread.
+    ''' </summary>
+    Friend Sub fShowOrdersArchive()
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf fShowOrdersArchive))
+            Exit Sub
+        End If
+        dgvOrdersArchive.Rows.Clear()
+        For intIndex As Integer = 0 To _OrdersArchive.Count - 1
+            fAddOrderToArchiveList(_OrdersArchive(intIndex))
+        Next
+    End Sub
+
+    Private Sub fAddOrderToArchiveList(ByVal Order As clsOrder)
+        Dim strStatus As String = clsTexts._frmMain_OrdersArchiveStatusUnknown
+        Select Case Order.pArchive
+            Case clsOrder.enuArchiveReason.EXECUTED
+                strStatus = clsTexts._frmMain_OrdersArchiveStatusExecuted
+            Case clsOrder.enuArchiveReason.CANCELLED
+                strStatus = clsTexts._frmMain_OrdersArchiveStatusCancelled
+        End Select
+        Dim Row As DataGridViewRow = dgvOrdersArchive.Rows(dgvOrdersArchive.Rows.Add())
+        Row.Cells(2) = New DataGridViewImageCell
+        Dim blnProgramOrder As Boolean = Order.pOrderType >= clsOrder.enuOrderType.TRAILING_STOP
+        Row.SetValues(Order.ID, CInt(Order.pOrderType), imlIcons.Images(If(blnProgramOrder, 0, 1)), Order.pName,
+                      Format(Order.pExecutionTime, "yyyy-MM-dd HH:mm:ss"), Format(Order.pCreationTime, "yyyy-MM-dd HH:mm:ss"),
+                      fPriceToString(Order.pCurrentPrice, "#0.00##"), strStatus,
+                      String.Format("{0} {1} {2} {3}", Order.pOrderType, If(Order.pDirection = clsOrder.enuTransactionDirection.T_LONG, "K", "S"),
+                                    Order.pTransactionAmount, fPriceToString(Order.pPriceLimit, "#0.00##")).Trim)
+    End Sub
+
+    ''' <summary>
+    ''' A price as the order window shows it; no price (0 or less) is an empty text.
+    ''' </summary>
+    Friend Function fPriceToString(ByVal dblPrice As Double, ByVal strFormat As String) As String
+        If dblPrice > 0 Then Return Format(dblPrice, strFormat)
+        Return ""
+    End Function
+
+#End Region
+
+#Region "Messages"
+
+    ''' <summary>
+    ''' Logs the error and shows it in frmError; callable from any thread.
+    ''' </summary>
+    Friend Sub fShowError(ByVal ex As Exception)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Exception)(AddressOf fShowError), ex)
+            Exit Sub
+        End If
+        If _Logger IsNot Nothing Then _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_ERROR, ex.Message)
+        Dim objError As New frmError
+        objError.txtDescription.Text = ex.Message
+        objError.txtDetailt.Text = ex.ToString
+        objError.ShowDialog(Me)
+    End Sub
+
+    Private Sub fShowBlinkingMessage(ByVal strMessage As String)
+        tslMessage.Text = strMessage
+        tslMessage.ForeColor = Color.Red
+        tmrBlink.Interval = 500
+        tmrBlink.Start()
+    End Sub
+
+    Private Sub fHideBlinkingMessage()
+        tmrBlink.Stop()
+        tslMessage.Text = ""
+    End Sub
+
+    Private Sub tmrBlink_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrBlink.Tick
+        tslMessage.ForeColor = If(tslMessage.ForeColor = Color.Red, SystemColors.ControlText, Color.Red)
+    End Sub
+
+#End Region
+
+#Region "NOL3"
+
+    ''' <summary>
+    ''' Subscribes the names in dgvSecurities, or only strName when it is given.
+    ''' </summary>
+    Private Sub fAddToNolFilter(ByVal strName As String)
+        If strName.Trim.Length > 0 Then
+            _NolWrapper.fAddToFilter(strName, True)
+        Else
+            For Each Row As DataGridViewRow In dgvSecurities.Rows
+                _NolWrapper.fAddToFilter(CStr(Row.Cells(3).Value), True)
+            Next
+        End If
+    End Sub
+
+    Private Sub tsbNol3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbNol3.Click
+        fNOLConnection()
+    End Sub
+
+    Private Sub tmrReconnect_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrReconnect.Tick
+        If _NolWrapper.fIsOnline Then
+            tmrReconnect.Stop()
+        Else
+            fNOLConnection()
+        End If
+    End Sub
+
+    Private Sub fConnectionStatus(ByVal intStatus As Integer) Handles _NolWrapper.evtConnectionStatus
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of Integer)(AddressOf fConnectionStatus), intStatus)
+            Exit Sub
+        End If
+        Select Case intStatus
+            Case Is >= nol_wrapper.clsNolWrapper.INIT_STATUS_OK
+                _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_INFO, clsTexts._frmMain_Nol3Status_Online)
+                tmrReconnect.Stop()
+                fSetConnectionStatus(False)
+            Case nol_wrapper.clsNolWrapper.INIT_STATUS_SYNC_NOT_CONNECT
+                _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_WARNING, clsTexts._frmMain_Nol3Status_Terminated)
+                fSetConnectionStatus(True)
+                fShowBlinkingMessage(clsTexts._frmMain_NOL3Terminated)
+                tmrReconnect.Interval = 10000
+                tmrReconnect.Start()
+            Case nol_wrapper.clsNolWrapper.INIT_STATUS_UNKNOWN_USER
+                _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_WARNING, clsTexts._frmMain_Nol3Status_Offline)
+                fShowBlinkingMessage(clsTexts._frmMain_NOL3InvestorOffline)
+            Case nol_wrapper.clsNolWrapper.INIT_STATUS_DEFAULT
+                _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_WARNING, clsTexts._frmMain_Nol3Status_NotStarted)
+                fSetConnectionStatus(True)
+                fShowBlinkingMessage(clsTexts._frmMain_NOL3NotStarted)
+            Case Else
+                _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_WARNING, clsTexts._frmMain_Nol3Status_Offline)
+                fSetConnectionStatus(True)
+                fShowBlinkingMessage(clsTexts._frmMain_NOL3Offline)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Fills the security's row by the quote's mask bits, then hands the quote to the orders.
+    ''' </summary>
+    Private Sub fQuotesOnline(ByVal RecentInfo As nol_wrapper.clsNolWrapper.clsRecentInfo) Handles _NolWrapper.evtQuotesOnline
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of nol_wrapper.clsNolWrapper.clsRecentInfo)(AddressOf fQuotesOnline), RecentInfo)
+            Exit Sub
+        End If
+        Try
+            For Each Row As DataGridViewRow In dgvSecurities.Rows
+                If CStr(Row.Cells(3).Value).ToUpper.Trim = RecentInfo.ticker.Name.ToUpper.Trim Then fFillQuotesRow(Row, RecentInfo)
+            Next
+            _OrdersActive.fReceiveQuotes(RecentInfo)
+            _OrderCancelConditions.fReceiveQuotes(RecentInfo)
+        Catch ex As Exception
+            Me.fShowError(ex)
+        End Try
+    End Sub
+
+    Private Sub fFillQuotesRow(ByVal Row As DataGridViewRow, ByVal Q As nol_wrapper.clsNolWrapper.clsRecentInfo)
+        Dim strFormat As String = "#0.00##"
+        If (Q.BitMask And 512) <> 0 Then Row.Cells(4).Value = Q.BidAmount
+        If (Q.BitMask And 65536) <> 0 Then Row.Cells(5).Value = Q.BidSize
+        If (Q.BitMask And 128) <> 0 Then Row.Cells(6).Value = fPriceToString(Q.Bid, strFormat)
+        If (Q.BitMask And 256) <> 0 Then Row.Cells(7).Value = fPriceToString(Q.Ask, strFormat)
+        If (Q.BitMask And 131072) <> 0 Then Row.Cells(8).Value = Q.AskSize
+        If (Q.BitMask And 1024) <> 0 Then Row.Cells(9).Value = Q.AskAmount
+        If (Q.BitMask And 1048576) <> 0 Then Row.Cells(14).Value = fPriceToString(Q.ReferPrice, strFormat)
+        If (Q.BitMask And 1) <> 0 Then
+            Row.Cells(10).Value = fPriceToString(Q.ValoLT, strFormat)
+            Dim dblRefPrice As Double = 0
+            If IsNumeric(Row.Cells(14).Value) Then dblRefPrice = CDbl(Row.Cells(14).Value)
+            Dim dblPercent As Double = 0
+            If Q.ValoLT > 0 AndAlso dblRefPrice > 0 Then dblPercent = (Q.ValoLT - dblRefPrice) / dblRefPrice * 100
+            Row.Cells(11).Value = Format(dblPercent, "#0.00")
+            Row.Cells(11).Style.ForeColor = If(dblPercent > 0, Color.FromArgb(0, 180, 0), If(dblPercent < 0, Color.FromArgb(250, 0, 0), Color.DarkBlue))
+        End If
+        If (Q.BitMask And 2) <> 0 Then Row.Cells(12).Value = Q.VoLT
+        If (Q.BitMask And 4) <> 0 Then Row.Cells(13).Value = Q.ToLT
+        If (Q.BitMask And 8) <> 0 Then Row.Cells(15).Value = fPriceToString(Q.Open, strFormat)
+        If (Q.BitMask And 16) <> 0 Then Row.Cells(16).Value = fPriceToString(Q.High, strFormat)
+        If (Q.BitMask And 32) <> 0 Then Row.Cells(17).Value = fPriceToString(Q.Low, strFormat)
+        If (Q.BitMask And 64) <> 0 Then Row.Cells(18).Value = fPriceToString(Q.Close, strFormat)
+        If (Q.BitMask And 8192) <> 0 Then Row.Cells(20).Value = Q.OpenInterest
+        If (Q.BitMask And 2048) <> 0 Then Row.Cells(21).Value = Q.TotalVolume
+        If (Q.BitMask And 4096) <> 0 Then Row.Cells(22).Value = Format(Q.TotalValue, "#,##0.00")
+        If (Q.BitMask And 16384) <> 0 Then Row.Cells(23).Value = Q.Phase
+    End Sub
+
+    ''' <summary>
+    ''' Keeps each account's last statement, replacing the one of the same account.
+    ''' </summary>
+    Private Sub fStatement(ByVal Statements As nol_wrapper.clsNolWrapper.clsStatementCollection) Handles _NolWrapper.evtStatement
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of nol_wrapper.clsNolWrapper.clsStatementCollection)(AddressOf fStatement), Statements)
+            Exit Sub
+        End If
+        For Each Statement As nol_wrapper.clsNolWrapper.clsStatement In Statements
+            Dim Kept As New nol_wrapper.clsNolWrapper.clsStatementCollection
+            For Each Old As nol_wrapper.clsNolWrapper.clsStatement In _arAccountData
+                If Old.name <> Statement.name Then Kept.fAdd(Old)
+            Next
+            Kept.fAdd(Statement)
+            _arAccountData = Kept
+        Next
+    End Sub
+
+    Private Sub fEventLog(ByVal intLevel As Integer, ByVal strMessage As String) Handles _NolWrapper.evtEventLog
+        _Logger.fAddToLog(CType(intLevel, clsLogger.enuMessageLogType), strMessage)
+    End Sub
+
+    Private Sub fOutlookMessage(ByVal strMessage As String) Handles _NolWrapper.evtOutlookMessage
+        _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_INFO, strMessage)
+    End Sub
+
+#End Region
+
+#Region "Grids"
+
+    Private Sub dgvSecurities_CellPainting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles dgvSecurities.CellPainting, dgvOrdersArchive.CellPainting
+        dgvOrders_CellPainting(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Selects the first security whose name starts with the typed character.
+    ''' </summary>
+    Private Sub dgvSecurities_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles dgvSecurities.KeyPress
+        For Each Row As DataGridViewRow In dgvSecurities.Rows
+            If CStr(Row.Cells(3).Value).StartsWith(e.KeyChar.ToString, StringComparison.OrdinalIgnoreCase) Then
+                dgvSecurities.CurrentCell = Row.Cells(3)
+                e.Handled = True
+                Exit For
+            End If
+        Next
+    End Sub
+
+#End Region
+
+#Region "Menu"
+
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem.Click, tsbExit.Click
+        Me.Close()
+    End Sub
+
+    Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        If _NolWrapper.fIsOnline Then _NolWrapper.fDisconnect()
+    End Sub
+
+    Private Sub AboutToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AboutToolStripMenuItem.Click
+        MessageBox.Show(clsTexts._ProgramName & " ver. 3.20", clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    Private Sub GuideToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GuideToolStripMenuItem.Click
+        Dim objHelp As New frmHelp(clsOrder.enuOrderType.TRAILING_STOP)
+        objHelp.Show(Me)
+    End Sub
+
+    Private Sub tsbExecutorStart_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbExecutorStart.Click
+    End Sub
+
+#End Region
+
+#Region "Remoting"
+
+    ''' <summary>
+    ''' Publishes one RemoteBTPRO at tcp://host:8000/miriZa for MiriZaCOM's scripts.
+    ''' </summary>
+    Private Sub fRemotingConnection()
+        Dim Provider As New clsIpInjectorSinkProvider
+        Provider.Next = New BinaryServerFormatterSinkProvider
+        Dim Properties As New Hashtable
+        Properties("port") = 8000
+        ChannelServices.RegisterChannel(New TcpServerChannel(Properties, Provider), False)
+        _RemoteBTPRO = New RemoteBTPRO.RemoteBTPRO
+        RemotingServices.Marshal(_RemoteBTPRO, "miriZa")
+    End Sub
+
+#End Region
+
+End Class
