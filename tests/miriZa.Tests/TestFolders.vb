@@ -1,9 +1,13 @@
 ''' <summary>
-''' Points clsConfig's paths at a fresh temporary folder, as the program's own folders would be.
+''' Points clsConfig's paths, once per test run, at a fresh temporary folder, as the program's own
+''' folders would be.
 ''' </summary>
 Friend Module TestFolders
+    Private strRoot As String
+
     Friend Function fUseTempFolders() As String
-        Dim strRoot As String = IO.Path.Combine(IO.Path.GetTempPath(), "miriZa.Tests", Guid.NewGuid().ToString("N"))
+        If strRoot IsNot Nothing Then Return strRoot
+        strRoot = IO.Path.Combine(IO.Path.GetTempPath(), "miriZa.Tests", Guid.NewGuid().ToString("N"))
         clsConfig.strDataPath = IO.Path.Combine(strRoot, "data")
         clsConfig.strConfigPath = IO.Path.Combine(strRoot, "Config")
         clsConfig.strLogPath = IO.Path.Combine(strRoot, "Log")

@@ -1,0 +1,73 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs the program's main window (My.Forms' frmMain, as the program starts it) on its own UI
+''' thread, once per test run, with the NOL3 stand-in reading a data folder of the tests.
+''' </summary>
+Friend Module MainWindow
+    Friend strStubData As String
+    Private _Form As frmMain
+
+    Friend Function fMainWindow() As frmMain
+        If _Form IsNot Nothing Then Return _Form
+        Dim strRoot As String = fUseTempFolders()
+        strStubData = IO.Path.Combine(strRoot, "nol3")
+        IO.Directory.CreateDirectory(strStubData)
+        IO.File.WriteAllLines(IO.Path.Combine(strStubData, "instruments.txt"), {
+            "PLKGHM000017;KGHM;NM;ESVUFR;01", "PLPKO0000016;PKOBP;NM;ESVUFR;01", "PLPKN0000018;PKNORLEN;NM;ESVUFR;01"})
+        IO.File.WriteAllLines(IO.Path.Combine(strStubData, "accounts.txt"), {
+            "A;00-22-000001;50000.00", "P;00-22-000001;PLKGHM000017;100;0"})
+        IO.File.WriteAllLines(IO.Path.Combine(strStubData, "quotes.txt"), {
+            "KGHM;150.10;200;3;150.30;150;2;150.20;50;148.00;1200;180240;;5",
+            "PKOBP;45.20;1000;7;45.25;800;5;45.22;300;45.00;15000;678300;;5"})
+        Environment.SetEnvironmentVariable("NOL3_STUB_DATA", strStubData)
+        IO.File.WriteAllText(clsConfig.strSecuritesFile,
+            "<SECURITIES><STOCK S_ISIN=""PLKGHM000017"" S_NAME=""KGHM"" S_GROUP=""1"" S_SELECTED=""True"" S_OFFERS=""1"" />" &
+            "<STOCK S_ISIN=""PLPKO0000016"" S_NAME=""PKOBP"" S_GROUP=""1"" S_SELECTED=""True"" S_OFFERS=""1"" />" &
+            "<STOCK S_ISIN=""PLPKN0000018"" S_NAME=""PKNORLEN"" S_GROUP=""1"" S_SELECTED=""False"" S_OFFERS=""1"" /></SECURITIES>")
+
+        Dim Shown As New ManualResetEvent(False)
+        Dim UiThread As New Thread(Sub()
+                                       Dim Form As frmMain = Global.miriZa.My.MyProject.Forms.frmMain
+                                       AddHandler Form.Shown, Sub() Shown.Set()
+                                       _Form = Form
+                                       Application.Run(Form)
+                                   End Sub)
+        UiThread.SetApartmentState(ApartmentState.STA)
+        UiThread.IsBackground = True
+        UiThread.Start()
+        Assert.True(Shown.WaitOne(TimeSpan.FromSeconds(30)), "the main window did not open")
+        Return _Form
+    End Function
+
+    Friend Sub fOnUi(ByVal Action As Action)
+        _Form.Invoke(Action)
+    End Sub
+
+    Friend Function fOnUi(Of T)(ByVal Func As Func(Of T)) As T
+        Return CType(_Form.Invoke(Func), T)
+    End Function
+
+    ''' <summary>
+    ''' Polls the condition on the UI thread until it holds or ten seconds pass.
+    ''' </summary>
+    Friend Function fWaitFor(ByVal Condition As Func(Of Boolean)) As Boolean
+        Dim dtUntil As Date = Date.Now.AddSeconds(10)
+        While Date.Now < dtUntil
+            If fOnUi(Condition) Then Return True
+            Thread.Sleep(50)
+        End While
+        Return False
+    End Function
+
+    Friend Sub fAppendQuote(ByVal strLine As String)
+        IO.File.AppendAllText(IO.Path.Combine(strStubData, "quotes.txt"), strLine & vbLf)
+    End Sub
+
+    Friend Function fSecurityCell(ByVal strName As String, ByVal intColumn As Integer) As String
+        For Each Row As DataGridViewRow In _Form.dgvSecurities.Rows
+            If CStr(Row.Cells(3).Value) = strName Then Return CStr(Row.Cells(intColumn).Value)
+        Next
+        Return Nothing
+    End Function
+End Module
