@@ -232,13 +232,14 @@ static void match(Instrument *in, int newLast)
         double opposite = buy ? q->Ask : q->Bid;
         char typ = o->r.OrdTyp[0];
         if ((typ == '3' || typ == '4') && !o->triggered) {
-            if (!newLast || q->ValoLT <= 0 || (buy ? q->ValoLT < o->r.StopPx : q->ValoLT > o->r.StopPx)) continue;
+            float last = (float)q->ValoLT; /* prices are compared at the report's float precision */
+            if (!newLast || last <= 0 || (buy ? last < o->r.StopPx : last > o->r.StopPx)) continue;
             o->triggered = 1;
         }
         if (opposite <= 0) continue;
         if (typ == '1' || typ == 'K' || typ == '3')
             fill(o, opposite);
-        else if ((typ == 'L' || typ == '4') && (buy ? opposite <= o->r.Px : opposite >= o->r.Px))
+        else if ((typ == 'L' || typ == '4') && (buy ? (float)opposite <= o->r.Px : (float)opposite >= o->r.Px))
             fill(o, opposite);
     }
 }

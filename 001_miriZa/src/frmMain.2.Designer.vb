@@ -72,6 +72,7 @@ Partial Class frmMain
 
     Public Sub New()
         InitializeComponent()
+        dgvSecurities.ContextMenuStrip = cmnuSecurities
     End Sub
 
     'Form overrides dispose to clean up the component list.

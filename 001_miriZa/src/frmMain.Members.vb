@@ -46,6 +46,12 @@ Partial Public Class frmMain
     ''' <summary>The last statement of each account, kept for the order windows.</summary>
     Private _arAccountData As New nol_wrapper.clsNolWrapper.clsStatementCollection
     Private WithEvents _RemoteBTPRO As RemoteBTPRO.RemoteBTPRO
+    ''' <summary>Broker orders from NOL3's reports: new ones, and the rest (clsOrdersUTP).</summary>
+    Private _OrdersUTPNew As New clsOrdersUTP(True)
+    Private _OrdersUTPNotNew As New clsOrdersUTP(False)
+    ''' <summary>Each security's quote, merged from its updates, for the order windows.</summary>
+    Private _LastQuotes As New Dictionary(Of String, nol_wrapper.clsNolWrapper.clsRecentInfo)
+    Private _OrdersFunctions As New clsOrdersFunctions
 
 #End Region
 
@@ -243,6 +249,7 @@ Partial Public Class frmMain
             For Each Row As DataGridViewRow In dgvSecurities.Rows
                 If CStr(Row.Cells(3).Value).ToUpper.Trim = RecentInfo.ticker.Name.ToUpper.Trim Then fFillQuotesRow(Row, RecentInfo)
             Next
+            fMergeQuote(RecentInfo)
             _OrdersActive.fReceiveQuotes(RecentInfo)
             _OrderCancelConditions.fReceiveQuotes(RecentInfo)
         Catch ex As Exception
@@ -296,6 +303,9 @@ Partial Public Class frmMain
             Kept.fAdd(Statement)
             _arAccountData = Kept
         Next
+        For Each Form As frmNewOrder In Application.OpenForms.OfType(Of frmNewOrder).ToList
+            Form.fUpdateAccountInfo(_arAccountData)
+        Next
     End Sub
 
     Private Sub fEventLog(ByVal intLevel As Integer, ByVal strMessage As String) Handles _NolWrapper.evtEventLog
@@ -304,6 +314,346 @@ Partial Public Class frmMain
 
     Private Sub fOutlookMessage(ByVal strMessage As String) Handles _NolWrapper.evtOutlookMessage
         _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_INFO, strMessage)
+    End Sub
+
+#End Region
+
+#Region "Orders"
+
+    ''' <summary>
+    ''' Keeps the fields of each update in the security's merged quote.
+    ''' </summary>
+    Private Sub fMergeQuote(ByVal Q As nol_wrapper.clsNolWrapper.clsRecentInfo)
+        Dim strName As String = Q.ticker.Name.ToUpper.Trim
+        If Not _LastQuotes.ContainsKey(strName) Then
+            _LastQuotes(strName) = Q
+            Exit Sub
+        End If
+        Dim M As nol_wrapper.clsNolWrapper.clsRecentInfo = _LastQuotes(strName)
+        If (Q.BitMask And 1) <> 0 Then M.ValoLT = Q.ValoLT
+        If (Q.BitMask And 2) <> 0 Then M.VoLT = Q.VoLT
+        If (Q.BitMask And 4) <> 0 Then M.ToLT = Q.ToLT
+        If (Q.BitMask And 8) <> 0 Then M.Open = Q.Open
+        If (Q.BitMask And 16) <> 0 Then M.High = Q.High
+        If (Q.BitMask And 32) <> 0 Then M.Low = Q.Low
+        If (Q.BitMask And 64) <> 0 Then M.Close = Q.Close
+        If (Q.BitMask And 128) <> 0 Then M.Bid = Q.Bid
+        If (Q.BitMask And 256) <> 0 Then M.Ask = Q.Ask
+        If (Q.BitMask And 512) <> 0 Then M.BidAmount = Q.BidAmount
+        If (Q.BitMask And 1024) <> 0 Then M.AskAmount = Q.AskAmount
+        If (Q.BitMask And 2048) <> 0 Then M.TotalVolume = Q.TotalVolume
+        If (Q.BitMask And 4096) <> 0 Then M.TotalValue = Q.TotalValue
+        If (Q.BitMask And 8192) <> 0 Then M.OpenInterest = Q.OpenInterest
+        If (Q.BitMask And 16384) <> 0 Then M.Phase = Q.Phase
+        If (Q.BitMask And 65536) <> 0 Then M.BidSize = Q.BidSize
+        If (Q.BitMask And 131072) <> 0 Then M.AskSize = Q.AskSize
+        If (Q.BitMask And 1048576) <> 0 Then M.ReferPrice = Q.ReferPrice
+        M.BitMask = M.BitMask Or Q.BitMask
+        M.Offers = Q.Offers
+    End Sub
+
+    ''' <summary>
+    ''' A report of NOL3's order book: the order's row while it lives; when it ends, the archive.
+    ''' </summary>
+    Private Sub fOrderReport(ByVal OrderReport As nol_wrapper.clsNolWrapper.clsOrderReport) Handles _NolWrapper.evtOrderReport
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of nol_wrapper.clsNolWrapper.clsOrderReport)(AddressOf fOrderReport), OrderReport)
+            Exit Sub
+        End If
+        Try
+            Dim Order As clsOrder = Nothing
+            For Each List As clsOrdersUTP In {_OrdersUTPNew, _OrdersUTPNotNew}
+                Dim intIndex As Integer = List.fUpdateOrder(OrderReport)
+                If intIndex >= 0 Then Order = List(intIndex)
+            Next
+            If Order Is Nothing Then Exit Sub
+            If Order.pArchive = clsOrder.enuArchiveReason.NOT_ARCHIVE Then
+                fAddOrderToList(Order)
+            Else
+                fMoveToArchive(Order)
+                For Each List As clsOrdersUTP In {_OrdersUTPNew, _OrdersUTPNotNew}
+                    If List.fIndexOf(Order.ID) >= 0 Then List.RemoveAt(List.fIndexOf(Order.ID))
+                Next
+                _OrdersActive.fReceiveOrderStatus(Order.ID, Order.pArchive)
+                _OrderCancelConditions.fReceiveOrderStatus(Order.ID, Order.pArchive)
+                _OrderCancelConditions.fRemoveById(Order.ID)
+            End If
+        Catch ex As Exception
+            Me.fShowError(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A finished order: saved to the archive folder (unless the order saves itself), listed there
+    ''' and gone from the active list.
+    ''' </summary>
+    Private Sub fMoveToArchive(ByVal Order As clsOrder, Optional ByVal blnSave As Boolean = True)
+        If blnSave Then Order.fXMLSave()
+        fRemoveOrderRow(Order.ID)
+        _OrdersArchive.fAdd(Order)
+        fAddOrderToArchiveList(Order)
+    End Sub
+
+    Private Sub fRemoveOrderRow(ByVal intID As Long) Handles _OrdersActive.evtRemoveOrderActive
+        For Each Row As DataGridViewRow In dgvOrders.Rows
+            If CLng(Row.Cells(enuDgvOrdersColumns.colID).Value) = intID Then
+                dgvOrders.Rows.Remove(Row)
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The active order with this ID: a program order, or a broker order from the reports.
+    ''' </summary>
+    Private Function fFindActiveOrder(ByVal intID As Long) As clsOrder
+        If _OrdersActive.fIndexOf(intID) >= 0 Then Return _OrdersActive.pItemByID(intID)
+        For Each List As clsOrdersUTP In {_OrdersUTPNotNew, _OrdersUTPNew}
+            If List.fIndexOf(intID) >= 0 Then Return List.pItemByID(intID)
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Sends a broker order (new or changed) to NOL3; True when NOL3 took it.
+    ''' </summary>
+    Private Function fSendToNol(ByVal Order As clsOrder) As Boolean
+        Dim OrderReport As New nol_wrapper.clsNolWrapper.clsOrderReport
+        Dim intRC As Integer = _OrdersFunctions.fOrderSend(_NolWrapper, Order, OrderReport)
+        Return fCheckNolResult(intRC, OrderReport.Txt, Order)
+    End Function
+
+    Private Function fCheckNolResult(ByVal intRC As Integer, ByVal strText As String, ByVal Order As clsOrder) As Boolean
+        Dim strMessage As String = Order.pName & " " & Order.pOrderType.ToString & ": " & clsErrors.fApiOrderRequestToString(intRC) & " " & strText
+        If intRC = 18 Then
+            _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_INFO, strMessage)
+            Return True
+        End If
+        _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_ERROR, strMessage & " (" & intRC & ")")
+        If Not _blnStartingProcedure Then MessageBox.Show(strMessage, clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Cancels an order: a program order is archived as cancelled, a broker order is cancelled at
+    ''' NOL3 (its report archives it). True when done.
+    ''' </summary>
+    Private Function fOrderCancel(ByVal Order As clsOrder, ByVal blnProgramOrder As Boolean, ByVal blnAskQuestion As Boolean) As Boolean
+        If blnAskQuestion AndAlso _LastSettings.DisplayOrderCancelQuestion Then
+            If MessageBox.Show(clsTexts._frmMain_QuestionOrderCancel, clsTexts._ProgramName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return False
+        End If
+        If blnProgramOrder Then
+            Order.fCancel()
+            _OrdersActive.fRemoveEventsHandlers(Order)
+            _OrdersActive.fRemoveById(Order.ID)
+            fMoveToArchive(Order)
+            _OrderCancelConditions.fRemoveById(Order.ID)
+            Return True
+        End If
+        Return fCheckNolResult(_OrdersFunctions.fOrderCancel(_NolWrapper, Order), "", Order)
+    End Function
+
+    Private Function fIsProgramOrder(ByVal Order As clsOrder) As Boolean
+        Return _OrdersActive.fIndexOf(Order.ID) >= 0
+    End Function
+
+    Private Sub fCancelOrderByCondition(ByVal intID As Long, ByRef blnResult As Boolean, ByRef blnOrderNotFound As Boolean) Handles _OrderCancelConditions.evtCancelOrder
+        Dim Order As clsOrder = fFindActiveOrder(intID)
+        If Order Is Nothing Then
+            blnOrderNotFound = True
+            _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_WARNING, "Warunek anulowania: nie znaleziono zlecenia " & intID)
+        Else
+            blnResult = fOrderCancel(Order, fIsProgramOrder(Order), False)
+        End If
+    End Sub
+
+#End Region
+
+#Region "Order windows"
+
+    ''' <summary>
+    ''' Opens the order window for the selected security, or for ModifyOrder's security to change
+    ''' that order.
+    ''' </summary>
+    Private Function fOpenOrderWindow(ByVal ModifyOrder As clsOrder) As frmNewOrder
+        Dim strName As String = ""
+        If ModifyOrder IsNot Nothing Then
+            strName = ModifyOrder.pName
+        ElseIf dgvSecurities.CurrentRow IsNot Nothing Then
+            strName = CStr(dgvSecurities.CurrentRow.Cells(3).Value)
+        End If
+        Dim intIndex As Integer = _Securities.pIndexByName(strName)
+        If intIndex < 0 Then
+            MessageBox.Show("Zaznacz walor na liście.", clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return Nothing
+        End If
+        Dim Security As clsSecurity = _Securities(intIndex)
+        Dim RecentInfo As nol_wrapper.clsNolWrapper.clsRecentInfo = Nothing
+        If Not _LastQuotes.TryGetValue(strName.ToUpper.Trim, RecentInfo) Then RecentInfo = New nol_wrapper.clsNolWrapper.clsRecentInfo
+        Dim Form As New frmNewOrder(Security.ISIN, Security, _OrdersActive, _NolWrapper, RecentInfo, _arAccountData, _OrderCancelConditions, ModifyOrder, _LastSettings, 0)
+        AddHandler Form.evtModWarsetOrder, AddressOf fModWarsetOrder
+        AddHandler Form.evtAddModProgramOrder, AddressOf fAddOrderToList
+        AddHandler Form.evtOrderCancel, AddressOf fOrderCancelFromWindow
+        AddHandler Form.evtUpdateOrderConditionFlag, AddressOf fUpdateOrderConditionFlag
+        AddHandler Form.evtGetSecuritiesList, AddressOf fGetSecuritiesList
+        AddHandler Form.evtGetSecurityInfo, AddressOf fGetSecurityInfo
+        AddHandler Form.evtGetActiveOrdersList, AddressOf fGetActiveOrdersList
+        Form.Show(Me)
+        Return Form
+    End Function
+
+    Private Sub tsbNewOrder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbNewOrder.Click, NewOrderToolStripMenuItem.Click, NewOrderContextMenuItem.Click
+        fOpenOrderWindow(Nothing)
+    End Sub
+
+    Private Sub fModWarsetOrder(ByVal Order As clsOrder, ByRef blnResult As Boolean)
+        blnResult = fSendToNol(Order)
+    End Sub
+
+    Private Sub fOrderCancelFromWindow(ByVal Order As clsOrder, ByVal blnProgramOrder As Boolean, ByVal blnAskQuestion As Boolean)
+        fOrderCancel(Order, fIsProgramOrder(Order), blnAskQuestion)
+    End Sub
+
+    Private Sub fUpdateOrderConditionFlag(ByVal intID As Long, ByVal blnExecutionCondition As Boolean, ByVal blnCancelCondition As Boolean)
+        For Each Row As DataGridViewRow In dgvOrders.Rows
+            If CLng(Row.Cells(enuDgvOrdersColumns.colID).Value) = intID Then
+                Row.Cells(enuDgvOrdersColumns.colExecutionCondition).Value = If(blnExecutionCondition, clsTexts._frmMain_dgvOrdersActive_ExecCondition, "")
+                Row.Cells(enuDgvOrdersColumns.colCancelCondition).Value = If(blnCancelCondition, clsTexts._frmMain_dgvOrdersActive_CancelCondition, "")
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The watched securities' names.</summary>
+    Private Sub fGetSecuritiesList(ByRef arList As ArrayList)
+        For Each Row As DataGridViewRow In dgvSecurities.Rows
+            arList.Add(CStr(Row.Cells(3).Value))
+        Next
+    End Sub
+
+    Private Sub fGetSecurityInfo(ByVal strSecurityName As String, ByRef Security As clsSecurity)
+        Dim intIndex As Integer = _Securities.pIndexByName(strSecurityName)
+        If intIndex >= 0 Then Security = _Securities(intIndex)
+    End Sub
+
+    ''' <summary>The active orders as "ID name side amount", the ID first.</summary>
+    Private Sub fGetActiveOrdersList(ByRef arList As ArrayList)
+        For Each Row As DataGridViewRow In dgvOrders.Rows
+            arList.Add(String.Format("{0} {1} {2} {3}", Row.Cells(enuDgvOrdersColumns.colID).Value, Row.Cells(enuDgvOrdersColumns.colName).Value,
+                                     Row.Cells(enuDgvOrdersColumns.colSide).Value, Row.Cells(enuDgvOrdersColumns.colAmountAll).Value))
+        Next
+    End Sub
+
+    Private Sub fOrdersActive_evtOrderSend(ByVal Order As Object, ByRef blnExecuted As Boolean) Handles _OrdersActive.evtOrderSend
+        blnExecuted = fSendToNol(CType(Order, clsOrder))
+    End Sub
+
+    ''' <summary>
+    ''' A program order changed: its row is refreshed, or it moves to the archive when it ended.
+    ''' </summary>
+    Private Sub fOrdersActive_evtUpdateOrderParams(ByRef Order As clsOrder) Handles _OrdersActive.evtUpdateOrderParams
+        If Order.pArchive = clsOrder.enuArchiveReason.NOT_ARCHIVE Then
+            fAddOrderToList(Order)
+        Else
+            Dim Ended As clsOrder = Order
+            _OrdersActive.fRemoveById(Ended.ID)
+            fMoveToArchive(Ended, False)
+        End If
+    End Sub
+
+    ''' <summary>The amount of the security (by ISIN) held on the account, from its statement.</summary>
+    Private Sub fOrdersActive_evtGetOrderAmount(ByVal strIsin As String, ByVal strAccount As String, ByRef intOrderAmount As Integer) Handles _OrdersActive.evtGetOrderAmount
+        For Each Statement As nol_wrapper.clsNolWrapper.clsStatement In _arAccountData
+            If Statement.name = strAccount Then
+                For Each Position As nol_wrapper.clsNolWrapper.clsPos In Statement.ptrPos
+                    If Position.ticker.Isin.ToUpper = strIsin.ToUpper Then intOrderAmount = Position.acc110
+                Next
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A security's quote value from its row, or another order's state (0 active, 1 executed,
+    ''' 2 cancelled).
+    ''' </summary>
+    Private Sub fGetConditionElementValue(ByVal ElementType As clsOrderCondition.enuConditionDependency, ByVal strElementName As String, ByVal QuotesElement As clsOrderCondition.enuQuotesElement, ByRef decElementValue As Decimal) Handles _OrdersActive.evtGetConditionElementValue, _OrderCancelConditions.evtGetConditionElementValue
+        If ElementType = clsOrderCondition.enuConditionDependency.ORDERS Then
+            If IsNumeric(strElementName) Then
+                Dim intID As Long = CLng(strElementName)
+                Dim Archived As clsOrder = _OrdersArchive.pItemByID(intID)
+                If Archived IsNot Nothing Then decElementValue = Archived.pArchive
+            End If
+            Exit Sub
+        End If
+        Dim intColumn As Integer = -1
+        Select Case QuotesElement
+            Case clsOrderCondition.enuQuotesElement.BUY : intColumn = 6
+            Case clsOrderCondition.enuQuotesElement.SELL : intColumn = 7
+            Case clsOrderCondition.enuQuotesElement.LAST_PRICE : intColumn = 10
+            Case clsOrderCondition.enuQuotesElement.LOP : intColumn = 20
+            Case clsOrderCondition.enuQuotesElement.TRADING_VOLUME : intColumn = 21
+            Case clsOrderCondition.enuQuotesElement.TRADING_VALUE : intColumn = 22
+            Case clsOrderCondition.enuQuotesElement.SESSION_PHASE : intColumn = 23
+        End Select
+        If intColumn < 0 Then Exit Sub
+        For Each Row As DataGridViewRow In dgvSecurities.Rows
+            If CStr(Row.Cells(3).Value).ToUpper.Trim = strElementName.ToUpper.Trim AndAlso IsNumeric(Row.Cells(intColumn).Value) Then
+                decElementValue = CDec(Row.Cells(intColumn).Value)
+            End If
+        Next
+    End Sub
+
+#End Region
+
+#Region "Active orders and the archive"
+
+    ''' <summary>The order of dgvOrders' selected row, or Nothing (the user is told).</summary>
+    Private Function fSelectedOrder() As clsOrder
+        Dim Order As clsOrder = Nothing
+        If dgvOrders.CurrentRow IsNot Nothing Then Order = fFindActiveOrder(CLng(dgvOrders.CurrentRow.Cells(enuDgvOrdersColumns.colID).Value))
+        If Order Is Nothing Then MessageBox.Show(clsTexts._frmMain_WarningOrderModCancel, clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        Return Order
+    End Function
+
+    Private Sub tsbOrderModify_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbOrderModify.Click
+        Dim Order As clsOrder = fSelectedOrder()
+        If Order IsNot Nothing Then fOpenOrderWindow(Order)
+    End Sub
+
+    Private Sub tsbOrderCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbOrderCancel.Click
+        Dim Order As clsOrder = fSelectedOrder()
+        If Order IsNot Nothing Then fOrderCancel(Order, fIsProgramOrder(Order), True)
+    End Sub
+
+    ''' <summary>Deletes the selected archived order, its file and its row, after asking.</summary>
+    Private Sub tsbDelArchive_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbDelArchive.Click
+        If dgvOrdersArchive.CurrentRow Is Nothing Then
+            MessageBox.Show(clsTexts._frmMain_WarningOrderModCancel, clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+        If MessageBox.Show(clsTexts._frmMain_QuestionOrderArchiveDel, clsTexts._ProgramName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+        fDeleteArchivedOrder(CLng(dgvOrdersArchive.CurrentRow.Cells(0).Value))
+    End Sub
+
+    Friend Sub fDeleteArchivedOrder(ByVal intID As Long)
+        Dim strFile As String = clsConfig.strTransactionsArchivePath & "\" & intID.ToString & ".xml"
+        If IO.File.Exists(strFile) Then IO.File.Delete(strFile)
+        _OrdersArchive.fRemoveById(intID)
+        For Each Row As DataGridViewRow In dgvOrdersArchive.Rows
+            If CLng(Row.Cells(0).Value) = intID Then
+                dgvOrdersArchive.Rows.Remove(Row)
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Sub IDShowToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles IDShowToolStripMenuItem.Click, IDShowCopyToolStripMenuItem.Click
+        If dgvOrders.CurrentRow Is Nothing Then
+            MessageBox.Show(clsTexts._frmMain_WarningOrderModCancel, clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+        Dim strID As String = CStr(dgvOrders.CurrentRow.Cells(enuDgvOrdersColumns.colID).Value)
+        If sender Is IDShowCopyToolStripMenuItem Then Clipboard.SetText(strID)
+        MessageBox.Show("ID: " & strID, clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
 #End Region

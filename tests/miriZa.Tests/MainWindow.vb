@@ -71,3 +71,34 @@ Friend Module MainWindow
         Return Nothing
     End Function
 End Module
+
+''' <summary>
+''' The user's steps in the main window and the order window.
+''' </summary>
+Friend Module UserSteps
+    Friend Function fOpenOrderWindow(ByVal strName As String) As frmNewOrder
+        Dim Form As frmMain = fMainWindow()
+        Assert.True(fWaitFor(Function() fSecurityCell(strName, 10) <> ""), "no quote for " & strName)
+        Return fOnUi(Function()
+                         For Each Row As DataGridViewRow In Form.dgvSecurities.Rows
+                             If CStr(Row.Cells(3).Value) = strName Then Form.dgvSecurities.CurrentCell = Row.Cells(3)
+                         Next
+                         Form.tsbNewOrder.PerformClick()
+                         Return Application.OpenForms.OfType(Of frmNewOrder).Last
+                     End Function)
+    End Function
+
+    Friend Sub fChooseOrderType(ByVal Window As frmNewOrder, ByVal OrderType As clsOrder.enuOrderType)
+        For intIndex As Integer = 0 To Window.cmbOrderType.Items.Count - 1
+            If CType(Window.cmbOrderType.Items(intIndex), clsComboBoxIconItem).pID = OrderType Then Window.cmbOrderType.SelectedIndex = intIndex
+        Next
+    End Sub
+
+    ''' <summary>The row of dgvOrders (or the archive grid) whose cell in the column holds the text.</summary>
+    Friend Function fFindRow(ByVal Grid As DataGridView, ByVal intColumn As Integer, ByVal strText As String) As DataGridViewRow
+        For Each Row As DataGridViewRow In Grid.Rows
+            If CStr(Row.Cells(intColumn).Value) = strText Then Return Row
+        Next
+        Return Nothing
+    End Function
+End Module

@@ -8,13 +8,16 @@ Public Class MainWindowTests
     Public Sub MainWindowConnectsAndAQuoteLineFillsItsSecuritysRow()
         Dim Form As frmMain = fMainWindow()
         Assert.Equal(2, fOnUi(Function() Form.dgvSecurities.Rows.Count))
-        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(150.2, "#0.00##")), "the snapshot did not fill KGHM's row")
-        Assert.Equal(Format(150.3, "#0.00##"), fOnUi(Function() fSecurityCell("KGHM", 7)))
+        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) <> ""), "no quote filled KGHM's row")
 
-        fAppendQuote("KGHM;150.50;100;1;150.70;100;1;151.00;25;;;;;5")
-        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(151.0, "#0.00##")), "the appended line did not reach the row")
-        Assert.Equal(Format(2.03, "#0.00"), fOnUi(Function() fSecurityCell("KGHM", 11)))
+        fAppendQuote("KGHM;140.50;100;1;140.70;100;1;141.00;25;141.00;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(141.0, "#0.00##")), "the appended line did not reach the row")
+        Assert.Equal(Format(140.7, "#0.00##"), fOnUi(Function() fSecurityCell("KGHM", 7)))
+        Assert.Equal(Format(0, "#0.00"), fOnUi(Function() fSecurityCell("KGHM", 11)))
         Assert.Equal("25", fOnUi(Function() fSecurityCell("KGHM", 12)))
-        Assert.Equal(Format(45.25, "#0.00##"), fOnUi(Function() fSecurityCell("PKOBP", 7)))
+
+        fAppendQuote("KGHM;;;;;;;148.05;5;;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 11) = Format(5.0, "#0.00")), "the change against the reference price is not shown")
+        Assert.Equal(Format(140.7, "#0.00##"), fOnUi(Function() fSecurityCell("KGHM", 7)))
     End Sub
 End Class

@@ -1,0 +1,54 @@
+''' <summary>
+''' Orders placed from the order window as a user places them, and what becomes of them.
+''' </summary>
+<Collection("clsConfig")>
+Public Class OrderWindowTests
+
+    <Fact>
+    Public Sub LimitOrderReachesNol3IsListedAndItsFillMovesItToTheArchive()
+        Dim Form As frmMain = fMainWindow()
+        Dim Window As frmNewOrder = fOpenOrderWindow("PKOBP")
+        fOnUi(Sub()
+                  fChooseOrderType(Window, clsOrder.enuOrderType.LIMIT)
+                  Window.numSecurityAmount.Value = 20
+                  Window.numPriceLimit.Value = 45.1D
+                  Window.btnBuy.PerformClick()
+              End Sub)
+        Dim strLimit As String = Format(45.1, "#0.00##")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the LIMIT order is not listed")
+        Dim strID As String = fOnUi(Function() CStr(fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit).Cells(0).Value))
+
+        fAppendQuote("PKOBP;45.00;500;3;45.10;300;2;45.10;10;;;;;5")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrdersArchive, 0, strID) IsNot Nothing), "the filled order is not in the archive")
+        Assert.Null(fOnUi(Function() fFindRow(Form.dgvOrders, 0, strID)))
+        Assert.Equal(clsTexts._frmMain_OrdersArchiveStatusExecuted, fOnUi(Function() CStr(fFindRow(Form.dgvOrdersArchive, 0, strID).Cells(7).Value)))
+        Assert.True(IO.File.Exists(IO.Path.Combine(clsConfig.strTransactionsArchivePath, strID & ".xml")))
+    End Sub
+
+    <Fact>
+    Public Sub TrailingStopOnAHeldSecuritySellsWhenQuotesFallThroughItsLevel()
+        Dim Form As frmMain = fMainWindow()
+        Dim Window As frmNewOrder = fOpenOrderWindow("KGHM")
+        Dim intArchived As Integer = fOnUi(Function() Form.dgvOrdersArchive.Rows.Count)
+        fOnUi(Sub()
+                  fChooseOrderType(Window, clsOrder.enuOrderType.TRAILING_STOP)
+                  Window.numSecurityAmount.Value = 10
+                  Window.numStopLoss.Value = CDec(Window.lblLastPrice.Text) - 1
+                  Window.cmbTrailingStopOrderType.SelectedItem = "PKC"
+                  Window.btnOrderAccept.PerformClick()
+              End Sub)
+        Dim strType As String = CStr(CInt(clsOrder.enuOrderType.TRAILING_STOP))
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colOrderType, strType) IsNot Nothing), "the trailing stop is not listed")
+        Dim strID As String = fOnUi(Function() CStr(fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colOrderType, strType).Cells(0).Value))
+
+        fAppendQuote("KGHM;155.00;100;1;155.20;100;1;155.10;10;;;;;5")
+        ' The stop trails one point below the new high.
+        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID).Cells(frmMain.enuDgvOrdersColumns.colStopLoss).Value) = Format(154.1, "#0.00##")), "the stop did not trail the high")
+        Assert.Equal(intArchived, fOnUi(Function() Form.dgvOrdersArchive.Rows.Count))
+
+        fAppendQuote("KGHM;153.00;100;1;153.20;100;1;153.00;10;;;;;5")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrdersArchive, 0, strID) IsNot Nothing), "the trailing stop did not end")
+        ' Its exit, a PKC sell, is filled at NOL3 at the bid and archived as executed.
+        Assert.True(fWaitFor(Function() Form.dgvOrdersArchive.Rows.Count = intArchived + 2), "the exit order was not filled")
+    End Sub
+End Class
