@@ -40,13 +40,22 @@ Friend Module MainWindow
         Return _Form
     End Function
 
-    Friend Sub fOnUi(ByVal Action As Action)
-        _Form.Invoke(Action)
-    End Sub
-
+    ''' <summary>
+    ''' Runs the step on the UI thread; fails, rather than hangs, when a dialog the step opened
+    ''' keeps it from returning.
+    ''' </summary>
     Friend Function fOnUi(Of T)(ByVal Func As Func(Of T)) As T
-        Return CType(_Form.Invoke(Func), T)
+        Dim Result As IAsyncResult = _Form.BeginInvoke(Func)
+        Assert.True(Result.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(20)), "the window did not answer (a dialog is open?)")
+        Return CType(_Form.EndInvoke(Result), T)
     End Function
+
+    Friend Sub fOnUi(ByVal Action As Action)
+        fOnUi(Function()
+                  Action()
+                  Return True
+              End Function)
+    End Sub
 
     ''' <summary>
     ''' Polls the condition on the UI thread until it holds or ten seconds pass.

@@ -28,12 +28,14 @@ Public Class OrderWindowTests
     <Fact>
     Public Sub TrailingStopOnAHeldSecuritySellsWhenQuotesFallThroughItsLevel()
         Dim Form As frmMain = fMainWindow()
+        fAppendQuote("KGHM;149.90;100;1;150.10;100;1;150.00;10;;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(150.0, "#0.00##")))
         Dim Window As frmNewOrder = fOpenOrderWindow("KGHM")
         Dim intArchived As Integer = fOnUi(Function() Form.dgvOrdersArchive.Rows.Count)
         fOnUi(Sub()
                   fChooseOrderType(Window, clsOrder.enuOrderType.TRAILING_STOP)
                   Window.numSecurityAmount.Value = 10
-                  Window.numStopLoss.Value = CDec(Window.lblLastPrice.Text) - 1
+                  Window.numStopLoss.Value = 149D
                   Window.cmbTrailingStopOrderType.SelectedItem = "PKC"
                   Window.btnOrderAccept.PerformClick()
               End Sub)
@@ -43,12 +45,64 @@ Public Class OrderWindowTests
 
         fAppendQuote("KGHM;155.00;100;1;155.20;100;1;155.10;10;;;;;5")
         ' The stop trails one point below the new high.
-        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID).Cells(frmMain.enuDgvOrdersColumns.colStopLoss).Value) = Format(154.1, "#0.00##")), "the stop did not trail the high")
+        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID)?.Cells(frmMain.enuDgvOrdersColumns.colStopLoss).Value) = Format(154.1, "#0.00##")), "the stop did not trail the high")
         Assert.Equal(intArchived, fOnUi(Function() Form.dgvOrdersArchive.Rows.Count))
 
         fAppendQuote("KGHM;153.00;100;1;153.20;100;1;153.00;10;;;;;5")
         Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrdersArchive, 0, strID) IsNot Nothing), "the trailing stop did not end")
         ' Its exit, a PKC sell, is filled at NOL3 at the bid and archived as executed.
         Assert.True(fWaitFor(Function() Form.dgvOrdersArchive.Rows.Count = intArchived + 2), "the exit order was not filled")
+    End Sub
+End Class
+
+<Collection("clsConfig")>
+Public Class OrderConditionTests
+
+    <Fact>
+    Public Sub OrderWithAnExecutionConditionWaitsUntilAQuoteMeetsIt()
+        Dim Form As frmMain = fMainWindow()
+        Dim Window As frmNewOrder = fOpenOrderWindow("PKOBP")
+        Dim Conditions As New clsOrderConditions
+        Conditions.fAdd(New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, ">=", 170D))
+        fOnUi(Sub()
+                  fChooseOrderType(Window, clsOrder.enuOrderType.LIMIT)
+                  Window.numSecurityAmount.Value = 30
+                  Window.numPriceLimit.Value = 44.5D
+                  Window.ctrOrderConditionsControl.fSetAllConditions(Conditions, New clsOrderConditions)
+                  Window.btnBuy.PerformClick()
+              End Sub)
+        Dim strLimit As String = Format(44.5, "#0.00##")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the conditional order is not listed")
+        Dim strWaitingID As String = fOnUi(Function() CStr(fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit).Cells(0).Value))
+        Assert.Equal(clsTexts._frmMain_dgvOrdersActive_ExecCondition, fOnUi(Function() CStr(fFindRow(Form.dgvOrders, 0, strWaitingID).Cells(frmMain.enuDgvOrdersColumns.colExecutionCondition).Value)))
+
+        fAppendQuote("KGHM;165.00;100;1;165.20;100;1;169.90;10;;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(169.9, "#0.00##")))
+        Assert.NotNull(fOnUi(Function() fFindRow(Form.dgvOrders, 0, strWaitingID)))
+
+        ' Met: the program order leaves the list and NOL3's order takes its place.
+        fAppendQuote("KGHM;170.00;100;1;170.20;100;1;170.10;10;;;;;5")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, 0, strWaitingID) Is Nothing), "the condition did not send the order")
+        Assert.True(fWaitFor(Function()
+                                 Dim Row As DataGridViewRow = fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit)
+                                 Return Row IsNot Nothing AndAlso CStr(Row.Cells(frmMain.enuDgvOrdersColumns.colExecutionCondition).Value) = ""
+                             End Function), "NOL3's order is not listed")
+    End Sub
+
+    <Fact>
+    Public Sub OrderCheckRefusesAnEmptyAmount()
+        Dim Window As frmNewOrder = fOpenOrderWindow("PKOBP")
+        Dim OrderParams As New IRemoteBTPRO.IRemoteBTPRO.clsOrderParams
+        OrderParams.OrderType = clsOrder.enuOrderType.LIMIT
+        OrderParams.Direction = clsOrder.enuTransactionDirection.T_LONG
+        OrderParams.Account = "00-22-000001"
+        OrderParams.Name = "PKOBP"
+        OrderParams.PriceLimit = 44D
+        OrderParams.DateTimeBegin = Date.Today
+        OrderParams.DateTimeEnd = Date.Today
+        Dim strError As String = ""
+        Assert.False(fOnUi(Function() Window.fSendOrderCOM(OrderParams, strError)))
+        Assert.Equal("Ilość kupowanych/sprzedawanych papierów musi być większa od 0.", strError)
+        fOnUi(Sub() Window.Close())
     End Sub
 End Class
