@@ -498,6 +498,13 @@ Partial Public Class frmMain
         AddHandler Form.evtGetSecuritiesList, AddressOf fGetSecuritiesList
         AddHandler Form.evtGetSecurityInfo, AddressOf fGetSecurityInfo
         AddHandler Form.evtGetActiveOrdersList, AddressOf fGetActiveOrdersList
+        If ModifyOrder IsNot Nothing Then
+            ' An unchanged broker order raises nothing; its row shows its cancel conditions anew.
+            AddHandler Form.FormClosed, Sub()
+                                            Dim Order As clsOrder = fFindActiveOrder(ModifyOrder.ID)
+                                            If Order IsNot Nothing Then fAddOrderToList(Order)
+                                        End Sub
+        End If
         Form.Show(Me)
         Return Form
     End Function
@@ -644,6 +651,20 @@ Partial Public Class frmMain
                 Exit For
             End If
         Next
+    End Sub
+
+    Private Sub EditCancelConditionsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EditCancelConditionsToolStripMenuItem.Click
+        Dim Form As New frmEditOrderCancelCondition(_OrderCancelConditions)
+        AddHandler Form.evtGetSecuritiesList, AddressOf fGetSecuritiesList
+        AddHandler Form.evtGetActiveOrdersList, Sub(ByRef arList As ArrayList, ByVal intMyID As Long)
+                                                    fGetActiveOrdersList(arList)
+                                                    arList.Remove(arList.Cast(Of String).FirstOrDefault(Function(strOrder) strOrder.StartsWith(intMyID & " ")))
+                                                End Sub
+        AddHandler Form.evtUpdateOrderConditionFlag, Sub(ByVal intID As Long, ByVal blnExecutionCondition As Boolean, ByVal blnCancelCondition As Boolean)
+                                                         Dim Order As clsOrder = fFindActiveOrder(intID)
+                                                         If Order IsNot Nothing Then fAddOrderToList(Order)
+                                                     End Sub
+        Form.ShowDialog(Me)
     End Sub
 
     Private Sub IDShowToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles IDShowToolStripMenuItem.Click, IDShowCopyToolStripMenuItem.Click

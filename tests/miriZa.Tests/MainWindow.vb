@@ -26,6 +26,10 @@ Friend Module MainWindow
             "<STOCK S_ISIN=""PLPKO0000016"" S_NAME=""PKOBP"" S_GROUP=""1"" S_SELECTED=""True"" S_OFFERS=""1"" />" &
             "<STOCK S_ISIN=""PLPKN0000018"" S_NAME=""PKNORLEN"" S_GROUP=""1"" S_SELECTED=""False"" S_OFFERS=""1"" /></SECURITIES>")
 
+        Dim Settings As New clsLastSettings
+        Settings.DisplayOrderCancelQuestion = False
+        Settings.fXMLSave()
+
         Dim Shown As New ManualResetEvent(False)
         Dim UiThread As New Thread(Sub()
                                        Dim Form As frmMain = Global.miriZa.My.MyProject.Forms.frmMain
@@ -96,6 +100,26 @@ Friend Module UserSteps
                          Return Application.OpenForms.OfType(Of frmNewOrder).Last
                      End Function)
     End Function
+
+    ''' <summary>Places a LIMIT buy from the order window; returns its ID once it is listed.</summary>
+    Friend Function fPlaceLimit(ByVal strName As String, ByVal intAmount As Integer, ByVal decLimit As Decimal) As String
+        Dim Form As frmMain = fMainWindow()
+        Dim Window As frmNewOrder = fOpenOrderWindow(strName)
+        fOnUi(Sub()
+                  fChooseOrderType(Window, clsOrder.enuOrderType.LIMIT)
+                  Window.numSecurityAmount.Value = intAmount
+                  Window.numPriceLimit.Value = decLimit
+                  Window.btnBuy.PerformClick()
+              End Sub)
+        Dim strLimit As String = Format(decLimit, "#0.00##")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the LIMIT order is not listed")
+        Return fOnUi(Function() CStr(fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit).Cells(0).Value))
+    End Function
+
+    Friend Sub fSelectOrder(ByVal strID As String)
+        Dim Form As frmMain = fMainWindow()
+        fOnUi(Sub() Form.dgvOrders.CurrentCell = fFindRow(Form.dgvOrders, 0, strID).Cells(3))
+    End Sub
 
     Friend Sub fChooseOrderType(ByVal Window As frmNewOrder, ByVal OrderType As clsOrder.enuOrderType)
         For intIndex As Integer = 0 To Window.cmbOrderType.Items.Count - 1

@@ -7,16 +7,9 @@ Public Class OrderWindowTests
     <Fact>
     Public Sub LimitOrderReachesNol3IsListedAndItsFillMovesItToTheArchive()
         Dim Form As frmMain = fMainWindow()
-        Dim Window As frmNewOrder = fOpenOrderWindow("PKOBP")
-        fOnUi(Sub()
-                  fChooseOrderType(Window, clsOrder.enuOrderType.LIMIT)
-                  Window.numSecurityAmount.Value = 20
-                  Window.numPriceLimit.Value = 45.1D
-                  Window.btnBuy.PerformClick()
-              End Sub)
-        Dim strLimit As String = Format(45.1, "#0.00##")
-        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the LIMIT order is not listed")
-        Dim strID As String = fOnUi(Function() CStr(fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit).Cells(0).Value))
+        fAppendQuote("PKOBP;45.00;500;3;45.30;300;2;45.20;10;;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("PKOBP", 7) = Format(45.3, "#0.00##")))
+        Dim strID As String = fPlaceLimit("PKOBP", 20, 45.1D)
 
         fAppendQuote("PKOBP;45.00;500;3;45.10;300;2;45.10;10;;;;;5")
         Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrdersArchive, 0, strID) IsNot Nothing), "the filled order is not in the archive")
@@ -67,11 +60,11 @@ Public Class OrderConditionTests
         fOnUi(Sub()
                   fChooseOrderType(Window, clsOrder.enuOrderType.LIMIT)
                   Window.numSecurityAmount.Value = 30
-                  Window.numPriceLimit.Value = 44.5D
+                  Window.numPriceLimit.Value = 11.75D
                   Window.ctrOrderConditionsControl.fSetAllConditions(Conditions, New clsOrderConditions)
                   Window.btnBuy.PerformClick()
               End Sub)
-        Dim strLimit As String = Format(44.5, "#0.00##")
+        Dim strLimit As String = Format(11.75, "#0.00##")
         Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the conditional order is not listed")
         Dim strWaitingID As String = fOnUi(Function() CStr(fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit).Cells(0).Value))
         Assert.Equal(clsTexts._frmMain_dgvOrdersActive_ExecCondition, fOnUi(Function() CStr(fFindRow(Form.dgvOrders, 0, strWaitingID).Cells(frmMain.enuDgvOrdersColumns.colExecutionCondition).Value)))

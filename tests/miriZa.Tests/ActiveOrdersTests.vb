@@ -1,0 +1,62 @@
+''' <summary>
+''' The main window following orders until they end: cancel, cancel conditions, the archive.
+''' </summary>
+<Collection("clsConfig")>
+Public Class ActiveOrdersTests
+
+    Private Function fArchiveState(ByVal Form As frmMain, ByVal strID As String) As String
+        Return CStr(fFindRow(Form.dgvOrdersArchive, 0, strID)?.Cells(7).Value)
+    End Function
+
+    <Fact>
+    Public Sub CancelFromTheMainWindowEndsABrokerOrder()
+        Dim Form As frmMain = fMainWindow()
+        Dim strID As String = fPlaceLimit("PKOBP", 15, 11.5D)
+        fSelectOrder(strID)
+        fOnUi(Sub() Form.tsbOrderCancel.PerformClick())
+        Assert.True(fWaitFor(Function() fArchiveState(Form, strID) = clsTexts._frmMain_OrdersArchiveStatusCancelled), "the cancelled order is not archived")
+        Assert.Null(fOnUi(Function() fFindRow(Form.dgvOrders, 0, strID)))
+    End Sub
+
+    <Fact>
+    Public Sub MetCancelConditionCancelsItsOrder()
+        Dim Form As frmMain = fMainWindow()
+        Dim strID As String = fPlaceLimit("PKOBP", 25, 11.25D)
+        fSelectOrder(strID)
+        Dim Window As frmNewOrder = fOnUi(Function()
+                                              Form.tsbOrderModify.PerformClick()
+                                              Return Application.OpenForms.OfType(Of frmNewOrder).Last
+                                          End Function)
+        Dim CancelConditions As New clsOrderConditions
+        CancelConditions.fAdd(New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "PKOBP", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 40D))
+        fOnUi(Sub()
+                  Window.ctrOrderConditionsControl.fSetAllConditions(New clsOrderConditions, CancelConditions)
+                  Window.btnOrderAccept.PerformClick()
+              End Sub)
+        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID)?.Cells(frmMain.enuDgvOrdersColumns.colCancelCondition).Value) = clsTexts._frmMain_dgvOrdersActive_CancelCondition), "the cancel condition is not shown")
+        Assert.True(IO.File.Exists(IO.Path.Combine(clsConfig.strOrderCancelConditionsPath, strID & ".xml")))
+
+        fAppendQuote("PKOBP;40.00;100;1;40.10;100;1;40.05;10;;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("PKOBP", 10) = Format(40.05, "#0.00##")))
+        Assert.NotNull(fOnUi(Function() fFindRow(Form.dgvOrders, 0, strID)))
+
+        fAppendQuote("PKOBP;39.80;100;1;39.90;100;1;39.85;10;;;;;5")
+        Assert.True(fWaitFor(Function() fArchiveState(Form, strID) = clsTexts._frmMain_OrdersArchiveStatusCancelled), "the met condition did not cancel the order")
+        Assert.False(IO.File.Exists(IO.Path.Combine(clsConfig.strOrderCancelConditionsPath, strID & ".xml")))
+    End Sub
+
+    <Fact>
+    Public Sub DeletingAnArchivedOrderRemovesItsFileAndRow()
+        Dim Form As frmMain = fMainWindow()
+        Dim strID As String = fPlaceLimit("PKOBP", 5, 10.75D)
+        fSelectOrder(strID)
+        fOnUi(Sub() Form.tsbOrderCancel.PerformClick())
+        Assert.True(fWaitFor(Function() fArchiveState(Form, strID) IsNot Nothing))
+        Dim strFile As String = IO.Path.Combine(clsConfig.strTransactionsArchivePath, strID & ".xml")
+        Assert.True(IO.File.Exists(strFile))
+
+        fOnUi(Sub() Form.fDeleteArchivedOrder(CLng(strID)))
+        Assert.False(IO.File.Exists(strFile))
+        Assert.Null(fOnUi(Function() fFindRow(Form.dgvOrdersArchive, 0, strID)))
+    End Sub
+End Class
