@@ -8,13 +8,14 @@
  *   accounts.txt     A;account;cash            and   P;account;ISIN;held;locked
  *   quotes.txt       Name;Bid;BidSize;BidAmount;Ask;AskSize;AskAmount;Last;Volume;
  *                    ReferPrice;TotalVolume;TotalValue;OpenInterest;Phase
+ *                    [;Bid;BidSize;BidAmount;Ask;AskSize;AskAmount for each deeper level]
  *
  * Lines starting with '#' are comments; an empty quote field is left out of the quote's mask.
  * After Initialize the quote lines are replayed on the library's own thread, and lines appended
  * while it runs are delivered too. Orders are checked, answered at once and then filled against
  * the quotes; fills change the account's cash and position.
  * Mask bits 4 (time), 8/16/32/64 (open/high/low/close) and 32768 (status) are a guess: the
- * program reads none of them by number.
+ * program reads none of them by number. Offers carry side 1 for bids and 2 for asks.
  */
 #include <pthread.h>
 #include <stdio.h>
@@ -74,7 +75,8 @@ enum { ORD_NEW = 0, ORD_CHANGE = 1, ORD_CANCEL = 2 };
 #define MAX_ORD 1024
 #define MAX_SUB 512
 
-typedef struct { NolTicker t; NolRecentInfo last; int hasQuote; int snapshot; int subscribed; } Instrument;
+#define MAX_LEVELS 5
+typedef struct { NolTicker t; NolRecentInfo last; NolBidAskTbl book[2 * MAX_LEVELS]; int hasQuote; int snapshot; int subscribed; } Instrument;
 typedef struct { char name[20]; double cash; int npos; NolPos pos[MAX_POS]; } Account;
 typedef struct { NolOrderReport r; int active; int triggered; } Order;
 typedef struct { int kind; NolRecentInfo q; NolOrderReport r; int account; } Event; /* 0 quote 1 report 2 statement */
@@ -244,6 +246,8 @@ static void match(Instrument *in, int newLast)
     }
 }
 
+static const char *fld(char **f, int n, int i) { return i < n ? f[i] : ""; }
+
 static double field(char **f, int n, int i, int bit, int *mask)
 {
     if (i >= n || f[i][0] == 0) return 0;
@@ -253,8 +257,8 @@ static double field(char **f, int n, int i, int bit, int *mask)
 
 static void quoteLine(char *line)
 {
-    char *f[16], hhmmss[9];
-    int n = split(line, f, 16), m = 0;
+    char *f[16 + 6 * MAX_LEVELS], hhmmss[9];
+    int n = split(line, f, 16 + 6 * MAX_LEVELS), m = 0;
     Instrument *in = n > 0 ? findInstr(NULL, f[0]) : NULL;
     if (!in) return;
     NolRecentInfo *q = &in->last;
@@ -280,6 +284,17 @@ static void quoteLine(char *line)
         nowText(hhmmss, sizeof hhmmss, "%H:%M:%S");
         copy(q->ToLT, sizeof q->ToLT, hhmmss);
         m |= 4 | 8 | 16 | 32 | 64;
+    }
+    /* the book: level 1 from the best prices, deeper levels from the line's trailing fields */
+    q->offers.ptrtbl = in->book;
+    q->offers.size = 0;
+    for (int level = 0; level < MAX_LEVELS; level++) {
+        int i = 14 + 6 * (level - 1);
+        double bid = level == 0 ? q->Bid : atof(fld(f, n, i)), ask = level == 0 ? q->Ask : atof(fld(f, n, i + 3));
+        if (bid > 0) in->book[q->offers.size++] = (NolBidAskTbl){ level + 1, 1, bid,
+            level == 0 ? q->BidSize : atoi(fld(f, n, i + 1)), level == 0 ? q->BidAmount : atoi(fld(f, n, i + 2)) };
+        if (ask > 0) in->book[q->offers.size++] = (NolBidAskTbl){ level + 1, 2, ask,
+            level == 0 ? q->AskSize : atoi(fld(f, n, i + 4)), level == 0 ? q->AskAmount : atoi(fld(f, n, i + 5)) };
     }
     q->ticker = in->t;
     in->hasQuote = 1;

@@ -285,6 +285,7 @@ Partial Public Class frmMain
         If (Q.BitMask And 2048) <> 0 Then Row.Cells(21).Value = Q.TotalVolume
         If (Q.BitMask And 4096) <> 0 Then Row.Cells(22).Value = Format(Q.TotalValue, "#,##0.00")
         If (Q.BitMask And 16384) <> 0 Then Row.Cells(23).Value = Q.Phase
+        fFillOffers(Row, Q)
     End Sub
 
     ''' <summary>
@@ -417,20 +418,23 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Sends a broker order (new or changed) to NOL3; True when NOL3 took it.
     ''' </summary>
-    Private Function fSendToNol(ByVal Order As clsOrder) As Boolean
+    Private Function fSendToNol(ByVal Order As clsOrder, ByVal blnShowError As Boolean) As Boolean
         Dim OrderReport As New nol_wrapper.clsNolWrapper.clsOrderReport
         Dim intRC As Integer = _OrdersFunctions.fOrderSend(_NolWrapper, Order, OrderReport)
-        Return fCheckNolResult(intRC, OrderReport.Txt, Order)
+        Return fCheckNolResult(intRC, OrderReport.Txt, Order, blnShowError)
     End Function
 
-    Private Function fCheckNolResult(ByVal intRC As Integer, ByVal strText As String, ByVal Order As clsOrder) As Boolean
+    ''' <summary>
+    ''' Logs NOL3's answer; a refusal is also shown when the user sent the order himself.
+    ''' </summary>
+    Private Function fCheckNolResult(ByVal intRC As Integer, ByVal strText As String, ByVal Order As clsOrder, ByVal blnShowError As Boolean) As Boolean
         Dim strMessage As String = Order.pName & " " & Order.pOrderType.ToString & ": " & clsErrors.fApiOrderRequestToString(intRC) & " " & strText
         If intRC = 18 Then
             _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_INFO, strMessage)
             Return True
         End If
         _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_ERROR, strMessage & " (" & intRC & ")")
-        If Not _blnStartingProcedure Then MessageBox.Show(strMessage, clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        If blnShowError Then MessageBox.Show(strMessage, clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Return False
     End Function
 
@@ -450,7 +454,7 @@ Partial Public Class frmMain
             _OrderCancelConditions.fRemoveById(Order.ID)
             Return True
         End If
-        Return fCheckNolResult(_OrdersFunctions.fOrderCancel(_NolWrapper, Order), "", Order)
+        Return fCheckNolResult(_OrdersFunctions.fOrderCancel(_NolWrapper, Order), "", Order, blnAskQuestion)
     End Function
 
     Private Function fIsProgramOrder(ByVal Order As clsOrder) As Boolean
@@ -514,7 +518,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub fModWarsetOrder(ByVal Order As clsOrder, ByRef blnResult As Boolean)
-        blnResult = fSendToNol(Order)
+        blnResult = fSendToNol(Order, True)
     End Sub
 
     Private Sub fOrderCancelFromWindow(ByVal Order As clsOrder, ByVal blnProgramOrder As Boolean, ByVal blnAskQuestion As Boolean)
@@ -551,7 +555,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub fOrdersActive_evtOrderSend(ByVal Order As Object, ByRef blnExecuted As Boolean) Handles _OrdersActive.evtOrderSend
-        blnExecuted = fSendToNol(CType(Order, clsOrder))
+        blnExecuted = fSendToNol(CType(Order, clsOrder), False)
     End Sub
 
     ''' <summary>
@@ -579,7 +583,7 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' A security's quote value from its row, or another order's state (0 active, 1 executed,
+    ''' A value of a security's last quote, or another order's state (0 active, 1 executed,
     ''' 2 cancelled).
     ''' </summary>
     Private Sub fGetConditionElementValue(ByVal ElementType As clsOrderCondition.enuConditionDependency, ByVal strElementName As String, ByVal QuotesElement As clsOrderCondition.enuQuotesElement, ByRef decElementValue As Decimal) Handles _OrdersActive.evtGetConditionElementValue, _OrderCancelConditions.evtGetConditionElementValue
@@ -591,22 +595,17 @@ Partial Public Class frmMain
             End If
             Exit Sub
         End If
-        Dim intColumn As Integer = -1
+        Dim Q As nol_wrapper.clsNolWrapper.clsRecentInfo = Nothing
+        If Not _LastQuotes.TryGetValue(strElementName.ToUpper.Trim, Q) Then Exit Sub
         Select Case QuotesElement
-            Case clsOrderCondition.enuQuotesElement.BUY : intColumn = 6
-            Case clsOrderCondition.enuQuotesElement.SELL : intColumn = 7
-            Case clsOrderCondition.enuQuotesElement.LAST_PRICE : intColumn = 10
-            Case clsOrderCondition.enuQuotesElement.LOP : intColumn = 20
-            Case clsOrderCondition.enuQuotesElement.TRADING_VOLUME : intColumn = 21
-            Case clsOrderCondition.enuQuotesElement.TRADING_VALUE : intColumn = 22
-            Case clsOrderCondition.enuQuotesElement.SESSION_PHASE : intColumn = 23
+            Case clsOrderCondition.enuQuotesElement.BUY : decElementValue = CDec(Q.Bid)
+            Case clsOrderCondition.enuQuotesElement.SELL : decElementValue = CDec(Q.Ask)
+            Case clsOrderCondition.enuQuotesElement.LAST_PRICE : decElementValue = CDec(Q.ValoLT)
+            Case clsOrderCondition.enuQuotesElement.LOP : decElementValue = Q.OpenInterest
+            Case clsOrderCondition.enuQuotesElement.TRADING_VOLUME : decElementValue = Q.TotalVolume
+            Case clsOrderCondition.enuQuotesElement.TRADING_VALUE : decElementValue = CDec(Q.TotalValue)
+            Case clsOrderCondition.enuQuotesElement.SESSION_PHASE : If IsNumeric(Q.Phase) Then decElementValue = CDec(Q.Phase)
         End Select
-        If intColumn < 0 Then Exit Sub
-        For Each Row As DataGridViewRow In dgvSecurities.Rows
-            If CStr(Row.Cells(3).Value).ToUpper.Trim = strElementName.ToUpper.Trim AndAlso IsNumeric(Row.Cells(intColumn).Value) Then
-                decElementValue = CDec(Row.Cells(intColumn).Value)
-            End If
-        Next
     End Sub
 
 #End Region
@@ -679,6 +678,111 @@ Partial Public Class frmMain
 
 #End Region
 
+#Region "Securities, offers, executor and settings"
+
+    Private Sub ChangeListToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ChangeListToolStripMenuItem.Click, ChooseSecuritiesContextMenuItem.Click, tsbSelectionChange.Click
+        Dim Form As New frmSecuritiesSelection(_Securities, _NolWrapper)
+        If Form.ShowDialog(Me) = DialogResult.OK Then
+            If _NolWrapper.fIsOnline Then _NolWrapper.fRemoveFromFilterAll()
+            fShowSecurities()
+        End If
+    End Sub
+
+    ''' <summary>A security's ISIN by its name, from NOL3's ticker list.</summary>
+    Private Sub fGetIsin(ByVal strSymbol As String, ByRef strISIN As String) Handles _Securities.evtGetIsin
+        Dim Tickers As New nol_wrapper.clsNolWrapper.clsNolTickers
+        Dim Filter As New nol_wrapper.clsNolWrapper.clsNolTicker
+        Filter.Name = strSymbol
+        _NolWrapper.fGetTickers(Tickers, nol_wrapper.clsNolWrapper.enuTypeOfList.Symbol, Filter)
+        If Tickers.TickersList.Count > 0 Then strISIN = Tickers.TickersList.pItem(0).Isin
+    End Sub
+
+    ''' <summary>
+    ''' Sets how many price levels the selected security shows (1 to 5) and keeps it in the list.
+    ''' </summary>
+    Private Sub tsbOffers_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsb1Offer.Click, tsb2Offers.Click, tsb3Offers.Click, tsb4Offers.Click, tsb5Offers.Click,
+            OneOfferToolStripMenuItem.Click, TwoOffersToolStripMenuItem.Click, ThreeOffersToolStripMenuItem.Click, FourOffersToolStripMenuItem.Click, FiveOffersToolStripMenuItem.Click
+        If dgvSecurities.CurrentRow Is Nothing Then Exit Sub
+        Dim intOffers As Integer = Array.IndexOf(New Object() {tsb1Offer, tsb2Offers, tsb3Offers, tsb4Offers, tsb5Offers}, sender) + 1
+        If intOffers = 0 Then intOffers = Array.IndexOf(New Object() {OneOfferToolStripMenuItem, TwoOffersToolStripMenuItem, ThreeOffersToolStripMenuItem, FourOffersToolStripMenuItem, FiveOffersToolStripMenuItem}, sender) + 1
+        Dim intIndex As Integer = _Securities.pIndexByName(CStr(dgvSecurities.CurrentRow.Cells(3).Value))
+        If intIndex < 0 Then Exit Sub
+        _Securities(intIndex).Offers = intOffers
+        _Securities.fXMLSave()
+        dgvSecurities.CurrentRow.Cells(25).Value = intOffers
+        Dim Quote As nol_wrapper.clsNolWrapper.clsRecentInfo = Nothing
+        If _LastQuotes.TryGetValue(CStr(dgvSecurities.CurrentRow.Cells(3).Value).ToUpper.Trim, Quote) Then fFillOffers(dgvSecurities.CurrentRow, Quote)
+    End Sub
+
+    ''' <summary>
+    ''' With more than one level wanted, the bid and ask columns show a line per level of the
+    ''' quote's offers (side 1 bid, 2 ask).
+    ''' </summary>
+    Private Sub fFillOffers(ByVal Row As DataGridViewRow, ByVal Q As nol_wrapper.clsNolWrapper.clsRecentInfo)
+        Dim intLevels As Integer = CInt(Row.Cells(25).Value)
+        If intLevels <= 1 OrElse Q.Offers.OffersCollection.Count = 0 Then
+            Row.Height = dgvSecurities.RowTemplate.Height
+            Exit Sub
+        End If
+        Dim Lines(5) As List(Of String)
+        For intColumn As Integer = 0 To 5
+            Lines(intColumn) = New List(Of String)
+        Next
+        For Each Offer As nol_wrapper.clsNolWrapper.clsNolBidAskTbl In Q.Offers.OffersCollection
+            If Offer.Depth > intLevels Then Continue For
+            If Offer.Side = 1 Then
+                Lines(0).Add(CStr(Offer.Amount)) : Lines(1).Add(CStr(Offer.Size)) : Lines(2).Add(fPriceToString(Offer.Price, "#0.00##"))
+            Else
+                Lines(3).Add(fPriceToString(Offer.Price, "#0.00##")) : Lines(4).Add(CStr(Offer.Size)) : Lines(5).Add(CStr(Offer.Amount))
+            End If
+        Next
+        For intColumn As Integer = 0 To 5
+            Row.Cells(4 + intColumn).Value = String.Join(vbLf, Lines(intColumn))
+            Row.Cells(4 + intColumn).Style.WrapMode = DataGridViewTriState.True
+        Next
+        Row.Height = dgvSecurities.RowTemplate.Height * Math.Max(1, Math.Max(Lines(0).Count, Lines(3).Count))
+    End Sub
+
+    Private Sub tsbExecutorStart_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbExecutorStart.Click
+        fSetExecutorState(True)
+    End Sub
+
+    Private Sub tsbExecutorStop_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbExecutorStop.Click
+        fSetExecutorState(False)
+    End Sub
+
+    ''' <summary>Starts or stops the executor's timer and keeps the state for the next start.</summary>
+    Private Sub fSetExecutorState(ByVal blnStarted As Boolean)
+        tmrExecutor.Enabled = blnStarted
+        tsbExecutorStart.Enabled = Not blnStarted
+        tsbExecutorStop.Enabled = blnStarted
+        _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_INFO, If(blnStarted, clsTexts._frmMain_tsbExecutorStart, clsTexts._frmMain_tsbExecutorStop))
+        If Not _blnStartingProcedure Then
+            _LastSettings.ExecutorStarted = blnStarted
+            _LastSettings.fXMLSave()
+        End If
+    End Sub
+
+    Private Sub tmrExecutor_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrExecutor.Tick
+        _OrderExecutor.fOrderExecute()
+    End Sub
+
+    Private Sub fOrderExecutor_evtOrderSend(ByVal Order As clsOrder, ByRef blnExecuted As Boolean) Handles _OrderExecutor.evtOrderSend
+        blnExecuted = fSendToNol(Order, False)
+    End Sub
+
+    Private Sub ExecutorToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExecutorToolStripMenuItem.Click
+        _OrderExecutor.fExecutorChangeConfig()
+        tmrExecutor.Interval = _OrderExecutor.pInterval * 1000
+    End Sub
+
+    Private Sub ProgramConfigToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ProgramConfigToolStripMenuItem.Click
+        Dim Form As New frmProgramConfig(_LastSettings)
+        Form.ShowDialog(Me)
+    End Sub
+
+#End Region
+
 #Region "Grids"
 
     Private Sub dgvSecurities_CellPainting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles dgvSecurities.CellPainting, dgvOrdersArchive.CellPainting
@@ -717,9 +821,6 @@ Partial Public Class frmMain
     Private Sub GuideToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GuideToolStripMenuItem.Click
         Dim objHelp As New frmHelp(clsOrder.enuOrderType.TRAILING_STOP)
         objHelp.Show(Me)
-    End Sub
-
-    Private Sub tsbExecutorStart_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbExecutorStart.Click
     End Sub
 
 #End Region

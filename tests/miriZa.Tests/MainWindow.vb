@@ -26,6 +26,11 @@ Friend Module MainWindow
             "<STOCK S_ISIN=""PLPKO0000016"" S_NAME=""PKOBP"" S_GROUP=""1"" S_SELECTED=""True"" S_OFFERS=""1"" />" &
             "<STOCK S_ISIN=""PLPKN0000018"" S_NAME=""PKNORLEN"" S_GROUP=""1"" S_SELECTED=""False"" S_OFFERS=""1"" /></SECURITIES>")
 
+        Dim ExecutorConfig As New clsOrderExecutorConfig
+        ExecutorConfig.RefreshDelay = 1
+        ExecutorConfig.Path = IO.Path.Combine(strRoot, "orders.txt")
+        ExecutorConfig.fXMLSave()
+
         Dim Settings As New clsLastSettings
         Settings.DisplayOrderCancelQuestion = False
         Settings.fXMLSave()
@@ -53,6 +58,11 @@ Friend Module MainWindow
         Assert.True(Result.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(20)), "the window did not answer (a dialog is open?)")
         Return CType(_Form.EndInvoke(Result), T)
     End Function
+
+    ''' <summary>Starts the step on the UI thread without waiting, for one that opens a dialog.</summary>
+    Friend Sub fOnUiLater(ByVal Action As Action)
+        _Form.BeginInvoke(Action)
+    End Sub
 
     Friend Sub fOnUi(ByVal Action As Action)
         fOnUi(Function()

@@ -7,7 +7,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub MainWindowConnectsAndAQuoteLineFillsItsSecuritysRow()
         Dim Form As frmMain = fMainWindow()
-        Assert.Equal(2, fOnUi(Function() Form.dgvSecurities.Rows.Count))
+        Assert.NotNull(fOnUi(Function() fSecurityCell("PKOBP", 3)))
         Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) <> ""), "no quote filled KGHM's row")
 
         fAppendQuote("KGHM;140.50;100;1;140.70;100;1;141.00;25;141.00;;;;5")
