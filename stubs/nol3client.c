@@ -76,7 +76,7 @@ enum { ORD_NEW = 0, ORD_CHANGE = 1, ORD_CANCEL = 2 };
 #define MAX_SUB 512
 
 #define MAX_LEVELS 5
-typedef struct { NolTicker t; NolRecentInfo last; NolBidAskTbl book[2 * MAX_LEVELS]; int hasQuote; int snapshot; int subscribed; } Instrument;
+typedef struct { NolTicker t; NolRecentInfo last; NolBidAskTbl book[2 * MAX_LEVELS]; int seenMask; int snapshot; int subscribed; } Instrument;
 typedef struct { char name[20]; double cash; int npos; NolPos pos[MAX_POS]; } Account;
 typedef struct { NolOrderReport r; int active; int triggered; } Order;
 typedef struct { int kind; NolRecentInfo q; NolOrderReport r; int account; } Event; /* 0 quote 1 report 2 statement */
@@ -297,7 +297,7 @@ static void quoteLine(char *line)
             level == 0 ? q->AskSize : atoi(fld(f, n, i + 4)), level == 0 ? q->AskAmount : atoi(fld(f, n, i + 5)) };
     }
     q->ticker = in->t;
-    in->hasQuote = 1;
+    in->seenMask |= m;
     match(in, m & 1);
     if (in->subscribed) {
         NolRecentInfo sent = *q;
@@ -360,11 +360,10 @@ static void *feed(void *arg)
         int got = fp && fgets(line, sizeof line, fp) != NULL;
         if (got) quoteLine(line);
         for (int i = 0; i < ninstr; i++) {
-            if (instr[i].hasQuote) match(&instr[i], 0);
-            if (instr[i].snapshot && instr[i].hasQuote) {
+            if (instr[i].seenMask) match(&instr[i], 0);
+            if (instr[i].snapshot && instr[i].seenMask) {
                 NolRecentInfo sent = instr[i].last;
-                sent.BitMask = 1 | 2 | 4 | 8 | 16 | 32 | 64 | 128 | 256 | 512 | 1024 | 2048 | 4096 | 8192 |
-                               (sent.Phase[0] ? 16384 : 0) | 65536 | 131072 | 1048576;
+                sent.BitMask = instr[i].seenMask;
                 push(0, &sent, NULL, 0);
             }
             instr[i].snapshot = 0;

@@ -9,8 +9,8 @@ Friend Class frmSecuritiesSelection
 
     Friend WithEvents cmbGroup As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
     Friend WithEvents txtFind As New TextBox
-    Friend WithEvents lstAvailable As New ListBox With {.SelectionMode = SelectionMode.MultiExtended, .Sorted = True}
-    Friend WithEvents lstSelected As New ListBox With {.SelectionMode = SelectionMode.MultiExtended, .Sorted = True}
+    Friend WithEvents lstAvailable As New ListBox With {.SelectionMode = SelectionMode.MultiExtended, .Sorted = True, .IntegralHeight = False}
+    Friend WithEvents lstSelected As New ListBox With {.SelectionMode = SelectionMode.MultiExtended, .Sorted = True, .IntegralHeight = False}
     Friend WithEvents btnAddSelected As New Button With {.Text = ">"}
     Friend WithEvents btnAddAll As New Button With {.Text = ">>"}
     Friend WithEvents btnRemoveSelected As New Button With {.Text = "<"}
