@@ -491,9 +491,17 @@ Partial Public Class frmMain
             MessageBox.Show("Zaznacz walor na liście.", clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return Nothing
         End If
-        Dim Security As clsSecurity = _Securities(intIndex)
+        Dim Form As frmNewOrder = fCreateOrderWindow(_Securities(intIndex), ModifyOrder)
+        Form.Show(Me)
+        Return Form
+    End Function
+
+    ''' <summary>
+    ''' The order window for a security with its last quote, joined to the main window's handlers.
+    ''' </summary>
+    Private Function fCreateOrderWindow(ByVal Security As clsSecurity, ByVal ModifyOrder As clsOrder) As frmNewOrder
         Dim RecentInfo As nol_wrapper.clsNolWrapper.clsRecentInfo = Nothing
-        If Not _LastQuotes.TryGetValue(strName.ToUpper.Trim, RecentInfo) Then RecentInfo = New nol_wrapper.clsNolWrapper.clsRecentInfo
+        If Not _LastQuotes.TryGetValue(Security.Name.ToUpper.Trim, RecentInfo) Then RecentInfo = New nol_wrapper.clsNolWrapper.clsRecentInfo
         Dim Form As New frmNewOrder(Security.ISIN, Security, _OrdersActive, _NolWrapper, RecentInfo, _arAccountData, _OrderCancelConditions, ModifyOrder, _LastSettings, 0)
         AddHandler Form.evtModWarsetOrder, AddressOf fModWarsetOrder
         AddHandler Form.evtAddModProgramOrder, AddressOf fAddOrderToList
@@ -509,7 +517,6 @@ Partial Public Class frmMain
                                             If Order IsNot Nothing Then fAddOrderToList(Order)
                                         End Sub
         End If
-        Form.Show(Me)
         Return Form
     End Function
 
@@ -835,9 +842,156 @@ Partial Public Class frmMain
         Provider.Next = New BinaryServerFormatterSinkProvider
         Dim Properties As New Hashtable
         Properties("port") = 8000
+        Properties("name") = "miriZa"
         ChannelServices.RegisterChannel(New TcpServerChannel(Properties, Provider), False)
         _RemoteBTPRO = New RemoteBTPRO.RemoteBTPRO
         RemotingServices.Marshal(_RemoteBTPRO, "miriZa")
+    End Sub
+
+    ''' <summary>Runs a remote call's work on the UI thread and hands its result back.</summary>
+    Private Function fOnUiThread(Of T)(ByVal Work As Func(Of T)) As T
+        If Me.InvokeRequired Then Return CType(Me.Invoke(Work), T)
+        Return Work()
+    End Function
+
+    ''' <summary>
+    ''' A script's new order (ID 0) or change, through a window that is not shown.
+    ''' </summary>
+    Private Sub fRemoteOrder(ByVal OrderParams As IRemoteBTPRO.IRemoteBTPRO.clsOrderParams, ByRef strErrorMessage As String, ByRef IsOrder As Boolean) Handles _RemoteBTPRO.evtOrder
+        Dim strError As String = ""
+        IsOrder = fOnUiThread(Function()
+                                  Dim ModifyOrder As clsOrder = Nothing
+                                  Dim strName As String = OrderParams.Name
+                                  If OrderParams.ID <> 0 Then
+                                      ModifyOrder = fFindActiveOrder(OrderParams.ID)
+                                      If ModifyOrder Is Nothing Then
+                                          strError = "Nie znaleziono zlecenia " & OrderParams.ID
+                                          Return False
+                                      End If
+                                      strName = ModifyOrder.pName
+                                  End If
+                                  Dim intIndex As Integer = _Securities.pIndexByName(strName)
+                                  If intIndex < 0 Then
+                                      strError = "Nie znaleziono waloru " & strName
+                                      Return False
+                                  End If
+                                  Using Form As frmNewOrder = fCreateOrderWindow(_Securities(intIndex), ModifyOrder)
+                                      Return Form.fSendOrderCOM(OrderParams, strError)
+                                  End Using
+                              End Function)
+        strErrorMessage = strError
+    End Sub
+
+    Private Sub fRemoteOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef IsCancel As Boolean) Handles _RemoteBTPRO.evtOrderCanel
+        Dim strError As String = ""
+        IsCancel = fOnUiThread(Function()
+                                   Dim Order As clsOrder = fFindActiveOrder(intID)
+                                   If Order Is Nothing Then
+                                       strError = "Nie znaleziono zlecenia " & intID
+                                       Return False
+                                   End If
+                                   Return fOrderCancel(Order, fIsProgramOrder(Order), False)
+                               End Function)
+        strErrorMessage = strError
+    End Sub
+
+    ''' <summary>-1 unknown, 0 active, 1 executed, 2 cancelled (MiriZaCOM.enuStatusZleceniaCOM).</summary>
+    Private Sub fRemoteOrderStatus(ByVal intID As Long, ByRef intStatus As Integer, ByRef strErrorMessage As String) Handles _RemoteBTPRO.evtGetOrderStatus
+        intStatus = fOnUiThread(Function()
+                                    If fFindActiveOrder(intID) IsNot Nothing Then Return 0
+                                    Dim Archived As clsOrder = _OrdersArchive.pItemByID(intID)
+                                    If Archived IsNot Nothing Then Return CInt(Archived.pArchive)
+                                    Return -1
+                                End Function)
+        If intStatus = -1 Then strErrorMessage = "Nie znaleziono zlecenia " & intID
+    End Sub
+
+    ''' <summary>The account's free cash: CASH, or CASHRECIVABLES when the statement has it.</summary>
+    Private Sub fRemoteFreeCash(ByVal strAccount As String, ByRef dAmount As Decimal, ByRef strErrorMessage As String) Handles _RemoteBTPRO.evtFreeCash
+        Dim decCash As Decimal = -1
+        fOnUiThread(Function()
+                        For Each Statement As nol_wrapper.clsNolWrapper.clsStatement In _arAccountData
+                            If Statement.name.Trim.ToUpper = strAccount.Trim.ToUpper Then
+                                For Each Fund As nol_wrapper.clsNolWrapper.clsFund In Statement.ptrFund
+                                    If Fund.name.ToUpper.Trim = "CASH" AndAlso decCash < 0 Then decCash = CDec(Val(Fund.value))
+                                    If Fund.name.ToUpper.Trim = "CASHRECIVABLES" Then decCash = CDec(Val(Fund.value))
+                                Next
+                            End If
+                        Next
+                        Return True
+                    End Function)
+        If decCash < 0 Then
+            strErrorMessage = "Nie znaleziono rachunku " & strAccount
+        Else
+            dAmount = decCash
+        End If
+    End Sub
+
+    ''' <summary>The held (acc110) or locked (acc120) amount of a security by name, on all accounts.</summary>
+    Private Function fPositionAmount(ByVal strName As String, ByVal blnLocked As Boolean) As Integer
+        Return fOnUiThread(Function()
+                               Dim intIndex As Integer = _Securities.pIndexByName(strName)
+                               Dim strIsin As String = If(intIndex >= 0, _Securities(intIndex).ISIN.ToUpper, "")
+                               Dim intAmount As Integer = 0
+                               For Each Statement As nol_wrapper.clsNolWrapper.clsStatement In _arAccountData
+                                   For Each Position As nol_wrapper.clsNolWrapper.clsPos In Statement.ptrPos
+                                       If Position.ticker.Isin.ToUpper = strIsin OrElse Position.ticker.Name.ToUpper.Trim = strName.ToUpper.Trim Then
+                                           intAmount += If(blnLocked, Position.acc120, Position.acc110)
+                                       End If
+                                   Next
+                               Next
+                               Return intAmount
+                           End Function)
+    End Function
+
+    Private Sub fRemoteSecuritiesAmount(ByVal strName As String, ByRef intAmount As Integer, ByRef strErrorMessage As String) Handles _RemoteBTPRO.evtSecuritiesAmount
+        intAmount = fPositionAmount(strName, False)
+    End Sub
+
+    Private Sub fRemoteSecuritiesLockedAmount(ByVal strName As String, ByRef intLockedAmount As Integer, ByRef strErrorMessage As String) Handles _RemoteBTPRO.evtSecuritiesLockedAmount
+        intLockedAmount = fPositionAmount(strName, True)
+    End Sub
+
+    Private Sub fRemoteSecuritiesList(ByRef strSecuritiesList() As String) Handles _RemoteBTPRO.evtGetSecuritiesList
+        strSecuritiesList = fOnUiThread(Function()
+                                            Dim arList As New ArrayList
+                                            fGetSecuritiesList(arList)
+                                            Return arList.Cast(Of String).ToArray
+                                        End Function)
+    End Sub
+
+    ''' <summary>
+    ''' One Object() of 20 plain values per active order, in ZlecenieCOM's constructor order.
+    ''' </summary>
+    Private Sub fRemoteOrdersActiveList(ByRef arOrdersActiveList() As Object) Handles _RemoteBTPRO.evtGetOrdersActiveList
+        arOrdersActiveList = fOnUiThread(Function()
+                                             Dim arList As New List(Of Object)
+                                             For Each Row As DataGridViewRow In dgvOrders.Rows
+                                                 Dim O As clsOrder = fFindActiveOrder(CLng(Row.Cells(enuDgvOrdersColumns.colID).Value))
+                                                 If O Is Nothing Then Continue For
+                                                 arList.Add(New Object() {O.ID.ToString, CInt(O.pOrderType), CInt(O.pDirection), O.pName, O.pAccount,
+                                                     O.pTransactionAmount, O.pTransactionAmountMin, O.pTransactionAmountDisplay, CDbl(O.pPriceLimit), CDbl(O.pPriceActivation),
+                                                     CInt(O.pTimeInForce), O.pDateTimeBegin, O.pDateTimeEnd, CInt(O.pTrailingStopAlgorithm), CDbl(O.pStopLossLevel),
+                                                     CDbl(O.pSLLimit), CDbl(O.pTakeProfitLevel), CDbl(O.pTPLimit), O.pPackageAmount, O.pTimeDelaySeconds})
+                                             Next
+                                             Return arList.ToArray
+                                         End Function)
+    End Sub
+
+    ''' <summary>{name, held, locked} per position of the accounts' statements.</summary>
+    Private Sub fRemoteOwnedSecuritiesList(ByRef arOwnedSecuritiesList() As Object) Handles _RemoteBTPRO.evtGetOwnedSecuritiesList
+        arOwnedSecuritiesList = fOnUiThread(Function()
+                                                Dim arList As New List(Of Object)
+                                                For Each Statement As nol_wrapper.clsNolWrapper.clsStatement In _arAccountData
+                                                    For Each Position As nol_wrapper.clsNolWrapper.clsPos In Statement.ptrPos
+                                                        Dim strName As String = Position.ticker.Name
+                                                        Dim intIndex As Integer = _Securities.pIndexByIsin(Position.ticker.Isin)
+                                                        If strName.Trim.Length = 0 AndAlso intIndex >= 0 Then strName = _Securities(intIndex).Name
+                                                        arList.Add(New Object() {strName, Position.acc110, Position.acc120})
+                                                    Next
+                                                Next
+                                                Return arList.ToArray
+                                            End Function)
     End Sub
 
 #End Region
