@@ -84,8 +84,8 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' One row per selected security, in the columns frmMain_Load adds: name, symbol, ISIN,
-    ''' group and the number of offers shown.
+    ''' One row per selected security, in the columns frmMain_Load adds: name, ISIN, group and
+    ''' the number of offers shown; then NOL3 is asked for their quotes.
     ''' </summary>
     Friend Sub fShowSecurities()
         dgvSecurities.Rows.Clear()

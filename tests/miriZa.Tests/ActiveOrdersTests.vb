@@ -59,4 +59,20 @@ Public Class ActiveOrdersTests
         Assert.False(IO.File.Exists(strFile))
         Assert.Null(fOnUi(Function() fFindRow(Form.dgvOrdersArchive, 0, strID)))
     End Sub
+
+    <Fact>
+    Public Sub ModifiedLimitOrderGetsItsNewPriceAtNol3()
+        Dim Form As frmMain = fMainWindow()
+        Dim strID As String = fPlaceLimit("PKOBP", 8, 10.25D)
+        fSelectOrder(strID)
+        Dim Window As frmNewOrder = fOnUi(Function()
+                                              Form.tsbOrderModify.PerformClick()
+                                              Return Application.OpenForms.OfType(Of frmNewOrder).Last
+                                          End Function)
+        fOnUi(Sub()
+                  Window.numPriceLimit.Value = 10.4D
+                  Window.btnOrderAccept.PerformClick()
+              End Sub)
+        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID)?.Cells(frmMain.enuDgvOrdersColumns.colPriceLimit).Value) = Format(10.4, "#0.00##")), "the new price is not shown")
+    End Sub
 End Class
