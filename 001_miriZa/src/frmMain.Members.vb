@@ -61,10 +61,7 @@ Partial Public Class frmMain
     ''' Adds the order's row to dgvOrders, or refreshes it when the order is listed already.
     ''' </summary>
     Friend Sub fAddOrderToList(ByVal Order As clsOrder)
-        Dim Row As DataGridViewRow = Nothing
-        For Each r As DataGridViewRow In dgvOrders.Rows
-            If CLng(r.Cells(enuDgvOrdersColumns.colID).Value) = Order.ID Then Row = r
-        Next
+        Dim Row As DataGridViewRow = fOrderRow(dgvOrders, Order.ID)
         If Row Is Nothing Then
             Row = dgvOrders.Rows(dgvOrders.Rows.Add())
             Row.Cells(enuDgvOrdersColumns.colIcon) = New DataGridViewImageCell
@@ -395,13 +392,17 @@ Partial Public Class frmMain
         fAddOrderToArchiveList(Order)
     End Sub
 
-    Private Sub fRemoveOrderRow(ByVal intID As Long) Handles _OrdersActive.evtRemoveOrderActive
-        For Each Row As DataGridViewRow In dgvOrders.Rows
-            If CLng(Row.Cells(enuDgvOrdersColumns.colID).Value) = intID Then
-                dgvOrders.Rows.Remove(Row)
-                Exit For
-            End If
+    ''' <summary>The row of dgvOrders or dgvOrdersArchive (ID in column 0) of the order, or Nothing.</summary>
+    Private Function fOrderRow(ByVal Grid As DataGridView, ByVal intID As Long) As DataGridViewRow
+        For Each Row As DataGridViewRow In Grid.Rows
+            If CLng(Row.Cells(0).Value) = intID Then Return Row
         Next
+        Return Nothing
+    End Function
+
+    Private Sub fRemoveOrderRow(ByVal intID As Long) Handles _OrdersActive.evtRemoveOrderActive
+        Dim Row As DataGridViewRow = fOrderRow(dgvOrders, intID)
+        If Row IsNot Nothing Then dgvOrders.Rows.Remove(Row)
     End Sub
 
     ''' <summary>
@@ -533,12 +534,10 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub fUpdateOrderConditionFlag(ByVal intID As Long, ByVal blnExecutionCondition As Boolean, ByVal blnCancelCondition As Boolean)
-        For Each Row As DataGridViewRow In dgvOrders.Rows
-            If CLng(Row.Cells(enuDgvOrdersColumns.colID).Value) = intID Then
-                Row.Cells(enuDgvOrdersColumns.colExecutionCondition).Value = If(blnExecutionCondition, clsTexts._frmMain_dgvOrdersActive_ExecCondition, "")
-                Row.Cells(enuDgvOrdersColumns.colCancelCondition).Value = If(blnCancelCondition, clsTexts._frmMain_dgvOrdersActive_CancelCondition, "")
-            End If
-        Next
+        Dim Row As DataGridViewRow = fOrderRow(dgvOrders, intID)
+        If Row Is Nothing Then Exit Sub
+        Row.Cells(enuDgvOrdersColumns.colExecutionCondition).Value = If(blnExecutionCondition, clsTexts._frmMain_dgvOrdersActive_ExecCondition, "")
+        Row.Cells(enuDgvOrdersColumns.colCancelCondition).Value = If(blnCancelCondition, clsTexts._frmMain_dgvOrdersActive_CancelCondition, "")
     End Sub
 
     ''' <summary>The watched securities' names.</summary>
@@ -651,12 +650,8 @@ Partial Public Class frmMain
         Dim strFile As String = clsConfig.strTransactionsArchivePath & "\" & intID.ToString & ".xml"
         If IO.File.Exists(strFile) Then IO.File.Delete(strFile)
         _OrdersArchive.fRemoveById(intID)
-        For Each Row As DataGridViewRow In dgvOrdersArchive.Rows
-            If CLng(Row.Cells(0).Value) = intID Then
-                dgvOrdersArchive.Rows.Remove(Row)
-                Exit For
-            End If
-        Next
+        Dim Row As DataGridViewRow = fOrderRow(dgvOrdersArchive, intID)
+        If Row IsNot Nothing Then dgvOrdersArchive.Rows.Remove(Row)
     End Sub
 
     Private Sub EditCancelConditionsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EditCancelConditionsToolStripMenuItem.Click

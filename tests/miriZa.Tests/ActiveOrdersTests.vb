@@ -22,11 +22,7 @@ Public Class ActiveOrdersTests
     Public Sub MetCancelConditionCancelsItsOrder()
         Dim Form As frmMain = fMainWindow()
         Dim strID As String = fPlaceLimit("PKOBP", 25, 11.25D)
-        fSelectOrder(strID)
-        Dim Window As frmNewOrder = fOnUi(Function()
-                                              Form.tsbOrderModify.PerformClick()
-                                              Return Application.OpenForms.OfType(Of frmNewOrder).Last
-                                          End Function)
+        Dim Window As frmNewOrder = fOpenModifyWindow(strID)
         Dim CancelConditions As New clsOrderConditions
         CancelConditions.fAdd(New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "PKOBP", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 40D))
         fOnUi(Sub()
@@ -64,11 +60,7 @@ Public Class ActiveOrdersTests
     Public Sub ModifiedLimitOrderGetsItsNewPriceAtNol3()
         Dim Form As frmMain = fMainWindow()
         Dim strID As String = fPlaceLimit("PKOBP", 8, 10.25D)
-        fSelectOrder(strID)
-        Dim Window As frmNewOrder = fOnUi(Function()
-                                              Form.tsbOrderModify.PerformClick()
-                                              Return Application.OpenForms.OfType(Of frmNewOrder).Last
-                                          End Function)
+        Dim Window As frmNewOrder = fOpenModifyWindow(strID)
         fOnUi(Sub()
                   Window.numPriceLimit.Value = 10.4D
                   Window.btnOrderAccept.PerformClick()

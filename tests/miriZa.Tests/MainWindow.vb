@@ -131,6 +131,16 @@ Friend Module UserSteps
         fOnUi(Sub() Form.dgvOrders.CurrentCell = fFindRow(Form.dgvOrders, 0, strID).Cells(3))
     End Sub
 
+    ''' <summary>Selects the order in dgvOrders and opens it in the order window to change it.</summary>
+    Friend Function fOpenModifyWindow(ByVal strID As String) As frmNewOrder
+        Dim Form As frmMain = fMainWindow()
+        fSelectOrder(strID)
+        Return fOnUi(Function()
+                         Form.tsbOrderModify.PerformClick()
+                         Return Application.OpenForms.OfType(Of frmNewOrder).Last
+                     End Function)
+    End Function
+
     Friend Sub fChooseOrderType(ByVal Window As frmNewOrder, ByVal OrderType As clsOrder.enuOrderType)
         For intIndex As Integer = 0 To Window.cmbOrderType.Items.Count - 1
             If CType(Window.cmbOrderType.Items(intIndex), clsComboBoxIconItem).pID = OrderType Then Window.cmbOrderType.SelectedIndex = intIndex
