@@ -306,7 +306,7 @@ Partial Public Class frmMain
         Next
     End Sub
 
-    Private Sub fEventLog(ByVal intLevel As Integer, ByVal strMessage As String) Handles _NolWrapper.evtEventLog
+    Friend Sub fEventLog(ByVal intLevel As Integer, ByVal strMessage As String) Handles _NolWrapper.evtEventLog
         _Logger.fAddToLog(CType(intLevel, clsLogger.enuMessageLogType), strMessage)
     End Sub
 
@@ -765,8 +765,16 @@ Partial Public Class frmMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' Logs a line's error itself: under Mono a timer whose Tick throws never fires again, so
+    ''' MyApplication's handler would keep the program but not the executor going.
+    ''' </summary>
     Private Sub tmrExecutor_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrExecutor.Tick
-        _OrderExecutor.fOrderExecute()
+        Try
+            _OrderExecutor.fOrderExecute()
+        Catch ex As Exception
+            fEventLog(clsLogger.enuMessageLogType.MSG_ERROR, ex.Message)
+        End Try
     End Sub
 
     Private Sub fOrderExecutor_evtOrderSend(ByVal Order As clsOrder, ByRef blnExecuted As Boolean) Handles _OrderExecutor.evtOrderSend

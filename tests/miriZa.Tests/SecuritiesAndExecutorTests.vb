@@ -40,4 +40,17 @@ Public Class SecuritiesAndExecutorTests
         Assert.Equal("", IO.File.ReadAllText(strOrders))
         fOnUi(Sub() Form.tsbExecutorStop.PerformClick())
     End Sub
+
+    <Fact>
+    Public Sub ExecutorLogsALineWhoseAmountIsNotANumberAndPlacesTheNextFile()
+        Dim Form As frmMain = fMainWindow()
+        Dim strOrders As String = IO.Path.Combine(fUseTempFolders(), "orders.txt")
+        fOnUi(Sub() Form.tsbExecutorStart.PerformClick())
+        IO.File.WriteAllText(strOrders, "00-22-000001;PKOBP;LIMIT;K;abc;45,00" & vbCrLf)
+        Assert.True(fWaitFor(Function() Form.rtfLog.Text.Contains("""abc""")), "the line's error is not logged")
+        IO.File.WriteAllText(strOrders, "00-22-000001;PKOBP;LIMIT;K;3;13,75" & vbCrLf)
+        Dim strLimit As String = Format(13.75, "#0.00##")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the executor stopped after the line")
+        fOnUi(Sub() Form.tsbExecutorStop.PerformClick())
+    End Sub
 End Class
