@@ -69,8 +69,7 @@ End Class
 
 ''' <summary>
 ''' Quote elements offered for a condition. The order here differs from the enum order, and
-''' SESSION_PHASE and UNKNOWN are not listed, so a list position is not the enum value; look
-''' items up by ID or name.
+''' UNKNOWN is not listed, so a list position is not the enum value; look items up by ID or name.
 ''' </summary>
 Friend Class clsConditionDependencyQuotesElements
     Inherits CollectionBase
@@ -84,6 +83,7 @@ Friend Class clsConditionDependencyQuotesElements
         Me.fAdd(New clsConditionDependencyQuotesElement(clsOrderCondition.enuQuotesElement.TRADING_VALUE, "Wartość obrotu"))
         Me.fAdd(New clsConditionDependencyQuotesElement(clsOrderCondition.enuQuotesElement.TRADING_VOLUME, "Wolumen obrotu"))
         Me.fAdd(New clsConditionDependencyQuotesElement(clsOrderCondition.enuQuotesElement.LOP, "LOP"))
+        Me.fAdd(New clsConditionDependencyQuotesElement(clsOrderCondition.enuQuotesElement.SESSION_PHASE, "Status sesji"))
     End Sub
 
     Friend Function fAdd(ByVal Item As clsConditionDependencyQuotesElement) As Integer
@@ -100,7 +100,7 @@ Friend Class clsConditionDependencyQuotesElements
     End Property
 
     ''' <summary>
-    ''' Returns Nothing when the element is absent, as for SESSION_PHASE.
+    ''' Returns Nothing when the element is absent, as for UNKNOWN.
     ''' </summary>
     Friend ReadOnly Property pItemById(ByVal intID As clsOrderCondition.enuQuotesElement) As clsConditionDependencyQuotesElement
         Get

@@ -34,11 +34,14 @@ Friend Class clsOrders
 
         'Controllo se esiste un ordine con security uguale a quella ricevuta
         While intI < List.Count
-            ' An order on the quoted security only gets the new price; its other conditions are
-            ' checked against this quote only for orders on other securities.
+            ' An order on the quoted security gets the new price, which the program's own types act
+            ' on (and may end, leaving the list); a broker order held there, and any order on another
+            ' security, has its conditions checked against this quote.
+            Dim blnCheckConditions As Boolean = strSecurity <> pItem(intI).pName.ToUpper.Trim OrElse pItem(intI).pOrderType < 100
             If strSecurity = pItem(intI).pName.ToUpper.Trim Then
                 pItem(intI).fPriceChanged(CDec(RecentInfo.ValoLT))
-            Else
+            End If
+            If blnCheckConditions Then
                 Dim blnDeleted As Boolean = False
 
                 'Controllo se soddisfatti gli elementi delle condizioni di invio dell'ordine che non dipendono dal prezzo

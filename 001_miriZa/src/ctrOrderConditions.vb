@@ -178,18 +178,19 @@ Friend Class ctrOrderConditions
         Dim boolParamsOk As Boolean = True
 
         Dim objDependencyTypes As New clsConditionDependencyTypes
+        Dim objQuotesElements As New clsConditionDependencyQuotesElements
 
         Dim intRowIndex As Integer = 0
         ' The loop does not stop at the first failure. Each failing row shows its own message box
         ' and marks its own field.
         For intRowIndex = 0 To objConditionRows.Count - 1
+            Dim QuotesElementID As clsOrderCondition.enuQuotesElement = objQuotesElements.pItemByName(objConditionRows(intRowIndex).pQuotesElement.Text).ID
             Select Case objDependencyTypes(objConditionRows(intRowIndex).pType.SelectedIndex).ID
                 Case clsOrderCondition.enuConditionDependency.SECURITY
                     ' A TIME row has its element disabled and cleared by the quotes handler, so an
-                    ' empty element is accepted only in that case. SelectedIndex + 1 turns the
-                    ' list position into an enuQuotesElement value, which relies on the list
-                    ' following the enum order from 1.
-                    If objConditionRows(intRowIndex).pElement.SelectedIndex = -1 AndAlso objConditionRows(intRowIndex).pQuotesElement.SelectedIndex + 1 <> clsOrderCondition.enuQuotesElement.TIME Then
+                    ' empty element is accepted only in that case. The quotes element is told by
+                    ' the chosen item's ID, as the list does not follow the enum order.
+                    If objConditionRows(intRowIndex).pElement.SelectedIndex = -1 AndAlso QuotesElementID <> clsOrderCondition.enuQuotesElement.TIME Then
                         boolParamsOk = False
                         objConditionRows(intRowIndex).pElementError = True
                         ' Refresh runs before the modal box so the red frame from Paint is already
@@ -206,7 +207,7 @@ Friend Class ctrOrderConditions
                         objConditionRows(intRowIndex).pOperatorError = True
                         Me.Refresh()
                         MessageBox.Show("Wybierz operator z listy.", clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Stop)
-                    ElseIf objConditionRows(intRowIndex).pQuotesElement.SelectedIndex + 1 = clsOrderCondition.enuQuotesElement.LOP Then
+                    ElseIf QuotesElementID = clsOrderCondition.enuQuotesElement.SESSION_PHASE Then
                         ' For a session status, only a selected phase is valid, because the
                         ' operator is already fixed to "=".
                         If objConditionRows(intRowIndex).pValue.SelectedIndex = -1 Then
@@ -215,7 +216,7 @@ Friend Class ctrOrderConditions
                             Me.Refresh()
                             MessageBox.Show("Wybierz status sesji.", clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Stop)
                         End If
-                    ElseIf objConditionRows(intRowIndex).pQuotesElement.SelectedIndex + 1 = clsOrderCondition.enuQuotesElement.TIME Then
+                    ElseIf QuotesElementID = clsOrderCondition.enuQuotesElement.TIME Then
                         ' This accepts hours 0–23 and minutes and seconds 0–59, each with one or
                         ' two digits, and an optional seconds part. So "9:5", "09:05" and
                         ' "23:59:59" pass, while "24:00" and "12" fail.
@@ -305,6 +306,10 @@ Friend Class ctrOrderConditions
                                 ' which is the time of day in 100 ns units. For example, 09:30
                                 ' gives 9 × 36,000,000,000 + 30 × 600,000,000 = 342,000,000,000.
                                 dblValue = dtTime.Ticks
+                            Case clsOrderCondition.enuQuotesElement.SESSION_PHASE
+                                ' The chosen phase's number, which fCheckCondition compares with
+                                ' the quote's Phase.
+                                dblValue = (New clsTradingSessionPhases)(colControls(intRowIndex).pValue.SelectedIndex).ID
                             Case Else
                                 If IsNumeric(colControls(intRowIndex).pValue.Text) Then _
                                     dblValue = CDec(colControls(intRowIndex).pValue.Text)
@@ -366,6 +371,8 @@ Friend Class ctrOrderConditions
                                 ' This reverses the tick encoding used in fGetConditions.
                                 ' 342,000,000,000 ticks formats back to "09:30:00".
                                 colControls(intRowIndex).pValue.Text = Format(New DateTime(System.Convert.ToInt64(colConditions(intRowIndex).Value)), "HH:mm:ss")
+                            Case clsOrderCondition.enuQuotesElement.SESSION_PHASE
+                                colControls(intRowIndex).pValue.SelectedIndex = (New clsTradingSessionPhases).fIndexOf(CInt(colConditions(intRowIndex).Value))
                             Case Else
                                 colControls(intRowIndex).pValue.Text = colConditions(intRowIndex).Value
                         End Select
@@ -1206,13 +1213,13 @@ Friend Class ctrOrderConditions
         End Sub
 
         ''' <summary>
-        ''' Changing the element only adjusts whether the session-status quotes element is offered.
+        ''' Changing the element only adjusts whether LOP (open interest) is offered.
         ''' Other fields keep their values.
         ''' </summary>
         Private Sub cmbElement_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _Element.SelectedIndexChanged
             _ElementError = False
 
-            ' The session-status item is found by its ID and then matched by name in the quotes
+            ' The LOP item is found by its ID and then matched by name in the quotes
             ' list, because the list holds names only.
             Dim objQuotesElement As clsConditionDependencyQuotesElement = New clsConditionDependencyQuotesElements().pItemById(clsOrderCondition.enuQuotesElement.LOP)
             Dim lopIndex As Integer
@@ -1227,7 +1234,7 @@ Friend Class ctrOrderConditions
                     ' it stays Nothing and is treated like a non-stock security.
                     RaiseEvent evtGetSecurityInfo(_Element.Text.ToUpper.Trim, objSecurity)
 
-                    ' The session-status quotes element is removed for stock securities and
+                    ' LOP is removed for stock securities and
                     ' offered again for any other or unknown security. lopIndex = -1 keeps it from
                     ' being removed or added twice.
                     If Not IsNothing(objSecurity) AndAlso objSecurity.Group = clsSecuritiesSelectionGroup.enuSecuritiesGroups.STOCK Then
@@ -1255,7 +1262,9 @@ Friend Class ctrOrderConditions
             ' type list following enuConditionDependency order.
             If _Type.SelectedIndex = clsOrderCondition.enuConditionDependency.SECURITY Then
 
-                If _QuotesElement.SelectedIndex + 1 = clsOrderCondition.enuQuotesElement.LOP Then
+                ' The list does not follow the enum order, so the chosen item is told by its ID.
+                Dim QuotesElementID As clsOrderCondition.enuQuotesElement = New clsConditionDependencyQuotesElements().pItemByName(_QuotesElement.Text).ID
+                If QuotesElementID = clsOrderCondition.enuQuotesElement.SESSION_PHASE Then
                     _Element.Enabled = True
                     ' The remembered element index is restored only once and then reset, so a
                     ' later TIME choice saves a fresh one.
@@ -1276,7 +1285,7 @@ Friend Class ctrOrderConditions
                         _Value.Items.Add(_colTradingSessionPhases(intIndex).Name)
                     Next
 
-                ElseIf _QuotesElement.SelectedIndex + 1 = clsOrderCondition.enuQuotesElement.TIME Then
+                ElseIf QuotesElementID = clsOrderCondition.enuQuotesElement.TIME Then
                     _Element.Enabled = False
                     ' TIME does not depend on a security, so the current element is remembered and
                     ' cleared. Choosing any other quotes element restores it.

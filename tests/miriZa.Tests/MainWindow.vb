@@ -147,6 +147,20 @@ Friend Module UserSteps
         Next
     End Sub
 
+    ''' <summary>
+    ''' Fills the first activation condition row as a user does: a security's quote element, then
+    ''' the operator (unless fixed) and the value, typed or picked from the value's list.
+    ''' </summary>
+    Friend Sub fChooseExecutionCondition(ByVal Window As frmNewOrder, ByVal strSecurity As String, ByVal strQuotesElement As String, ByVal strOperator As String, ByVal strValue As String)
+        Dim Row As Control.ControlCollection = Window.ctrOrderConditionsControl.Controls
+        CType(Row("cmbActivationType0"), ComboBox).SelectedIndex = clsOrderCondition.enuConditionDependency.SECURITY
+        CType(Row("cmbActivationElement0"), ComboBox).SelectedItem = strSecurity
+        CType(Row("cmbActivationQuotesElement0"), ComboBox).SelectedItem = strQuotesElement
+        If strOperator IsNot Nothing Then CType(Row("cmbActivationOperator0"), ComboBox).SelectedItem = strOperator
+        Dim Value As ComboBox = CType(Row("cmbActivationValue0"), ComboBox)
+        If Value.DropDownStyle = ComboBoxStyle.DropDownList Then Value.SelectedItem = strValue Else Value.Text = strValue
+    End Sub
+
     ''' <summary>The row of dgvOrders (or the archive grid) whose cell in the column holds the text.</summary>
     Friend Function fFindRow(ByVal Grid As DataGridView, ByVal intColumn As Integer, ByVal strText As String) As DataGridViewRow
         For Each Row As DataGridViewRow In Grid.Rows

@@ -83,6 +83,65 @@ Public Class OrderConditionTests
     End Sub
 
     <Fact>
+    Public Sub OrderHeldOnItsOwnSecurityGoesOutOnThatSecuritysQuote()
+        Dim Form As frmMain = fMainWindow()
+        Dim Window As frmNewOrder = fOpenOrderWindow("PKOBP")
+        fOnUi(Sub()
+                  fChooseOrderType(Window, clsOrder.enuOrderType.LIMIT)
+                  Window.numSecurityAmount.Value = 10
+                  Window.numPriceLimit.Value = 12.5D
+                  fChooseExecutionCondition(Window, "PKOBP", "Kurs", ">", "46")
+                  Window.btnBuy.PerformClick()
+              End Sub)
+        Dim strLimit As String = Format(12.5, "#0.00##")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the held order is not listed")
+        Dim strWaitingID As String = fOnUi(Function() CStr(fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit).Cells(0).Value))
+
+        fAppendQuote("PKOBP;46.00;100;1;46.20;100;1;46.10;10;;;;;5")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, 0, strWaitingID) Is Nothing), "the security's own quote did not send the order")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "NOL3's order is not listed")
+    End Sub
+
+    <Fact>
+    Public Sub ConditionRowsSaveTheChosenQuoteElementAndASessionPhaseAsItsNumber()
+        Dim Window As frmNewOrder = fOpenOrderWindow("KGHM")
+        Dim Condition As clsOrderCondition = fOnUi(Function()
+                                                       fChooseExecutionCondition(Window, "KGHM", "Wartość obrotu", ">", "1000")
+                                                       Return Window.ctrOrderConditionsControl.fGetExecutionCondition()(0)
+                                                   End Function)
+        Assert.Equal(clsOrderCondition.enuQuotesElement.TRADING_VALUE, Condition.QuotesElement)
+        Assert.Equal(">", Condition.ComparisionOperator)
+        Assert.Equal(1000D, Condition.Value)
+
+        Condition = fOnUi(Function()
+                              fChooseExecutionCondition(Window, "KGHM", "Status sesji", Nothing, "Notowania ciągłe")
+                              Return Window.ctrOrderConditionsControl.fGetExecutionCondition()(0)
+                          End Function)
+        Assert.Equal(clsOrderCondition.enuQuotesElement.SESSION_PHASE, Condition.QuotesElement)
+        Assert.Equal("=", Condition.ComparisionOperator)
+        Dim Conditions As New clsOrderConditions
+        Conditions.fAdd(New clsOrderCondition(Condition.Type, Condition.Name, Condition.QuotesElement, Condition.ComparisionOperator, Condition.Value))
+        Dim objQuote As New clsNolWrapper.clsRecentInfo
+        objQuote.ticker.Name = "KGHM"
+        objQuote.BitMask = 16384
+        objQuote.Phase = "2"
+        Assert.False(Conditions.fCheckCondition(objQuote))
+        objQuote.Phase = "3"
+        Assert.True(Conditions.fCheckCondition(objQuote))
+
+        ' The saved condition shows again in a new order window.
+        Dim Reopened As frmNewOrder = fOpenOrderWindow("KGHM")
+        Assert.Equal("Notowania ciągłe", fOnUi(Function()
+                                                   Reopened.ctrOrderConditionsControl.fSetAllConditions(Conditions, New clsOrderConditions)
+                                                   Return CStr(CType(Reopened.ctrOrderConditionsControl.Controls("cmbActivationValue0"), ComboBox).SelectedItem)
+                                               End Function))
+        fOnUi(Sub()
+                  Window.Close()
+                  Reopened.Close()
+              End Sub)
+    End Sub
+
+    <Fact>
     Public Sub OrderCheckRefusesAnEmptyAmount()
         Dim Window As frmNewOrder = fOpenOrderWindow("PKOBP")
         Dim OrderParams As New IRemoteBTPRO.IRemoteBTPRO.clsOrderParams
