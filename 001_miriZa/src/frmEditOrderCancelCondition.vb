@@ -48,9 +48,9 @@ Friend Class frmEditOrderCancelCondition
             Dim CancelCondition As clsOrderCancelCondition = _OrderCancelConditions(intIndex)
             For intCondition As Integer = 0 To CancelCondition.Conditions.Count - 1
                 Dim Condition As clsOrderCondition = CancelCondition.Conditions(intCondition)
-                dgvConditions.Rows.Add(CancelCondition.IDOrder, DependencyTypes.pItemById(Condition.Type).Name,
+                dgvConditions.Rows(dgvConditions.Rows.Add(CancelCondition.IDOrder, DependencyTypes.pItemById(Condition.Type).Name,
                                        String.Format("{0} {1} {2}", Condition.NameDisplayed, Condition.ComparisionOperator, Condition.Value),
-                                       If(CancelCondition.OrderNotFound, "Nie znaleziono zlecenia", CancelCondition.State.ToString))
+                                       If(CancelCondition.OrderNotFound, "Nie znaleziono zlecenia", CancelCondition.State.ToString))).Tag = Condition
             Next
         Next
     End Sub
@@ -68,12 +68,19 @@ Friend Class frmEditOrderCancelCondition
     End Sub
 
     ''' <summary>
-    ''' Opens frmCancelCondition on the row's order; OK stores that order's conditions again.
+    ''' Opens frmCancelCondition on the row's condition; OK changes it in place and stores that
+    ''' order's conditions again.
     ''' </summary>
     Private Sub dgvConditions_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvConditions.CellDoubleClick
         If e.RowIndex < 0 Then Exit Sub
         Dim CancelCondition As clsOrderCancelCondition = _OrderCancelConditions.pItemByID(CLng(dgvConditions.Rows(e.RowIndex).Cells(0).Value))
-        Dim Form As New frmCancelCondition(CancelCondition.Conditions, CancelCondition.IDOrder)
+        ' The dialog edits the condition of its collection that carries the order's ID, so it gets
+        ' the row's condition alone, marked with that ID.
+        Dim Condition As clsOrderCondition = CType(dgvConditions.Rows(e.RowIndex).Tag, clsOrderCondition)
+        Condition.IDOrder = CancelCondition.IDOrder
+        Dim RowCondition As New clsOrderConditions
+        RowCondition.fAdd(Condition)
+        Dim Form As New frmCancelCondition(RowCondition, CancelCondition.IDOrder)
         AddHandler Form.evtGetSecuritiesList, Sub(ByRef arList As ArrayList) RaiseEvent evtGetSecuritiesList(arList)
         AddHandler Form.evtGetActiveOrdersList, Sub(ByRef arList As ArrayList, ByVal intMyID As Long) RaiseEvent evtGetActiveOrdersList(arList, intMyID)
         If Form.ShowDialog(Me) = DialogResult.OK Then

@@ -42,6 +42,44 @@ Public Class ActiveOrdersTests
     End Sub
 
     <Fact>
+    Public Sub CancelConditionChangedFromTheListStaysOneAndFiresAtItsNewLevel()
+        Dim Form As frmMain = fMainWindow()
+        Dim strID As String = fPlaceLimit("KGHM", 10, 120D)
+        Dim Window As frmNewOrder = fOpenModifyWindow(strID)
+        Dim CancelConditions As New clsOrderConditions
+        CancelConditions.fAdd(New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 146D))
+        fOnUi(Sub()
+                  Window.ctrOrderConditionsControl.fSetAllConditions(New clsOrderConditions, CancelConditions)
+                  Window.btnOrderAccept.PerformClick()
+              End Sub)
+        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID)?.Cells(frmMain.enuDgvOrdersColumns.colCancelCondition).Value) = clsTexts._frmMain_dgvOrdersActive_CancelCondition), "the cancel condition is not shown")
+
+        fOnUiLater(Sub() Form.EditCancelConditionsToolStripMenuItem.PerformClick())
+        Assert.True(fWaitFor(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).Any), "the list did not open")
+        Dim List As frmEditOrderCancelCondition = fOnUi(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).First)
+        Dim intRow As Integer = fOnUi(Function() fFindRow(List.dgvConditions, 0, strID).Index)
+        fOnUiLater(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(List.dgvConditions, {New DataGridViewCellEventArgs(2, intRow)}))
+        Assert.True(fWaitFor(Function() Application.OpenForms.OfType(Of frmCancelCondition).Any), "the condition did not open")
+        fOnUi(Sub()
+                  Dim Dialog As frmCancelCondition = Application.OpenForms.OfType(Of frmCancelCondition).First
+                  Assert.Equal("KGHM", Dialog.cmbCancelElement.Text)
+                  Assert.Equal("<", Dialog.cmbCancelOperator.Text)
+                  Assert.Equal("146", Dialog.cmbCancelValue.Text)
+                  Dialog.cmbCancelValue.Text = "145"
+                  Dialog.btnOK.PerformClick()
+              End Sub)
+        Assert.True(fWaitFor(Function() Not Application.OpenForms.OfType(Of frmCancelCondition).Any))
+        Assert.Equal({"KGHM < 145"}, fOnUi(Function() List.dgvConditions.Rows.Cast(Of DataGridViewRow).Where(Function(Row) CStr(Row.Cells(0).Value) = strID).Select(Function(Row) CStr(Row.Cells(2).Value)).ToArray))
+        fOnUi(Sub() List.btnClose.PerformClick())
+
+        fAppendQuote("KGHM;145.40;100;1;145.60;100;1;145.50;10;;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(145.5, "#0.00##")))
+        Assert.NotNull(fOnUi(Function() fFindRow(Form.dgvOrders, 0, strID)))
+        fAppendQuote("KGHM;144.80;100;1;145.00;100;1;144.90;10;;;;;5")
+        Assert.True(fWaitFor(Function() fArchiveState(Form, strID) = clsTexts._frmMain_OrdersArchiveStatusCancelled), "the changed condition did not cancel the order")
+    End Sub
+
+    <Fact>
     Public Sub DeletingAnArchivedOrderRemovesItsFileAndRow()
         Dim Form As frmMain = fMainWindow()
         Dim strID As String = fPlaceLimit("PKOBP", 5, 10.75D)
