@@ -14,6 +14,11 @@
  * After Initialize the quote lines are replayed on the library's own thread, and lines appended
  * while it runs are delivered too. Orders are checked, answered at once and then filled against
  * the quotes; fills change the account's cash and position.
+ * A file named "closed" in the data folder stands for NOL3 being closed: when it appears, the
+ * connection drops and the status callback reports -4 once; while it is there, Initialize answers
+ * -4 and GetTickers -34, and, as whenever the library is not connected, NewOrder and
+ * AddToFilter/RemFromFilter answer -4 (Sync Socket not connected) and SetOnlineCallback -22 (Lib
+ * is not inicialized). Once it is gone, Initialize connects as at the start.
  * Mask bits 4 (time), 8/16/32/64 (open/high/low/close) and 32768 (status) are a guess: the
  * program reads none of them by number. Offers carry side 1 for bids and 2 for asks.
  */
@@ -343,6 +348,22 @@ static void dispatch(int gen)
     pthread_mutex_unlock(&mtx);
 }
 
+static int isClosed(void)
+{
+    char path[1024];
+    return access(dataPath("closed", path, sizeof path), F_OK) == 0;
+}
+
+/* the connection ends: the feed stops, nothing is subscribed (under the lock) */
+static void drop(void)
+{
+    connected = 0;
+    generation++;
+    onlineCb = NULL;
+    nqueue = 0;
+    for (int i = 0; i < ninstr; i++) instr[i].subscribed = instr[i].snapshot = 0;
+}
+
 static void *feed(void *arg)
 {
     int gen = (int)(long)arg;
@@ -357,6 +378,12 @@ static void *feed(void *arg)
     for (;;) {
         pthread_mutex_lock(&mtx);
         if (gen != generation) { pthread_mutex_unlock(&mtx); break; }
+        if (isClosed()) {
+            drop();
+            pthread_mutex_unlock(&mtx);
+            if (sc) sc(-4);
+            break;
+        }
         int got = fp && fgets(line, sizeof line, fp) != NULL;
         if (got) quoteLine(line);
         for (int i = 0; i < ninstr; i++) {
@@ -385,6 +412,7 @@ EXPORT int Initialize(AccountCb account, OutlookCb outlook, OrderCb order, Statu
     (void)outlook;
     pthread_mutex_lock(&mtx);
     if (!loaded) load();
+    if (isClosed()) { pthread_mutex_unlock(&mtx); return -4; }
     accountCb = account;
     orderCb = order;
     statusCb = status;
@@ -399,11 +427,7 @@ EXPORT int Initialize(AccountCb account, OutlookCb outlook, OrderCb order, Statu
 EXPORT void Shutdown(void)
 {
     pthread_mutex_lock(&mtx);
-    connected = 0;
-    generation++;
-    onlineCb = NULL;
-    nqueue = 0;
-    for (int i = 0; i < ninstr; i++) instr[i].subscribed = instr[i].snapshot = 0;
+    drop();
     pthread_mutex_unlock(&mtx);
 }
 
@@ -422,6 +446,7 @@ static int filter(const char *tickers, int isName, int on)
     int n = 0;
     copy(buf, sizeof buf, tickers);
     pthread_mutex_lock(&mtx);
+    if (!connected) { pthread_mutex_unlock(&mtx); return -4; }
     for (char *s = strtok(buf, ";, "); s; s = strtok(NULL, ";, ")) {
         Instrument *in = isName ? findInstr(NULL, s) : findInstr(s, NULL);
         if (!in) continue;
@@ -451,6 +476,7 @@ EXPORT int GetTickers(int typeOfList, const NolTicker *f, NolTickers *out)
     int n = 0;
     pthread_mutex_lock(&mtx);
     if (!loaded) load();
+    if (isClosed()) { pthread_mutex_unlock(&mtx); return -34; }
     for (int i = 0; i < ninstr; i++) {
         const NolTicker *t = &instr[i].t;
         int ok = typeOfList == 0 || !f ||

@@ -161,6 +161,7 @@ Partial Public Class frmMain
 
     Private Sub fShowBlinkingMessage(ByVal strMessage As String)
         tslMessage.Text = strMessage
+        tslMessage.Visible = True
         tslMessage.ForeColor = Color.Red
         tmrBlink.Interval = 500
         tmrBlink.Start()
@@ -168,6 +169,7 @@ Partial Public Class frmMain
 
     Private Sub fHideBlinkingMessage()
         tmrBlink.Stop()
+        tslMessage.Visible = False
         tslMessage.Text = ""
     End Sub
 
@@ -196,8 +198,11 @@ Partial Public Class frmMain
         fNOLConnection()
     End Sub
 
+    ''' <summary>
+    ''' The program's own view decides: a lost connection (-4) leaves the wrapper's flag set.
+    ''' </summary>
     Private Sub tmrReconnect_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrReconnect.Tick
-        If _NolWrapper.fIsOnline Then
+        If _blnIsOnline Then
             tmrReconnect.Stop()
         Else
             fNOLConnection()

@@ -72,10 +72,10 @@ Friend Module MainWindow
     End Sub
 
     ''' <summary>
-    ''' Polls the condition on the UI thread until it holds or ten seconds pass.
+    ''' Polls the condition on the UI thread until it holds or the seconds (ten unless given) pass.
     ''' </summary>
-    Friend Function fWaitFor(ByVal Condition As Func(Of Boolean)) As Boolean
-        Dim dtUntil As Date = Date.Now.AddSeconds(10)
+    Friend Function fWaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal intSeconds As Integer = 10) As Boolean
+        Dim dtUntil As Date = Date.Now.AddSeconds(intSeconds)
         While Date.Now < dtUntil
             If fOnUi(Condition) Then Return True
             Thread.Sleep(50)
