@@ -215,7 +215,7 @@ Public Class MiriZaCOM
 
         objZlecenia = objServer.fGetOrdersActiveList()
 
-        ReDim objReturn(objZlecenia.Count)
+        ReDim objReturn(objZlecenia.Count - 1)
 
         For intIdx As Integer = 0 To objZlecenia.Count - 1
             ' The argument order must match the ZlecenieCOM constructor exactly. A shift in the
@@ -257,7 +257,7 @@ Public Class MiriZaCOM
 
         objPapiery = objServer.fGetOwnedSecuritiesList()
 
-        ReDim objReturn(objPapiery.Count)
+        ReDim objReturn(objPapiery.Count - 1)
 
         For intIdx As Integer = 0 To objPapiery.Count - 1
             objReturn(intIdx) = New PosiadanePapieryWart(objPapiery(intIdx)(0), objPapiery(intIdx)(1), objPapiery(intIdx)(2))

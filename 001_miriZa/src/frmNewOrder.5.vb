@@ -134,12 +134,12 @@ Partial Friend Class frmNewOrder
                 objNewOrder.pDateTimeEnd = objOrderParams.DateTimeEnd
 
                 ' VB Case blocks do not fall through, so PKC, PCR and PCRO take no type-specific
-                ' fields here and only LIMIT copies PriceLimit.
+                ' fields here; LIMIT and PEG copy PriceLimit.
                 Select Case objNewOrder.pOrderType
                     Case clsOrder.enuOrderType.PKC
                     Case clsOrder.enuOrderType.PCR
                     Case clsOrder.enuOrderType.PCRO
-                    Case clsOrder.enuOrderType.LIMIT
+                    Case clsOrder.enuOrderType.LIMIT, clsOrder.enuOrderType.PEG
                         objNewOrder.pPriceLimit = objOrderParams.PriceLimit
 
                     Case clsOrder.enuOrderType.STOP_LIMIT

@@ -21,12 +21,12 @@ Module Program
         ' The order shows among the active ones once NOL3 has reported it.
         Dim Placed As ZlecenieCOM = Nothing
         For intTry As Integer = 1 To 50
-            Placed = Link.ListaAktywnychZlecen().FirstOrDefault(Function(Order) Order IsNot Nothing AndAlso Order.Nazwa = strName AndAlso Order.Cena = dblLimit)
+            Placed = Link.ListaAktywnychZlecen().FirstOrDefault(Function(Order) Order.Nazwa = strName AndAlso Order.Cena = dblLimit)
             If Placed IsNot Nothing Then Exit For
             Threading.Thread.Sleep(100)
         Next
         For Each Order As ZlecenieCOM In Link.ListaAktywnychZlecen()
-            If Order IsNot Nothing Then Console.WriteLine("Active: " & Order.ID & " " & Order.Nazwa & " " & Order.TypZlecenia.ToString & " " & Order.Ilosc & " @ " & Order.Cena)
+            Console.WriteLine("Active: " & Order.ID & " " & Order.Nazwa & " " & Order.TypZlecenia.ToString & " " & Order.Ilosc & " @ " & Order.Cena)
         Next
         If Placed Is Nothing Then
             Console.WriteLine("The order is not among the active ones.")
