@@ -22,14 +22,7 @@ Public Class ActiveOrdersTests
     Public Sub MetCancelConditionCancelsItsOrder()
         Dim Form As frmMain = fMainWindow()
         Dim strID As String = fPlaceLimit("PKOBP", 25, 11.25D)
-        Dim Window As frmNewOrder = fOpenModifyWindow(strID)
-        Dim CancelConditions As New clsOrderConditions
-        CancelConditions.fAdd(New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "PKOBP", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 40D))
-        fOnUi(Sub()
-                  Window.ctrOrderConditionsControl.fSetAllConditions(New clsOrderConditions, CancelConditions)
-                  Window.btnOrderAccept.PerformClick()
-              End Sub)
-        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID)?.Cells(frmMain.enuDgvOrdersColumns.colCancelCondition).Value) = clsTexts._frmMain_dgvOrdersActive_CancelCondition), "the cancel condition is not shown")
+        fSetCancelCondition(strID, New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "PKOBP", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 40D))
         Assert.True(IO.File.Exists(IO.Path.Combine(clsConfig.strOrderCancelConditionsPath, strID & ".xml")))
 
         fAppendQuote("PKOBP;40.00;100;1;40.10;100;1;40.05;10;;;;;5")
@@ -45,14 +38,7 @@ Public Class ActiveOrdersTests
     Public Sub CancelConditionChangedFromTheListStaysOneAndFiresAtItsNewLevel()
         Dim Form As frmMain = fMainWindow()
         Dim strID As String = fPlaceLimit("KGHM", 10, 120D)
-        Dim Window As frmNewOrder = fOpenModifyWindow(strID)
-        Dim CancelConditions As New clsOrderConditions
-        CancelConditions.fAdd(New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 146D))
-        fOnUi(Sub()
-                  Window.ctrOrderConditionsControl.fSetAllConditions(New clsOrderConditions, CancelConditions)
-                  Window.btnOrderAccept.PerformClick()
-              End Sub)
-        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID)?.Cells(frmMain.enuDgvOrdersColumns.colCancelCondition).Value) = clsTexts._frmMain_dgvOrdersActive_CancelCondition), "the cancel condition is not shown")
+        fSetCancelCondition(strID, New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 146D))
 
         fOnUiLater(Sub() Form.EditCancelConditionsToolStripMenuItem.PerformClick())
         Assert.True(fWaitFor(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).Any), "the list did not open")

@@ -141,6 +141,21 @@ Friend Module UserSteps
                      End Function)
     End Function
 
+    ''' <summary>
+    ''' Sets the order's cancel condition in its modify window, as a user does; waits for its A flag.
+    ''' </summary>
+    Friend Sub fSetCancelCondition(ByVal strID As String, ByVal Condition As clsOrderCondition)
+        Dim Form As frmMain = fMainWindow()
+        Dim Window As frmNewOrder = fOpenModifyWindow(strID)
+        Dim CancelConditions As New clsOrderConditions
+        CancelConditions.fAdd(Condition)
+        fOnUi(Sub()
+                  Window.ctrOrderConditionsControl.fSetAllConditions(New clsOrderConditions, CancelConditions)
+                  Window.btnOrderAccept.PerformClick()
+              End Sub)
+        Assert.True(fWaitFor(Function() CStr(fFindRow(Form.dgvOrders, 0, strID)?.Cells(frmMain.enuDgvOrdersColumns.colCancelCondition).Value) = clsTexts._frmMain_dgvOrdersActive_CancelCondition), "the cancel condition is not shown")
+    End Sub
+
     Friend Sub fChooseOrderType(ByVal Window As frmNewOrder, ByVal OrderType As clsOrder.enuOrderType)
         For intIndex As Integer = 0 To Window.cmbOrderType.Items.Count - 1
             If CType(Window.cmbOrderType.Items(intIndex), clsComboBoxIconItem).pID = OrderType Then Window.cmbOrderType.SelectedIndex = intIndex
