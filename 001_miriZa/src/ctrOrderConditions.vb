@@ -1219,8 +1219,8 @@ Friend Class ctrOrderConditions
         Private Sub cmbElement_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _Element.SelectedIndexChanged
             _ElementError = False
 
-            ' The LOP item is found by its ID and then matched by name in the quotes
-            ' list, because the list holds names only.
+            ' The LOP item is found by its ID and then matched by name in the quotes list,
+            ' because the list holds names only.
             Dim objQuotesElement As clsConditionDependencyQuotesElement = New clsConditionDependencyQuotesElements().pItemById(clsOrderCondition.enuQuotesElement.LOP)
             Dim lopIndex As Integer
 
@@ -1234,9 +1234,8 @@ Friend Class ctrOrderConditions
                     ' it stays Nothing and is treated like a non-stock security.
                     RaiseEvent evtGetSecurityInfo(_Element.Text.ToUpper.Trim, objSecurity)
 
-                    ' LOP is removed for stock securities and
-                    ' offered again for any other or unknown security. lopIndex = -1 keeps it from
-                    ' being removed or added twice.
+                    ' LOP is removed for stock securities and offered again for any other or
+                    ' unknown security. lopIndex = -1 keeps it from being removed or added twice.
                     If Not IsNothing(objSecurity) AndAlso objSecurity.Group = clsSecuritiesSelectionGroup.enuSecuritiesGroups.STOCK Then
                         If lopIndex <> -1 Then _QuotesElement.Items.RemoveAt(lopIndex)
                     Else
