@@ -132,7 +132,7 @@ Friend Class clsLastSettings
             objXML = New clsXML(_mstrXMLRootTag)
             ' The whole file is one Base64 string and must be decoded before it can be parsed as
             ' XML.
-            objXML.LoadXml(System.Text.Encoding.ASCII.GetString(System.Convert.FromBase64String(strConfigData)))
+            objXML.LoadXml(System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(strConfigData)))
 
             Dim objXMLRootElement As Xml.XmlElement
             Dim colXMLNodes As Xml.XmlNodeList = objXML.GetElementsByTagName(_mstrXMLRootTag)
@@ -205,9 +205,8 @@ Friend Class clsLastSettings
             objFileStream = New System.IO.FileStream(clsConfig.strLastSettingsFile, IO.FileMode.Create, IO.FileAccess.Write)
             objStreamWriter = New System.IO.StreamWriter(objFileStream)
             objStreamWriter.BaseStream.Seek(0, IO.SeekOrigin.Begin)
-            ' ASCII encoding turns every non-ASCII character into '?', so an account name with
-            ' Polish letters is saved and reloaded with those letters replaced.
-            objStreamWriter.Write(System.Convert.ToBase64String((System.Text.Encoding.ASCII.GetBytes(objXML.fToXMLString))))
+            ' UTF-8 keeps an account name with Polish letters, and reads older ASCII files alike.
+            objStreamWriter.Write(System.Convert.ToBase64String((System.Text.Encoding.UTF8.GetBytes(objXML.fToXMLString))))
             objStreamWriter.Close()
 
             objFileStream.Close()

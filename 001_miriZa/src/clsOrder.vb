@@ -268,8 +268,8 @@ Friend Class clsOrder
         ' With no resolver, LoadXml does not fetch external DTDs or entities referenced by the
         ' file.
         objXML.XmlResolver = Nothing
-        ' Files are base64 text that decodes to ASCII XML with a TRANSACTION root.
-        objXML.LoadXml(System.Text.Encoding.ASCII.GetString(Convert.FromBase64String(strTemp)))
+        ' Files are base64 text that decodes to UTF-8 XML with a TRANSACTION root.
+        objXML.LoadXml(System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(strTemp)))
         Dim xmlNodes As Xml.XmlNodeList = objXML.GetElementsByTagName(_mstrXMLRootTag)
 
         ' A file without a TRANSACTION element leaves every field unchanged and still returns
@@ -296,36 +296,37 @@ Friend Class clsOrder
                     Case _mstrXMLTSAlgTag
                         pTrailingStopAlgorithm = CInt(elmItem.ChildNodes.Item(lngLoop).InnerText)
                     Case _mstrXMLTSDistanceTag
-                        ' Decimals are written with the current culture's ToString. When CDec
-                        ' rejects the text, for example when the file was written under another
-                        ' decimal separator, clsTools.fStringToDecimal is tried.
+                        ' Decimals are written with the current culture's ToString. When the
+                        ' current culture rejects the text (no thousands separator is taken), for
+                        ' example when the file was written under another decimal separator,
+                        ' clsTools.fStringToDecimal is tried.
                         Try
-                            pTrailingStopDistance = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pTrailingStopDistance = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pTrailingStopDistance = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
                     Case _mstrXMLCurrentHighTag
                         Try
-                            pCurrentHigh = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pCurrentHigh = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pCurrentHigh = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
                     Case _mstrXMLCurrentLowTag
                         Try
-                            pCurrentLow = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pCurrentLow = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pCurrentLow = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
 
                     Case _mstrXMLStopLossLevelTag
                         Try
-                            pStopLossLevel = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pStopLossLevel = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pStopLossLevel = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
                     Case _mstrXMLTakeProfitLevelTag
                         Try
-                            pTakeProfitLevel = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pTakeProfitLevel = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pTakeProfitLevel = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
@@ -341,25 +342,25 @@ Friend Class clsOrder
                         blnSLTypeRead = True
                     Case _mstrXMLSLLimitTag
                         Try
-                            pSLLimit = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pSLLimit = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pSLLimit = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
                     Case _mstrXMLTPLimitTag
                         Try
-                            pTPLimit = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pTPLimit = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pTPLimit = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
                     Case _mstrXMLPriceLimitTag
                         Try
-                            pPriceLimit = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pPriceLimit = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pPriceLimit = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
                     Case _mstrXMLPriceActivationTag
                         Try
-                            pPriceActivation = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                            pPriceActivation = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             pPriceActivation = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
@@ -401,7 +402,7 @@ Friend Class clsOrder
                         ' them in.
                         If Not Me.pArchive = enuArchiveReason.NOT_ARCHIVE Then
                             Try
-                                _pCurrentPrice = CDec(elmItem.ChildNodes.Item(lngLoop).InnerText)
+                                _pCurrentPrice = Decimal.Parse(elmItem.ChildNodes.Item(lngLoop).InnerText, Globalization.NumberStyles.Float)
                             Catch ex As Exception
                                 _pCurrentPrice = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                             End Try
@@ -495,9 +496,9 @@ Friend Class clsOrder
                                             IO.FileMode.Create, IO.FileAccess.Write)
         Dim itemStreamW As New IO.StreamWriter(itemStream)
         itemStreamW.BaseStream.Seek(0, IO.SeekOrigin.Begin)
-        ' The file holds base64 of the XML as ASCII bytes. ASCII encoding writes any non-ASCII
-        ' character, for example in a security name, as "?", and it reads back that way.
-        itemStreamW.Write(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes(objXML.fToXMLString)))
+        ' The file holds base64 of the XML as UTF-8 bytes, so an account or security name with
+        ' Polish letters reads back as written.
+        itemStreamW.Write(Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(objXML.fToXMLString)))
         itemStreamW.Close()
         itemStream.Close()
         objXML = Nothing
@@ -855,7 +856,8 @@ Friend Class clsOrder
                         blnSendOrder = True
                     End If
                 Else
-                    If decCurrentPrice < Me.pCurrentLow Then
+                    ' A low of 0 is one not yet recorded, so the first price sets it.
+                    If decCurrentPrice < Me.pCurrentLow OrElse Me.pCurrentLow = 0 Then
                         pCurrentLow = decCurrentPrice
                         Me.pStopLossLevel = Me.pCurrentLow + Me.pTrailingStopDistance
                         blnStopChanged = True
@@ -938,9 +940,8 @@ Friend Class clsOrder
 
         'save changed order on file
         If blnStopChanged Then
-            ' The save runs on a pool thread and reads the fields when it runs, so it may store
-            ' state from later price updates.
-            Threading.ThreadPool.QueueUserWorkItem(Sub() Me.fXMLSave())
+            ' Saved at once, on the thread of the price update, so saves never overlap.
+            Me.fXMLSave()
             RaiseEvent evtUpdateOrderParams(Me)
         End If
 
@@ -1022,7 +1023,7 @@ Friend Class clsOrder
                     _pExecutionTime = Date.Now
                     ' Only an executed exit changes the order, so only then is it archived, saved
                     ' and shown.
-                    Threading.ThreadPool.QueueUserWorkItem(Sub() Me.fXMLSave())
+                    Me.fXMLSave()
                     RaiseEvent evtUpdateOrderParams(Me)
                 End If
             Catch ex As Exception
@@ -1082,7 +1083,7 @@ Friend Class clsOrder
                 ' price updates then manage the exit through pStopLossLevel and pTakeProfitLevel.
                 If blnOrderExecuted Then
                     pOrderType = enuOrderType.OCO
-                    Threading.ThreadPool.QueueUserWorkItem(Sub() Me.fXMLSave())
+                    Me.fXMLSave()
                     RaiseEvent evtUpdateOrderParams(Me)
                 End If
             Catch ex As Exception
@@ -1134,7 +1135,7 @@ Friend Class clsOrder
                         _pArchive = enuArchiveReason.EXECUTED
                         _pExecutionTime = Date.Now
                     End If
-                    Threading.ThreadPool.QueueUserWorkItem(Sub() Me.fXMLSave())
+                    Me.fXMLSave()
                     RaiseEvent evtUpdateOrderParams(Me)
                 End If
             Catch ex As Exception

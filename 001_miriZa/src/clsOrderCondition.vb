@@ -108,7 +108,8 @@ Friend Class clsOrderCondition
             ' Time of day as ticks on 0001-01-01, so the date is ignored and fractions of a
             ' second are dropped. For example, 10:30:00 gives 37,800 s × 10,000,000 =
             ' 378,000,000,000. A TIME condition's Value must be in the same units.
-            decElementValue = New Date(1, 1, 1, Date.Now.Hour, Date.Now.Minute, Date.Now.Second).Ticks
+            Dim dtNow As Date = Date.Now
+            decElementValue = New Date(1, 1, 1, dtNow.Hour, dtNow.Minute, dtNow.Second).Ticks
         End If
         blnRes = fCheckCondition(decElementValue)
 
@@ -152,7 +153,8 @@ Friend Class clsOrderCondition
                         End If
                     ' Time needs no flag and always comes from the local clock.
                     Case enuQuotesElement.TIME
-                        decElementValue = New Date(1, 1, 1, Date.Now.Hour, Date.Now.Minute, Date.Now.Second).Ticks
+                        Dim dtNow As Date = Date.Now
+                        decElementValue = New Date(1, 1, 1, dtNow.Hour, dtNow.Minute, dtNow.Second).Ticks
                         blnElementValueFound = True
                     Case enuQuotesElement.LOP
                         If ((RecentInfo.BitMask And 8192) <> 0) Then
@@ -363,10 +365,10 @@ Friend Class clsOrderCondition
                     Case _mstrCondOperatorTag
                         ComparisionOperator = objOrderRoot.ChildNodes.Item(intChildIdx).InnerText
                     Case _mstrCondValueTag
-                        ' CType parses with the current culture. A value written with another
-                        ' culture's separator goes to the fallback parser instead.
+                        ' Parsed with the current culture and no thousands separator, so a value
+                        ' written with another culture's separator goes to the fallback parser.
                         Try
-                            Value = CType(objOrderRoot.ChildNodes.Item(intChildIdx).InnerText, Decimal)
+                            Value = Decimal.Parse(objOrderRoot.ChildNodes.Item(intChildIdx).InnerText, Globalization.NumberStyles.Float)
                         Catch ex As Exception
                             'parsowanie z przecinkaiem i kropka bowiem zapisywalem je
                             'przy zapisywaniu

@@ -118,6 +118,8 @@ Class clsOrderExecutor
                 ' Only the first character of SeparatorChar is used.
                 Dim straRecord() As String = straOrders(iRecord).Split(CChar(_ExecutorConfig.SeparatorChar))
                 Dim objOrder As New clsOrder()
+                ' Cleared by a value that does not parse; the line is then logged and skipped.
+                Dim blnValuesOk As Boolean = True
 
                 For iField = 0 To _ExecutorConfig.Count - 1
 
@@ -131,9 +133,7 @@ Class clsOrderExecutor
                                 objOrder.pAccount = straRecord(iField)
 
                             Case clsOrderExecutorElement.enuExecutorElements.AMOUNT
-                                ' Non-integer text throws and leaves this method. The lines after
-                                ' it are not sent, and the file has already been emptied.
-                                objOrder.pTransactionAmount = CType(straRecord(iField), Integer)
+                                If Not Integer.TryParse(straRecord(iField), objOrder.pTransactionAmount) Then blnValuesOk = False
 
                             Case clsOrderExecutorElement.enuExecutorElements.SECURITY_NAME
                                 objOrder.pName = straRecord(iField).ToUpper().Trim()
@@ -153,11 +153,13 @@ Class clsOrderExecutor
                             Case clsOrderExecutorElement.enuExecutorElements.PRICE_ACTIVATION
                                 ' Comma and dot both become the current decimal separator, so
                                 ' "12,5" and "12.5" parse alike. "1.234,50" then has two
-                                ' separators, fails, and yields 0.
-                                Decimal.TryParse(straRecord(iField).Replace(",", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator).Replace(".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator), objOrder.pPriceActivation)
+                                ' separators and fails. An empty price stays 0.
+                                If Not Decimal.TryParse(straRecord(iField).Replace(",", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator).Replace(".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator), objOrder.pPriceActivation) _
+                                    AndAlso straRecord(iField).Trim() <> "" Then blnValuesOk = False
 
                             Case clsOrderExecutorElement.enuExecutorElements.PRICE_LIMIT
-                                Decimal.TryParse(straRecord(iField).Replace(",", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator).Replace(".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator), objOrder.pPriceLimit)
+                                If Not Decimal.TryParse(straRecord(iField).Replace(",", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator).Replace(".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator), objOrder.pPriceLimit) _
+                                    AndAlso straRecord(iField).Trim() <> "" Then blnValuesOk = False
 
                             Case clsOrderExecutorElement.enuExecutorElements.SIDE
 
@@ -178,7 +180,9 @@ Class clsOrderExecutor
 
                 ' A line must have at least as many fields as there are columns. For example, six
                 ' columns need five separators.
-                If straRecord.Count >= _ExecutorConfig.Count Then
+                If Not blnValuesOk Then
+                    _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_ERROR, "Niepoprawna wartość w wierszu: " & straOrders(iRecord))
+                ElseIf straRecord.Count >= _ExecutorConfig.Count Then
 
                     objOrder.pTimeInForce = clsOrder.enuTimeInForce.ONE_DAY
                     objOrder.pDateTimeBegin = Date.Today()

@@ -233,6 +233,7 @@ Friend Class clsOrderExecutorConfig
 
         objStreamWriter.Close()
         fileStream.Close()
+        blnResult = True
 
         Return blnResult
 

@@ -123,9 +123,10 @@ Friend Class clsSecurities
         Dim filReadFile As New IO.FileStream(clsConfig.strSecuritesFile, IO.FileMode.Open, IO.FileAccess.Read)
         Dim strmRead As New IO.StreamReader(filReadFile)
         strmRead.BaseStream.Seek(0, IO.SeekOrigin.Begin)
-        objXML.LoadXml(strmRead.ReadToEnd)
+        Dim strContent As String = strmRead.ReadToEnd
         strmRead.Close()
         filReadFile.Close()
+        objXML.LoadXml(strContent)
 
         'Empty the list object
         Me.Clear()

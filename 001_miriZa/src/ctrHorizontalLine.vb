@@ -19,5 +19,7 @@ Public Class ctrHorizontalLine
 
         e.Graphics.DrawLine(objDark, 0, CInt(Me.Height / 2), Me.Width, _
           CInt(Me.Height / 2))
+        objDark.Dispose()
+        objWhite.Dispose()
     End Sub
 End Class

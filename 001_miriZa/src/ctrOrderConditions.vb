@@ -36,7 +36,7 @@ Friend Class ctrOrderConditions
             Dim boolResult As Boolean = False
             Dim intRowIndex As Integer = 0
             Dim boolHasConditions As Boolean = False
-            For intRowIndex = 0 To _colExecutionOrderConditions.Count - 1
+            For intRowIndex = 0 To _ActivationConditionRows.Count - 1
                 ' Type index 0 is the one selected by clsConditionRow.New, so any other index
                 ' counts as a set condition.
                 If _ActivationConditionRows(intRowIndex).pType.SelectedIndex > 0 Then boolHasConditions = True
@@ -51,7 +51,7 @@ Friend Class ctrOrderConditions
             Dim boolResult As Boolean = False
             Dim intRowIndex As Integer = 0
             Dim boolHasConditions As Boolean = False
-            For intRowIndex = 0 To _colCancelOrderConditions.Count - 1
+            For intRowIndex = 0 To _DeactivationConditionRows.Count - 1
                 If _DeactivationConditionRows(intRowIndex).pType.SelectedIndex > 0 Then boolHasConditions = True
             Next
             boolResult = boolHasConditions
@@ -278,6 +278,7 @@ Friend Class ctrOrderConditions
         ' rows that were since deleted.
         OrderConditions.Clear()
         For intRowIndex = 0 To colControls.Count - 1
+            dblValue = 0
             ' Type list positions are compared directly with enuConditionDependency values. Rows
             ' left at ABSENCE produce no condition, so a section holding only such rows yields an
             ' empty collection.
@@ -489,7 +490,7 @@ Friend Class ctrOrderConditions
                 MyBase.Controls.Add(_DeactivationConditionRows(intRowInsertResult).pButtonAdd)
                 MyBase.Controls.Add(_DeactivationConditionRows(intRowInsertResult).pButtonDel)
 
-                intY += 5
+                intY += _DeactivationConditionRows(intRowInsertResult).pType.Height
             End If
         Next
     End Sub
@@ -802,6 +803,7 @@ Friend Class ctrOrderConditions
             If _DeactivationConditionRows(intIndex).pValueError Then _
                 e.Graphics.DrawRectangle(objPen, _DeactivationConditionRows(intIndex).pValue.Location.X - 1, _DeactivationConditionRows(intIndex).pValue.Location.Y - 1, _DeactivationConditionRows(intIndex).pValue.Width + 2, _DeactivationConditionRows(intIndex).pValue.Height + 2)
         Next
+        objPen.Dispose()
 
     End Sub
 
@@ -1290,6 +1292,10 @@ Friend Class ctrOrderConditions
                     ' cleared. Choosing any other quotes element restores it.
                     _LastElementIndex = _Element.SelectedIndex
                     _Element.SelectedIndex = -1
+                    ' A time is typed and takes any operator, even after a session status.
+                    _Operator.Enabled = True
+                    _Value.Items.Clear()
+                    _Value.DropDownStyle = ComboBoxStyle.DropDown
 
                 Else 'Each Other case
                     _Element.Enabled = True

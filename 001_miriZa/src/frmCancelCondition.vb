@@ -195,7 +195,8 @@ Friend Class frmCancelCondition
                     ' dependency-type list order must match the enum values.
                     oOrderCancelCondition.Type = CType(cmbCancelDependencyType.SelectedIndex, clsOrderCondition.enuConditionDependency)
 
-                    ' With no condition, nothing is written, yet the dialog still returns OK.
+                    ' With no condition, nothing is written, and a stored one is removed with its
+                    ' file.
                     If oOrderCancelCondition.Type <> clsOrderCondition.enuConditionDependency.ABSENCE Then
                         If oOrderCancelCondition.Type = clsOrderCondition.enuConditionDependency.ORDERS Then
                             ' For orders, Name keeps only the number pulled out of the text, and
@@ -221,6 +222,8 @@ Friend Class frmCancelCondition
                         If oOrderCancelCondition.fXMLSaveToFile Then
                             Me._OrderCancelConditions.fAdd(oOrderCancelCondition)
                         End If
+                    ElseIf _ElementIndex >= 0 Then
+                        _OrderCancelConditions.fRemoveById(_IDOrder)
                     End If
                     Me.DialogResult = System.Windows.Forms.DialogResult.OK
                     Me.Close()

@@ -84,7 +84,14 @@ Friend Class frmEditOrderCancelCondition
         AddHandler Form.evtGetSecuritiesList, Sub(ByRef arList As ArrayList) RaiseEvent evtGetSecuritiesList(arList)
         AddHandler Form.evtGetActiveOrdersList, Sub(ByRef arList As ArrayList, ByVal intMyID As Long) RaiseEvent evtGetActiveOrdersList(arList, intMyID)
         If Form.ShowDialog(Me) = DialogResult.OK Then
-            CancelCondition.fXMLSaveToFile()
+            ' A condition changed to none has left the dialog's collection, so it leaves the
+            ' order's too; an order left with no condition loses its rule, as on delete.
+            If RowCondition.Count = 0 Then CType(CancelCondition.Conditions, IList).Remove(Condition)
+            If CancelCondition.Conditions.pHasCondition Then
+                CancelCondition.fXMLSaveToFile()
+            ElseIf _OrderCancelConditions.fRemoveById(CancelCondition.IDOrder) Then
+                RaiseEvent evtUpdateOrderConditionFlag(CancelCondition.IDOrder, False, False)
+            End If
             fShowConditions()
         End If
     End Sub

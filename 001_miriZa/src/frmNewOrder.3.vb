@@ -267,7 +267,7 @@ Partial Friend Class frmNewOrder
                         If _ModifyOrder.pSLasPKC Then
                             cmbTrailingStopOrderType.SelectedItem = enuOrderType.PKC.ToString.ToUpper.Trim
                         Else
-                            cmbTrailingStopOrderType.SelectedItem = enuOrderType.PKC.ToString.ToUpper.Trim
+                            cmbTrailingStopOrderType.SelectedItem = enuOrderType.LIMIT.ToString.ToUpper.Trim
                         End If
                 End Select
             End If

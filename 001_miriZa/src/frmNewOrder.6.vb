@@ -47,6 +47,8 @@ Partial Friend Class frmNewOrder
 
         End If
 
+        If Order.pIsin.Trim.Length = 0 Then Order.pIsin = _strIsin
+
         intIndex = _Orders.fAdd(Order, fOrderAdded)
 
         ' A negative index means the order was not added, so listeners are not notified and no
@@ -55,8 +57,6 @@ Partial Friend Class frmNewOrder
             RaiseEvent evtAddModProgramOrder(Order)
             fOrderAdded = True
         End If
-
-        If Order.pIsin.Trim.Length = 0 Then Order.pIsin = _strIsin
 
         '==============================================================
         ' Si tiene condiciones no se hace check de tipo order 

@@ -348,7 +348,7 @@ Partial Friend Class frmNewOrder
                         strErrorMessage = strError
                     End If
 
-                ElseIf Not blnSilentMode AndAlso Not objOrder.pExecutionConditions.pHasCondition AndAlso CDec(lblLastPrice.Text) > 0 AndAlso _
+                ElseIf Not blnSilentMode AndAlso Not objOrder.pExecutionConditions.pHasCondition AndAlso IsNumeric(lblLastPrice.Text) AndAlso CDec(lblLastPrice.Text) > 0 AndAlso _
                      ((CInt(lblSecurityAmountValue.Text) > 0 AndAlso objOrder.pStopLossLevel >= CDec(lblLastPrice.Text)) OrElse _
                       (CInt(lblSecurityAmountValue.Text) < 0 AndAlso objOrder.pStopLossLevel <= CDec(lblLastPrice.Text))) Then
                     If MessageBox.Show("Poziom Stop znajduje się " & IIf(CInt(lblSecurityAmountValue.Text) > 0, "powyżej", "poniżej") & _

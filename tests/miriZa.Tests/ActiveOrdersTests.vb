@@ -40,12 +40,7 @@ Public Class ActiveOrdersTests
         Dim strID As String = fPlaceLimit("KGHM", 10, 120D)
         fSetCancelCondition(strID, New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 146D))
 
-        fOnUiLater(Sub() Form.EditCancelConditionsToolStripMenuItem.PerformClick())
-        Assert.True(fWaitFor(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).Any), "the list did not open")
-        Dim List As frmEditOrderCancelCondition = fOnUi(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).First)
-        Dim intRow As Integer = fOnUi(Function() fFindRow(List.dgvConditions, 0, strID).Index)
-        fOnUiLater(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(List.dgvConditions, {New DataGridViewCellEventArgs(2, intRow)}))
-        Assert.True(fWaitFor(Function() Application.OpenForms.OfType(Of frmCancelCondition).Any), "the condition did not open")
+        Dim List As frmEditOrderCancelCondition = fOpenConditionFromList(strID)
         fOnUi(Sub()
                   Dim Dialog As frmCancelCondition = Application.OpenForms.OfType(Of frmCancelCondition).First
                   Assert.Equal("KGHM", Dialog.cmbCancelElement.Text)
@@ -64,6 +59,38 @@ Public Class ActiveOrdersTests
         fAppendQuote("KGHM;144.80;100;1;145.00;100;1;144.90;10;;;;;5")
         Assert.True(fWaitFor(Function() fArchiveState(Form, strID) = clsTexts._frmMain_OrdersArchiveStatusCancelled), "the changed condition did not cancel the order")
     End Sub
+
+    <Fact>
+    Public Sub CancelConditionChangedToNoneLeavesTheListAndItsOrderActive()
+        Dim Form As frmMain = fMainWindow()
+        Dim strID As String = fPlaceLimit("KGHM", 11, 121D)
+        fSetCancelCondition(strID, New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 146D))
+
+        Dim List As frmEditOrderCancelCondition = fOpenConditionFromList(strID)
+        fOnUi(Sub()
+                  Dim Dialog As frmCancelCondition = Application.OpenForms.OfType(Of frmCancelCondition).First
+                  Dialog.cmbCancelDependencyType.SelectedIndex = clsOrderCondition.enuConditionDependency.ABSENCE
+                  Dialog.btnOK.PerformClick()
+              End Sub)
+        Assert.True(fWaitFor(Function() Not Application.OpenForms.OfType(Of frmCancelCondition).Any))
+        Assert.Null(fOnUi(Function() fFindRow(List.dgvConditions, 0, strID)))
+        fOnUi(Sub() List.btnClose.PerformClick())
+
+        fAppendQuote("KGHM;147.00;100;1;147.20;100;1;147.10;10;;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(147.1, "#0.00##")))
+        Assert.NotNull(fOnUi(Function() fFindRow(Form.dgvOrders, 0, strID)))
+    End Sub
+
+    ''' <summary>Opens the cancel-conditions list from the menu, then the order's condition by double-click.</summary>
+    Private Function fOpenConditionFromList(ByVal strID As String) As frmEditOrderCancelCondition
+        fOnUiLater(Sub() fMainWindow().EditCancelConditionsToolStripMenuItem.PerformClick())
+        Assert.True(fWaitFor(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).Any), "the list did not open")
+        Dim List As frmEditOrderCancelCondition = fOnUi(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).First)
+        Dim intRow As Integer = fOnUi(Function() fFindRow(List.dgvConditions, 0, strID).Index)
+        fOnUiLater(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(List.dgvConditions, {New DataGridViewCellEventArgs(2, intRow)}))
+        Assert.True(fWaitFor(Function() Application.OpenForms.OfType(Of frmCancelCondition).Any), "the condition did not open")
+        Return List
+    End Function
 
     <Fact>
     Public Sub DeletingAnArchivedOrderRemovesItsFileAndRow()

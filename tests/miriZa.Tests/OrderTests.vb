@@ -40,6 +40,11 @@ Public Class OrderTests
         Assert.Equal(1, objLoaded.pExecutionConditions.Count)
         Assert.Equal("WIG20", objLoaded.pExecutionConditions.pItem(0).Name)
         Assert.Equal(2000D, objLoaded.pExecutionConditions.pItem(0).Value)
+
+        ' A value written under a comma-decimal culture reads back under this one.
+        Dim objCondition As New clsOrderCondition
+        objCondition.fXMLLoad("<EXECUTE_CONDITION><COND_VALUE>12,5</COND_VALUE></EXECUTE_CONDITION>")
+        Assert.Equal(12.5D, objCondition.Value)
     End Sub
 
     <Fact>
@@ -68,6 +73,13 @@ Public Class OrderTests
 
         objOrder.fPriceChanged(90D)
         Assert.Single(lstSent)
+
+        ' A short stop starts with no low: the first price sets it, and a lower one pulls the stop down.
+        Dim objShort As New clsOrder("KGHM", "KGHM", clsOrder.enuOrderType.TRAILING_STOP, clsOrder.enuTransactionDirection.T_SHORT,
+                                     clsOrder.enuTrailingStopAlgorithm.LIQUID, 105D, 10)
+        objShort.fPriceChanged(100D)
+        objShort.fPriceChanged(96D)
+        Assert.Equal(101D, objShort.pStopLossLevel)
     End Sub
 
     <Fact>

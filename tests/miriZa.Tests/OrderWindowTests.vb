@@ -129,6 +129,14 @@ Public Class OrderConditionTests
         objQuote.Phase = "3"
         Assert.True(Conditions.fCheckCondition(objQuote))
 
+        ' After a session status, a time is typed again and takes the chosen operator.
+        Condition = fOnUi(Function()
+                              fChooseExecutionCondition(Window, "KGHM", "Czas", ">", "10:30")
+                              Return Window.ctrOrderConditionsControl.fGetExecutionCondition()(0)
+                          End Function)
+        Assert.Equal(New Date(1, 1, 1, 10, 30, 0).Ticks, CLng(Condition.Value))
+        Assert.Equal(">", Condition.ComparisionOperator)
+
         ' The saved condition shows again in a new order window.
         Dim Reopened As frmNewOrder = fOpenOrderWindow("KGHM")
         Assert.Equal("Notowania ciągłe", fOnUi(Function()

@@ -42,15 +42,16 @@ Public Class SecuritiesAndExecutorTests
     End Sub
 
     <Fact>
-    Public Sub ExecutorLogsALineWhoseAmountIsNotANumberAndPlacesTheNextFile()
+    Public Sub ExecutorLogsLinesWhoseValuesDoNotParseAndPlacesTheRest()
         Dim Form As frmMain = fMainWindow()
         Dim strOrders As String = IO.Path.Combine(fUseTempFolders(), "orders.txt")
         fOnUi(Sub() Form.tsbExecutorStart.PerformClick())
-        IO.File.WriteAllText(strOrders, "00-22-000001;PKOBP;LIMIT;K;abc;45,00" & vbCrLf)
-        Assert.True(fWaitFor(Function() Form.rtfLog.Text.Contains("""abc""")), "the line's error is not logged")
-        IO.File.WriteAllText(strOrders, "00-22-000001;PKOBP;LIMIT;K;3;13,75" & vbCrLf)
+        IO.File.WriteAllText(strOrders, "00-22-000001;PKOBP;LIMIT;K;abc;45,00" & vbCrLf & "00-22-000001;PKOBP;LIMIT;K;4;1.234,50" & vbCrLf &
+                             "00-22-000001;PKOBP;LIMIT;K;3;13,75" & vbCrLf)
         Dim strLimit As String = Format(13.75, "#0.00##")
-        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the executor stopped after the line")
+        Assert.True(fWaitFor(Function() fFindRow(Form.dgvOrders, frmMain.enuDgvOrdersColumns.colPriceLimit, strLimit) IsNot Nothing), "the executor stopped after a bad line")
+        Assert.Contains("Niepoprawna wartość w wierszu: 00-22-000001;PKOBP;LIMIT;K;abc;45,00", fOnUi(Function() Form.rtfLog.Text))
+        Assert.Contains("Niepoprawna wartość w wierszu: 00-22-000001;PKOBP;LIMIT;K;4;1.234,50", fOnUi(Function() Form.rtfLog.Text))
         fOnUi(Sub() Form.tsbExecutorStop.PerformClick())
     End Sub
 End Class
