@@ -1027,7 +1027,9 @@ namespace nol_wrapper
                 {
                     blnSetOnlineCallback = fSetOnlineCallback();
                 }
-                _R_ = Module1.AddToFilter(fStringToChar(strTickers), blnTickerIsName);
+                sbyte* szTickers = fStringToChar(strTickers);
+                _R_ = Module1.AddToFilter(szTickers, blnTickerIsName);
+                Marshal.FreeHGlobal((IntPtr)szTickers);
             }
             catch (Exception exception2)
             {
@@ -1047,7 +1049,9 @@ namespace nol_wrapper
 
             try
             {
-                _R_ = Module1.RemFromFilter(fStringToChar(strTickers), blnTickerIsName);
+                sbyte* szTickers = fStringToChar(strTickers);
+                _R_ = Module1.RemFromFilter(szTickers, blnTickerIsName);
+                Marshal.FreeHGlobal((IntPtr)szTickers);
             }
             catch (Exception exception1)
             {
