@@ -35,12 +35,24 @@ Public Class ActiveOrdersTests
     End Sub
 
     <Fact>
-    Public Sub CancelConditionChangedFromTheListStaysOneAndFiresAtItsNewLevel()
+    Public Sub CancelConditionChangedFromTheListIsGoneAsNoneAndFiresAtItsNewLevel()
         Dim Form As frmMain = fMainWindow()
         Dim strID As String = fPlaceLimit("KGHM", 10, 120D)
-        fSetCancelCondition(strID, New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 146D))
-
+        ' Changed to none, the condition leaves the list, and a quote leaves the order active.
         Dim List As frmEditOrderCancelCondition = fOpenConditionFromList(strID)
+        fOnUi(Sub()
+                  Dim Dialog As frmCancelCondition = Application.OpenForms.OfType(Of frmCancelCondition).First
+                  Dialog.cmbCancelDependencyType.SelectedIndex = clsOrderCondition.enuConditionDependency.ABSENCE
+                  Dialog.btnOK.PerformClick()
+              End Sub)
+        Assert.True(fWaitFor(Function() Not Application.OpenForms.OfType(Of frmCancelCondition).Any))
+        Assert.Null(fOnUi(Function() fFindRow(List.dgvConditions, 0, strID)))
+        fOnUi(Sub() List.btnClose.PerformClick())
+        fAppendQuote("KGHM;147.00;100;1;147.20;100;1;147.10;10;;;;;5")
+        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(147.1, "#0.00##")))
+        Assert.NotNull(fOnUi(Function() fFindRow(Form.dgvOrders, 0, strID)))
+
+        List = fOpenConditionFromList(strID)
         fOnUi(Sub()
                   Dim Dialog As frmCancelCondition = Application.OpenForms.OfType(Of frmCancelCondition).First
                   Assert.Equal("KGHM", Dialog.cmbCancelElement.Text)
@@ -60,29 +72,12 @@ Public Class ActiveOrdersTests
         Assert.True(fWaitFor(Function() fArchiveState(Form, strID) = clsTexts._frmMain_OrdersArchiveStatusCancelled), "the changed condition did not cancel the order")
     End Sub
 
-    <Fact>
-    Public Sub CancelConditionChangedToNoneLeavesTheListAndItsOrderActive()
-        Dim Form As frmMain = fMainWindow()
-        Dim strID As String = fPlaceLimit("KGHM", 11, 121D)
-        fSetCancelCondition(strID, New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 146D))
-
-        Dim List As frmEditOrderCancelCondition = fOpenConditionFromList(strID)
-        fOnUi(Sub()
-                  Dim Dialog As frmCancelCondition = Application.OpenForms.OfType(Of frmCancelCondition).First
-                  Dialog.cmbCancelDependencyType.SelectedIndex = clsOrderCondition.enuConditionDependency.ABSENCE
-                  Dialog.btnOK.PerformClick()
-              End Sub)
-        Assert.True(fWaitFor(Function() Not Application.OpenForms.OfType(Of frmCancelCondition).Any))
-        Assert.Null(fOnUi(Function() fFindRow(List.dgvConditions, 0, strID)))
-        fOnUi(Sub() List.btnClose.PerformClick())
-
-        fAppendQuote("KGHM;147.00;100;1;147.20;100;1;147.10;10;;;;;5")
-        Assert.True(fWaitFor(Function() fSecurityCell("KGHM", 10) = Format(147.1, "#0.00##")))
-        Assert.NotNull(fOnUi(Function() fFindRow(Form.dgvOrders, 0, strID)))
-    End Sub
-
-    ''' <summary>Opens the cancel-conditions list from the menu, then the order's condition by double-click.</summary>
+    ''' <summary>
+    ''' Gives the order the cancel condition KGHM &lt; 146, opens the cancel-conditions list from the
+    ''' menu, then that condition by double-click.
+    ''' </summary>
     Private Function fOpenConditionFromList(ByVal strID As String) As frmEditOrderCancelCondition
+        fSetCancelCondition(strID, New clsOrderCondition(clsOrderCondition.enuConditionDependency.SECURITY, "KGHM", clsOrderCondition.enuQuotesElement.LAST_PRICE, "<", 146D))
         fOnUiLater(Sub() fMainWindow().EditCancelConditionsToolStripMenuItem.PerformClick())
         Assert.True(fWaitFor(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).Any), "the list did not open")
         Dim List As frmEditOrderCancelCondition = fOnUi(Function() Application.OpenForms.OfType(Of frmEditOrderCancelCondition).First)
