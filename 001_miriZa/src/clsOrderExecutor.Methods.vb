@@ -178,8 +178,8 @@ Class clsOrderExecutor
 
                 Next
 
-                ' A line must have at least as many fields as there are columns. For example, six
-                ' columns need five separators.
+                ' A line whose values parse must also have at least as many fields as there are
+                ' columns. For example, six columns need five separators.
                 If Not blnValuesOk Then
                     _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_ERROR, "Niepoprawna wartość w wierszu: " & straOrders(iRecord))
                 ElseIf straRecord.Count >= _ExecutorConfig.Count Then
