@@ -865,41 +865,41 @@ Partial Public Class frmMain
     ''' <summary>
     ''' A script's new order (ID 0) or change, through a window that is not shown.
     ''' </summary>
-    Private Sub fRemoteOrder(ByVal OrderParams As IRemoteBTPRO.IRemoteBTPRO.clsOrderParams, ByRef strErrorMessage As String, ByRef IsOrder As Boolean) Handles _RemoteBTPRO.evtOrder
+    Private Sub fRemoteOrder(ByVal OrderParams As IRemoteBTPRO.IRemoteBTPRO.clsOrderParams, ByRef strErrorMessage As String, ByRef blnSuccess As Boolean) Handles _RemoteBTPRO.evtOrder
         Dim strError As String = ""
-        IsOrder = fOnUiThread(Function()
-                                  Dim ModifyOrder As clsOrder = Nothing
-                                  Dim strName As String = OrderParams.Name
-                                  If OrderParams.ID <> 0 Then
-                                      ModifyOrder = fFindActiveOrder(OrderParams.ID)
-                                      If ModifyOrder Is Nothing Then
-                                          strError = "Nie znaleziono zlecenia " & OrderParams.ID
-                                          Return False
-                                      End If
-                                      strName = ModifyOrder.pName
-                                  End If
-                                  Dim intIndex As Integer = _Securities.pIndexByName(strName)
-                                  If intIndex < 0 Then
-                                      strError = "Nie znaleziono waloru " & strName
-                                      Return False
-                                  End If
-                                  Using Form As frmNewOrder = fCreateOrderWindow(_Securities(intIndex), ModifyOrder)
-                                      Return Form.fSendOrderCOM(OrderParams, strError)
-                                  End Using
-                              End Function)
+        blnSuccess = fOnUiThread(Function()
+                                     Dim ModifyOrder As clsOrder = Nothing
+                                     Dim strName As String = OrderParams.Name
+                                     If OrderParams.ID <> 0 Then
+                                         ModifyOrder = fFindActiveOrder(OrderParams.ID)
+                                         If ModifyOrder Is Nothing Then
+                                             strError = "Nie znaleziono zlecenia " & OrderParams.ID
+                                             Return False
+                                         End If
+                                         strName = ModifyOrder.pName
+                                     End If
+                                     Dim intIndex As Integer = _Securities.pIndexByName(strName)
+                                     If intIndex < 0 Then
+                                         strError = "Nie znaleziono waloru " & strName
+                                         Return False
+                                     End If
+                                     Using Form As frmNewOrder = fCreateOrderWindow(_Securities(intIndex), ModifyOrder)
+                                         Return Form.fSendOrderCOM(OrderParams, strError)
+                                     End Using
+                                 End Function)
         strErrorMessage = strError
     End Sub
 
-    Private Sub fRemoteOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef IsCancel As Boolean) Handles _RemoteBTPRO.evtOrderCanel
+    Private Sub fRemoteOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef blnSuccess As Boolean) Handles _RemoteBTPRO.evtOrderCancel
         Dim strError As String = ""
-        IsCancel = fOnUiThread(Function()
-                                   Dim Order As clsOrder = fFindActiveOrder(intID)
-                                   If Order Is Nothing Then
-                                       strError = "Nie znaleziono zlecenia " & intID
-                                       Return False
-                                   End If
-                                   Return fOrderCancel(Order, fIsProgramOrder(Order), False)
-                               End Function)
+        blnSuccess = fOnUiThread(Function()
+                                     Dim Order As clsOrder = fFindActiveOrder(intID)
+                                     If Order Is Nothing Then
+                                         strError = "Nie znaleziono zlecenia " & intID
+                                         Return False
+                                     End If
+                                     Return fOrderCancel(Order, fIsProgramOrder(Order), False)
+                                 End Function)
         strErrorMessage = strError
     End Sub
 

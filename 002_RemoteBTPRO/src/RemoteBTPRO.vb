@@ -13,11 +13,11 @@ Public Class RemoteBTPRO
         fNewOrder = IsOrder
     End Function
 
-    Public Event evtOrderCanel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef IsCancel As Boolean) Implements IRemoteBTPRO.IRemoteBTPRO.evtOrderCanel
+    Public Event evtOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef IsCancel As Boolean) Implements IRemoteBTPRO.IRemoteBTPRO.evtOrderCancel
     Public Function fOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String) As Boolean Implements IRemoteBTPRO.IRemoteBTPRO.fOrderCancel
         fOrderCancel = False
         Dim IsCancel As Boolean = False
-        RaiseEvent evtOrderCanel(intID, strErrorMessage, IsCancel)
+        RaiseEvent evtOrderCancel(intID, strErrorMessage, IsCancel)
         fOrderCancel = IsCancel
     End Function
 

@@ -2,7 +2,7 @@ Public Interface IRemoteBTPRO
 
     'Order
     Event evtOrder(ByVal OrderParams As clsOrderParams, ByRef strErrorMessage As String, ByRef blnSuccess As Boolean)
-    Event evtOrderCanel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef blnSuccess As Boolean)
+    Event evtOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef blnSuccess As Boolean)
 
     ''' <summary>
     ''' Every query appears twice: once as a function that returns the value, and once as an event
