@@ -28,17 +28,17 @@ Public Interface IRemoteBTPRO
     ''' </summary>
     Function fFreeCash(ByVal strAccount As String, ByRef strErrorMessage As String) As Decimal
 
-    'SecurituesAmount
+    'SecuritiesAmount
     Event evtSecuritiesAmount(ByVal strName As String, ByRef intAmount As Integer, ByRef strErrorMessage As String)
 
     Function fSecuritiesAmount(ByVal strName As String, ByRef strErrorMessage As String) As Integer
 
-    'SecurituesLockedAmount
+    'SecuritiesLockedAmount
     Event evtSecuritiesLockedAmount(ByVal strName As String, ByRef intAmount As Integer, ByRef strErrorMessage As String)
 
     Function fSecuritiesLockedAmount(ByVal strName As String, ByRef strErrorMessage As String) As Integer
 
-    'SecurituesList
+    'SecuritiesList
     Event evtGetSecuritiesList(ByRef arList() As String)
 
     Function fGetSecuritiesList() As String()
@@ -52,7 +52,7 @@ Public Interface IRemoteBTPRO
     ''' </summary>
     Function fGetOrdersActiveList() As Object()
 
-    'OwnedSecurituesList
+    'OwnedSecuritiesList
     Event evtGetOwnedSecuritiesList(ByRef arOwnedSecuritiesList() As Object)
 
     Function fGetOwnedSecuritiesList() As Object()
@@ -63,7 +63,7 @@ Public Interface IRemoteBTPRO
     ''' </summary>
     <Serializable()> _
     Class clsOrderParams
-        ' Первичный ключ (заполняется в момент отправки ордера, при выгрузке уже не редактируется в момент выгрузки)
+        ' Primary key: filled in when the order is sent and not changed after that
         Private _ID As Long = 0
         Public Property ID As Long
             Set(ByVal Value As Long)
