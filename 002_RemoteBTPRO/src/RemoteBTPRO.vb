@@ -5,41 +5,36 @@ Public Class RemoteBTPRO
 
         Return Nothing
     End Function
-    Public Event evtOrder(ByVal OrderParams As IRemoteBTPRO.IRemoteBTPRO.clsOrderParams, ByRef strErrorMessage As String, ByRef IsOrder As Boolean) Implements IRemoteBTPRO.IRemoteBTPRO.evtOrder
+    Public Event evtOrder(ByVal OrderParams As IRemoteBTPRO.IRemoteBTPRO.clsOrderParams, ByRef strErrorMessage As String, ByRef blnSuccess As Boolean) Implements IRemoteBTPRO.IRemoteBTPRO.evtOrder
     Public Function fNewOrder(ByVal OrderParams As IRemoteBTPRO.IRemoteBTPRO.clsOrderParams, ByRef strErrorMessage As String) As Boolean Implements IRemoteBTPRO.IRemoteBTPRO.fNewOrder
-        fNewOrder = False
-        Dim IsOrder As Boolean = False
-        RaiseEvent evtOrder(OrderParams, strErrorMessage, IsOrder)
-        fNewOrder = IsOrder
+        Dim blnSuccess As Boolean = False
+        RaiseEvent evtOrder(OrderParams, strErrorMessage, blnSuccess)
+        fNewOrder = blnSuccess
     End Function
 
-    Public Event evtOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef IsCancel As Boolean) Implements IRemoteBTPRO.IRemoteBTPRO.evtOrderCancel
+    Public Event evtOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String, ByRef blnSuccess As Boolean) Implements IRemoteBTPRO.IRemoteBTPRO.evtOrderCancel
     Public Function fOrderCancel(ByVal intID As Long, ByRef strErrorMessage As String) As Boolean Implements IRemoteBTPRO.IRemoteBTPRO.fOrderCancel
-        fOrderCancel = False
-        Dim IsCancel As Boolean = False
-        RaiseEvent evtOrderCancel(intID, strErrorMessage, IsCancel)
-        fOrderCancel = IsCancel
+        Dim blnSuccess As Boolean = False
+        RaiseEvent evtOrderCancel(intID, strErrorMessage, blnSuccess)
+        fOrderCancel = blnSuccess
     End Function
 
     Public Event evtGetOrderStatus(ByVal intID As Long, ByRef intStatus As Integer, ByRef strErrorMessage As String) Implements IRemoteBTPRO.IRemoteBTPRO.evtGetOrderStatus
     Public Function fGetOrderStatus(ByVal intID As Long, ByRef strErrorMessage As String) As Integer Implements IRemoteBTPRO.IRemoteBTPRO.fGetOrderStatus
-        fGetOrderStatus = -1
         Dim intStatus As Integer = -1
         RaiseEvent evtGetOrderStatus(intID, intStatus, strErrorMessage)
         fGetOrderStatus = intStatus
     End Function
 
-    Public Event evtFreeCash(ByVal strAccount As String, ByRef dAmount As Decimal, ByRef strErrorMessage As String) Implements IRemoteBTPRO.IRemoteBTPRO.evtFreeCash
+    Public Event evtFreeCash(ByVal strAccount As String, ByRef decCash As Decimal, ByRef strErrorMessage As String) Implements IRemoteBTPRO.IRemoteBTPRO.evtFreeCash
     Public Function fFreeCash(ByVal strAccount As String, ByRef strErrorMessage As String) As Decimal Implements IRemoteBTPRO.IRemoteBTPRO.fFreeCash
-        fFreeCash = 0
-        Dim dAmount As Decimal = 0
-        RaiseEvent evtFreeCash(strAccount, dAmount, strErrorMessage)
-        fFreeCash = dAmount
+        Dim decCash As Decimal = 0
+        RaiseEvent evtFreeCash(strAccount, decCash, strErrorMessage)
+        fFreeCash = decCash
     End Function
 
     Public Event evtSecuritiesAmount(ByVal strName As String, ByRef intAmount As Integer, ByRef strErrorMessage As String) Implements IRemoteBTPRO.IRemoteBTPRO.evtSecuritiesAmount
     Public Function fSecuritiesAmount(ByVal strName As String, ByRef strErrorMessage As String) As Integer Implements IRemoteBTPRO.IRemoteBTPRO.fSecuritiesAmount
-        fSecuritiesAmount = 0
         Dim intAmount As Integer = 0
         RaiseEvent evtSecuritiesAmount(strName, intAmount, strErrorMessage)
         fSecuritiesAmount = intAmount
@@ -47,7 +42,6 @@ Public Class RemoteBTPRO
 
     Public Event evtSecuritiesLockedAmount(ByVal strName As String, ByRef intLockedAmount As Integer, ByRef strErrorMessage As String) Implements IRemoteBTPRO.IRemoteBTPRO.evtSecuritiesLockedAmount
     Public Function fSecuritiesLockedAmount(ByVal strName As String, ByRef strErrorMessage As String) As Integer Implements IRemoteBTPRO.IRemoteBTPRO.fSecuritiesLockedAmount
-        fSecuritiesLockedAmount = 0
         Dim intLockedAmount As Integer = 0
         RaiseEvent evtSecuritiesLockedAmount(strName, intLockedAmount, strErrorMessage)
         fSecuritiesLockedAmount = intLockedAmount
