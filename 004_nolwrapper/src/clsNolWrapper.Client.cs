@@ -181,7 +181,7 @@ namespace nol_wrapper
     /// <summary>
     /// P/Invoke declarations of NOL3's native client library (libnol3client.so).
     /// </summary>
-    internal static unsafe class Module1
+    internal static unsafe class NativeMethods
     {
         private const string Lib = "nol3client";
 
@@ -345,18 +345,18 @@ namespace nol_wrapper
         }
 
         /// <summary>
-        /// Hands the online callback (d4) to the library; true when it took it.
+        /// Hands the online callback to the library; true when it took it.
         /// </summary>
         private bool fSetOnlineCallback()
         {
             try
             {
-                if (odc == null)
+                if (onlineCallback == null)
                 {
-                    unsafe { odc = new GetOnlineCallbackDelegate(fOnlineCallback); }
-                    d4 = Marshal.GetFunctionPointerForDelegate(odc);
+                    unsafe { onlineCallback = new GetOnlineCallbackDelegate(fOnlineCallback); }
+                    onlineCallbackPtr = Marshal.GetFunctionPointerForDelegate(onlineCallback);
                 }
-                return Module1.SetOnlineCallback(d4) == 0;
+                return NativeMethods.SetOnlineCallback(onlineCallbackPtr) == 0;
             }
             catch (Exception myerr)
             {
@@ -373,7 +373,7 @@ namespace nol_wrapper
         {
             try
             {
-                initStatus = Module1.Initialize(d1, d2, d3, d5);
+                initStatus = NativeMethods.Initialize(accountCallbackPtr, outlookCallbackPtr, orderCallbackPtr, statusCallbackPtr);
                 blnOnline = initStatus >= INIT_STATUS_OK;
                 accLoad = blnOnline;
             }
@@ -392,7 +392,7 @@ namespace nol_wrapper
         /// </summary>
         public unsafe int fGetTickers(clsNolTickers tickers, enuTypeOfList typeOfList, clsNolTicker filter)
         {
-            int _R_ = STATUS_TICKER_ERR;
+            int result = STATUS_TICKER_ERR;
             try
             {
                 NOL3Client._NolTicker_ nolFilter = new NOL3Client._NolTicker_();
@@ -405,7 +405,7 @@ namespace nol_wrapper
                     fStringToCharArray(nolFilter.Group, filter.Group ?? "");
                 }
                 NOL3Client._NolTickers_ list = new NOL3Client._NolTickers_();
-                _R_ = Module1.GetTickers((int)typeOfList, filter == null ? null : &nolFilter, &list);
+                result = NativeMethods.GetTickers((int)typeOfList, filter == null ? null : &nolFilter, &list);
                 clsNolTickers read = fTickersListUTM(&list);
                 foreach (clsNolTicker ticker in read.TickersList)
                 {
@@ -417,7 +417,7 @@ namespace nol_wrapper
             {
                 raise_evtEventLog(2, "clsNolWrapper::fGetTickers: " + myerr.Message);
             }
-            return _R_;
+            return result;
         }
 
         /// <summary>
@@ -426,7 +426,7 @@ namespace nol_wrapper
         /// </summary>
         public unsafe int fNewOrder(clsOrderRequest request, clsOrderReport report, enuOrderType orderType)
         {
-            int _R_ = -1;
+            int result = -1;
             try
             {
                 NOL3Client._NolOrderRequest_ req = new NOL3Client._NolOrderRequest_();
@@ -452,14 +452,14 @@ namespace nol_wrapper
                 fStringToCharArray(req.DefPayTyp, request.DefPayTyp);
                 fStringToCharArray(req.SessionDt, request.SessionDt);
                 fStringToCharArray(req.ExpireTm, request.ExpireTm);
-                _R_ = Module1.NewOrder(&req, &rep, (int)orderType);
+                result = NativeMethods.NewOrder(&req, &rep, (int)orderType);
                 fOrderReportUTM(&rep, report);
             }
             catch (Exception myerr)
             {
                 raise_evtEventLog(2, "clsNolWrapper::fNewOrder: " + myerr.Message);
             }
-            return _R_;
+            return result;
         }
     }
 }

@@ -49,22 +49,22 @@ namespace nol_wrapper
 
         /// <summary>
         /// The delegates are kept in instance fields so the garbage collector cannot reclaim them
-        /// while unmanaged code still holds the pointers in d1 to d5. A pointer from
+        /// while unmanaged code still holds their pointers. A pointer from
         /// GetFunctionPointerForDelegate stays valid only as long as its delegate is alive.
         /// </summary>
-        private GetAccountCallbackDelegate fp;
-        private GetOutlookCallbackDelegate oc;
-        private GetOrderCallbackDelegate ordc;
-        private GetOnlineCallbackDelegate odc;
+        private GetAccountCallbackDelegate accountCallback;
+        private GetOutlookCallbackDelegate outlookCallback;
+        private GetOrderCallbackDelegate orderCallback;
+        private GetOnlineCallbackDelegate onlineCallback;
 
-        private GetStatusCallbackDelegate statuscallback;
+        private GetStatusCallbackDelegate statusCallback;
 
         // function pointers of the delegates handed to unmanaged code
-        private IntPtr d1;
-        private IntPtr d2;
-        private IntPtr d3;
-        private IntPtr d4;
-        private IntPtr d5;
+        private IntPtr accountCallbackPtr;
+        private IntPtr outlookCallbackPtr;
+        private IntPtr orderCallbackPtr;
+        private IntPtr onlineCallbackPtr;
+        private IntPtr statusCallbackPtr;
 
         public const int INIT_STATUS_DEFAULT = -1;
 
@@ -353,14 +353,14 @@ namespace nol_wrapper
         {
             try
             {
-                fp = new GetAccountCallbackDelegate(fAccountCallback);
-                d1 = Marshal.GetFunctionPointerForDelegate(fp);
-                oc = new GetOutlookCallbackDelegate(fOutlookCallback);
-                d2 = Marshal.GetFunctionPointerForDelegate(oc);
-                ordc = new GetOrderCallbackDelegate(fOrderCallback);
-                d3 = Marshal.GetFunctionPointerForDelegate(ordc);
-                statuscallback = new GetStatusCallbackDelegate(fStatusCallback);
-                d5 = Marshal.GetFunctionPointerForDelegate(statuscallback);
+                accountCallback = new GetAccountCallbackDelegate(fAccountCallback);
+                accountCallbackPtr = Marshal.GetFunctionPointerForDelegate(accountCallback);
+                outlookCallback = new GetOutlookCallbackDelegate(fOutlookCallback);
+                outlookCallbackPtr = Marshal.GetFunctionPointerForDelegate(outlookCallback);
+                orderCallback = new GetOrderCallbackDelegate(fOrderCallback);
+                orderCallbackPtr = Marshal.GetFunctionPointerForDelegate(orderCallback);
+                statusCallback = new GetStatusCallbackDelegate(fStatusCallback);
+                statusCallbackPtr = Marshal.GetFunctionPointerForDelegate(statusCallback);
             }
             catch (Exception myerr)
             {
@@ -983,7 +983,7 @@ namespace nol_wrapper
             Exception Ex = null;
             try
             {
-                Module1.Shutdown();
+                NativeMethods.Shutdown();
 
                 blnSetOnlineCallback = false;
                 blnOnline = false;
@@ -1019,8 +1019,8 @@ namespace nol_wrapper
             Exception Ex = null;
 
             // Returns -1 when an exception is caught. Otherwise it returns whatever
-            // Module1.AddToFilter reports.
-            int _R_ = -1;
+            // NativeMethods.AddToFilter reports.
+            int result = -1;
             try
             {
                 if (!blnSetOnlineCallback)
@@ -1028,7 +1028,7 @@ namespace nol_wrapper
                     blnSetOnlineCallback = fSetOnlineCallback();
                 }
                 sbyte* szTickers = fStringToChar(strTickers);
-                _R_ = Module1.AddToFilter(szTickers, blnTickerIsName);
+                result = NativeMethods.AddToFilter(szTickers, blnTickerIsName);
                 Marshal.FreeHGlobal((IntPtr)szTickers);
             }
             catch (Exception exception2)
@@ -1037,7 +1037,7 @@ namespace nol_wrapper
                 if (IsDebugMode)
                     raise_evtEventLog(2, "clsNolWrapper::fAddToFilter: " + Ex.ToString());
             }
-            return _R_;
+            return result;
         }
 
         /// <summary>
@@ -1045,12 +1045,12 @@ namespace nol_wrapper
         /// </summary>
         public unsafe int fRemoveFromFilter(string strTickers, [MarshalAs(UnmanagedType.U1)] bool blnTickerIsName)
         {
-            int _R_ = -1;
+            int result = -1;
 
             try
             {
                 sbyte* szTickers = fStringToChar(strTickers);
-                _R_ = Module1.RemFromFilter(szTickers, blnTickerIsName);
+                result = NativeMethods.RemFromFilter(szTickers, blnTickerIsName);
                 Marshal.FreeHGlobal((IntPtr)szTickers);
             }
             catch (Exception exception1)
@@ -1060,7 +1060,7 @@ namespace nol_wrapper
             }
 
 
-            return _R_;
+            return result;
         }
 
         /// <summary>
@@ -1069,11 +1069,11 @@ namespace nol_wrapper
         /// </summary>
         public int fRemoveFromFilterAll()
         {
-            int _R_ = -1;
+            int result = -1;
 
             try
             {
-                _R_ = Module1.ClearFilter();
+                result = NativeMethods.ClearFilter();
             }
             catch (Exception exception1)
             {
@@ -1081,7 +1081,7 @@ namespace nol_wrapper
                     raise_evtEventLog(2, "clsNolWrapper::fRemoveFromFilterAll: " + exception1.ToString());
             }
 
-            return _R_;
+            return result;
         }
 
 
@@ -1089,18 +1089,18 @@ namespace nol_wrapper
         /// Unlike the filter methods, a caught exception here returns 0 rather than -1 and is
         /// logged even when IsDebugMode is false.
         /// </summary>
-        public int fSetTradingSess([MarshalAs(UnmanagedType.U1)] bool pisTradingSess)
+        public int fSetTradingSess(bool isTradingSess)
         {
-            int _R_ = 0;
+            int result = 0;
             try
             {
-                _R_ = Module1.SetTradingSess(pisTradingSess);
+                result = NativeMethods.SetTradingSess(isTradingSess);
             }
             catch (Exception myerr)
             {
                 raise_evtEventLog(2, "clsNolWrapper::fSetTradingSess: " + myerr.Message);
             }
-            return _R_;
+            return result;
         }
 
 
