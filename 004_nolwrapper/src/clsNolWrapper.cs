@@ -94,8 +94,8 @@ namespace nol_wrapper
 
         public delegate void LogEventHandler
         (
-            int p0,
-            string p1
+            int intLevel,
+            string strMessage
         );
 
         /// <summary>
@@ -106,8 +106,8 @@ namespace nol_wrapper
 
         protected static void raise_evtEventLog
         (
-            int value0,
-            string value1
+            int intLevel,
+            string strMessage
         )
         {
             // The event is copied to a local before the null check, so a handler unsubscribing on
@@ -116,97 +116,97 @@ namespace nol_wrapper
             LogEventHandler handler = clsNolWrapper.evtEventLog;
             if (handler != null)
             {
-                handler(value0, value1);
+                handler(intLevel, strMessage);
             }
         }
         public delegate void OutlookEventHandler
         (
-            string p0
+            string strMessage
         );
 
         public static event OutlookEventHandler evtOutlookMessage;
 
         protected static void raise_evtOutlookMessage
         (
-            string value0
+            string strMessage
         )
         {
             OutlookEventHandler handler = clsNolWrapper.evtOutlookMessage;
             if (handler != null)
             {
-                handler(value0);
+                handler(strMessage);
             }
         }
         public delegate void QuotesOnlineEventHandler
         (
-            clsNolWrapper.clsRecentInfo p0
+            clsNolWrapper.clsRecentInfo recentInfo
         );
 
         public static event QuotesOnlineEventHandler evtQuotesOnline;
 
         protected static void raise_evtQuotesOnline
         (
-            clsNolWrapper.clsRecentInfo value0
+            clsNolWrapper.clsRecentInfo recentInfo
         )
         {
             QuotesOnlineEventHandler handler = clsNolWrapper.evtQuotesOnline;
             if (handler != null)
             {
-                handler(value0);
+                handler(recentInfo);
             }
         }
         public delegate void StatementEventHandler
         (
-            clsNolWrapper.clsStatementCollection p0
+            clsNolWrapper.clsStatementCollection statements
         );
 
         public static event StatementEventHandler evtStatement;
 
         protected static void raise_evtStatement
         (
-            clsNolWrapper.clsStatementCollection value0
+            clsNolWrapper.clsStatementCollection statements
         )
         {
             StatementEventHandler handler = clsNolWrapper.evtStatement;
             if (handler != null)
             {
-                handler(value0);
+                handler(statements);
             }
         }
 
         public delegate void OrderReportEventHandler
         (
-            clsNolWrapper.clsOrderReport p0
+            clsNolWrapper.clsOrderReport orderReport
         );
         public static event OrderReportEventHandler evtOrderReport;
 
         protected static void raise_evtOrderReport
         (
-            clsNolWrapper.clsOrderReport value0
+            clsNolWrapper.clsOrderReport orderReport
         )
         {
             OrderReportEventHandler handler = clsNolWrapper.evtOrderReport;
             if (handler != null)
             {
-                handler(value0);
+                handler(orderReport);
             }
         }
         public delegate void ConnectionStatusHandler
         (
-            int p0
+            int intStatus
         );
 
         public static event ConnectionStatusHandler evtConnectionStatus;
 
         protected static void raise_evtConnectionStatus
         (
-            int value0
+            int intStatus
         )
         {
             ConnectionStatusHandler handler = clsNolWrapper.evtConnectionStatus;
             if (handler != null)
             {
-                handler(value0);
+                handler(intStatus);
             }
         }
         #endregion
