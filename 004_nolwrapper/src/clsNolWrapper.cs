@@ -267,16 +267,14 @@ namespace nol_wrapper
         /// </summary>
         private unsafe sbyte* fStringToChar(string strValue)
         {
-            IntPtr p;
-            p = Marshal.StringToHGlobalAnsi(strValue);
-            return (sbyte*)p.ToPointer();
+            return (sbyte*)Marshal.StringToHGlobalAnsi(strValue).ToPointer();
         }
 
         /// <summary>
         /// Delegates to the two-argument overload, so the same buffer preconditions apply. The
         /// zeroTermIdentifier flag does not change the result.
         /// </summary>
-        private unsafe void fStringToCharArray(sbyte* t, string strValue, [MarshalAs(UnmanagedType.U1)] bool zeroTermIdentifier)
+        private unsafe void fStringToCharArray(sbyte* t, string strValue, bool zeroTermIdentifier)
         {
             try
             {
@@ -366,7 +364,6 @@ namespace nol_wrapper
             {
                 if (IsDebugMode)
                     raise_evtEventLog(2, "clsNolWrapper::clsNolWrapper: " + myerr.ToString());
-                return;
             }
         }
 
@@ -392,20 +389,16 @@ namespace nol_wrapper
             {
                 try
                 {
-                    string str;
-                    str = "";
-                    this.Isin = str;
-                    this.Name = str;
-                    this.MarketCode = str;
-                    this.CFI = str;
-                    this.Group = str;
+                    this.Isin = "";
+                    this.Name = "";
+                    this.MarketCode = "";
+                    this.CFI = "";
+                    this.Group = "";
                 }
                 catch (Exception myex)
                 {
                     if (IsDebugMode)
                         raise_evtEventLog(2, "clsNolWrapper::clsNolTicker::clsNolTicker: " + myex.ToString());
-
-                    return;
                 }
             }
         }
@@ -460,8 +453,6 @@ namespace nol_wrapper
                 {
                     if (IsDebugMode)
                         raise_evtEventLog(2, "clsNolWrapper::clsNolTickers::clsNolTickers: " + myex.ToString());
-
-                    return;
                 }
             }
         }
@@ -493,7 +484,6 @@ namespace nol_wrapper
                 {
                     if (IsDebugMode)
                         raise_evtEventLog(2, "clsNolWrapper::clsNolBidAskTbl::clsNolBidAskTbl: " + myex.ToString());
-                    return;
                 }
             }
         }
@@ -540,7 +530,6 @@ namespace nol_wrapper
                 {
                     if (IsDebugMode)
                     raise_evtEventLog(2, "clsNolWrapper::clsNolOffers::clsNolOffers: " + myex.ToString());
-                    return;
                 }
             }
         }
@@ -610,9 +599,7 @@ namespace nol_wrapper
                     this.ticker = new clsNolWrapper.clsNolTicker();
                     this.ValoLT = 0;
                     this.VoLT = 0;
-                    string str;
-                    str = "";
-                    this.ToLT = str;
+                    this.ToLT = "";
                     this.Open = 0;
                     this.High = 0;
                     this.Low = 0;
@@ -624,8 +611,8 @@ namespace nol_wrapper
                     this.TotalVolume = 0;
                     this.TotalValue = 0;
                     this.OpenInterest = 0;
-                    this.Phase = str;
-                    this.Status = str;
+                    this.Phase = "";
+                    this.Status = "";
                     this.BidAmount = 0;
                     this.AskAmount = 0;
                     this.OpenValue = 0;
@@ -638,7 +625,6 @@ namespace nol_wrapper
                 {
                     if (IsDebugMode)
                     raise_evtEventLog(2, "clsNolWrapper::clsRecentInfo::clsRecentInfo: " + myex.ToString());
-                    return;
                 }
             }
         }
@@ -718,47 +704,43 @@ namespace nol_wrapper
             /// </summary>
             public clsOrderReport()
             {
-                string str;
                 try
                 {
-                    this.BitMask = (long)0;
+                    this.BitMask = 0;
                     this.ID = 0;
-                    string str1 = "";
-                    this.OrdID = str1;
-                    this.OrdID2 = str1;
-                    this.StatReqID = str1;
-                    this.ExecID = str1;
+                    this.OrdID = "";
+                    this.OrdID2 = "";
+                    this.StatReqID = "";
+                    this.ExecID = "";
                     this.RejRsn = 0;
-                    this.Acct = str1;
+                    this.Acct = "";
                     this.ticker = new clsNolWrapper.clsNolTicker();
-                    str = "";
-                    this.Side = str;
+                    this.Side = "";
                     this.Qty = 0;
-                    this.OrdTyp = str;
-                    this.Px = (float)0;
-                    this.StopPx = (float)0;
-                    this.Ccy = str;
-                    this.TmInForce = str;
-                    this.ExpireDt = str;
-                    this.LastPx = (float)0;
+                    this.OrdTyp = "";
+                    this.Px = 0;
+                    this.StopPx = 0;
+                    this.Ccy = "";
+                    this.TmInForce = "";
+                    this.ExpireDt = "";
+                    this.LastPx = 0;
                     this.LastQty = 0;
                     this.LeavesQty = 0;
                     this.CumQty = 0;
-                    this.TxnTm = str;
-                    this.Comm = (float)0;
-                    this.NetMny = (float)0;
+                    this.TxnTm = "";
+                    this.Comm = 0;
+                    this.NetMny = 0;
                     this.MinQty = 0;
                     this.DisplayQty = 0;
-                    this.TrgrPx = (float)0;
-                    this.DefPayTyp = str;
-                    this.Txt = str;
-                    this.ExpireTm = str;
+                    this.TrgrPx = 0;
+                    this.DefPayTyp = "";
+                    this.Txt = "";
+                    this.ExpireTm = "";
                 }
                 catch (Exception myex)
                 {
                     if (IsDebugMode)
                     raise_evtEventLog(2, "clsNolWrapper::clsOrderReport::clsOrderReport: " + myex.ToString());
-                    return;
                 }
             }
         }
@@ -808,37 +790,33 @@ namespace nol_wrapper
 
             public clsOrderRequest()
             {
-                string str;
                 try
                 {
                     this.BitMask = 0;
-                    string str1 = "";
-                    this.OrigID = str1;
-                    this.OrdID = str1;
-                    this.OrdID2 = str1;
-                    this.Acct = str1;
+                    this.OrigID = "";
+                    this.OrdID = "";
+                    this.OrdID2 = "";
+                    this.Acct = "";
                     this.MinQty = 0;
                     this.DisplayQty = 0;
                     this.ticker = new clsNolWrapper.clsNolTicker();
-                    str = "";
-                    this.Side = str;
+                    this.Side = "";
                     this.Qty = 0;
-                    this.OrdTyp = str;
-                    this.Px = (float)0;
-                    this.StopPx = (float)0;
-                    this.Ccy = str;
-                    this.TmInForce = str;
-                    this.ExpireDt = str;
-                    this.TrgrPx = (float)0;
-                    this.DefPayTyp = str;
-                    this.SessionDt = str;
-                    this.ExpireTm = str;
+                    this.OrdTyp = "";
+                    this.Px = 0;
+                    this.StopPx = 0;
+                    this.Ccy = "";
+                    this.TmInForce = "";
+                    this.ExpireDt = "";
+                    this.TrgrPx = 0;
+                    this.DefPayTyp = "";
+                    this.SessionDt = "";
+                    this.ExpireTm = "";
                 }
                 catch (Exception myex)
                 {
                     if (IsDebugMode)
                     raise_evtEventLog(2, "clsNolWrapper::clsOrderRequest::clsOrderRequest: " + myex.ToString());
-                    return;
                 }
             }
         }
@@ -851,9 +829,8 @@ namespace nol_wrapper
 
             public clsFund()
             {
-                string str = "";
-                this.name = str;
-                this.value = str;
+                this.name = "";
+                this.value = "";
             }
         }
 
@@ -939,10 +916,9 @@ namespace nol_wrapper
 
             public clsStatement()
             {
-                string str = "";
-                this.name = str;
-                this.type = str;
-                this.ike = str;
+                this.name = "";
+                this.type = "";
+                this.ike = "";
                 this.ptrFund = new clsNolWrapper.clsFundCollection();
                 this.sizefund = 0;
                 this.ptrPos = new clsNolWrapper.clsPosCollection();
@@ -973,14 +949,13 @@ namespace nol_wrapper
         #endregion
 
         static bool accLoad = false;
-        static int initStatus = -1;
+        static int initStatus = INIT_STATUS_DEFAULT;
         /// <summary>
         /// The flags are cleared only after Shutdown returns without throwing. On failure they keep
         /// their values and the message is logged regardless of IsDebugMode.
         /// </summary>
         public void fDisconnect()
         {
-            Exception Ex = null;
             try
             {
                 NativeMethods.Shutdown();
@@ -988,17 +963,15 @@ namespace nol_wrapper
                 blnSetOnlineCallback = false;
                 blnOnline = false;
             }
-            catch (Exception exception1)
+            catch (Exception myerr)
             {
-                Ex = exception1;
-                raise_evtEventLog(2, Ex.Message);
+                raise_evtEventLog(2, myerr.Message);
             }
         }
 
         /// <summary>
         /// Reads a static flag, so every instance reports the same online state.
         /// </summary>
-        [return: MarshalAs(UnmanagedType.U1)]
         public bool fIsOnline()
         {
             return blnOnline;
@@ -1014,10 +987,8 @@ namespace nol_wrapper
         /// The online callback is registered lazily on the first call. If fSetOnlineCallback
         /// returns false, the next call tries again.
         /// </summary>
-        public unsafe int fAddToFilter(string strTickers, [MarshalAs(UnmanagedType.U1)] bool blnTickerIsName)
+        public unsafe int fAddToFilter(string strTickers, bool blnTickerIsName)
         {
-            Exception Ex = null;
-
             // Returns -1 when an exception is caught. Otherwise it returns whatever
             // NativeMethods.AddToFilter reports.
             int result = -1;
@@ -1031,11 +1002,10 @@ namespace nol_wrapper
                 result = NativeMethods.AddToFilter(szTickers, blnTickerIsName);
                 Marshal.FreeHGlobal((IntPtr)szTickers);
             }
-            catch (Exception exception2)
+            catch (Exception myerr)
             {
-                Ex = exception2;
                 if (IsDebugMode)
-                    raise_evtEventLog(2, "clsNolWrapper::fAddToFilter: " + Ex.ToString());
+                    raise_evtEventLog(2, "clsNolWrapper::fAddToFilter: " + myerr.ToString());
             }
             return result;
         }
@@ -1043,7 +1013,7 @@ namespace nol_wrapper
         /// <summary>
         /// Returns -1 when an exception is caught, and the error is logged only in debug mode.
         /// </summary>
-        public unsafe int fRemoveFromFilter(string strTickers, [MarshalAs(UnmanagedType.U1)] bool blnTickerIsName)
+        public unsafe int fRemoveFromFilter(string strTickers, bool blnTickerIsName)
         {
             int result = -1;
 
@@ -1053,10 +1023,10 @@ namespace nol_wrapper
                 result = NativeMethods.RemFromFilter(szTickers, blnTickerIsName);
                 Marshal.FreeHGlobal((IntPtr)szTickers);
             }
-            catch (Exception exception1)
+            catch (Exception myerr)
             {
                 if (IsDebugMode)
-                    raise_evtEventLog(2, "clsNolWrapper::fRemoveFromFilter: " + exception1.ToString());
+                    raise_evtEventLog(2, "clsNolWrapper::fRemoveFromFilter: " + myerr.ToString());
             }
 
 
@@ -1075,10 +1045,10 @@ namespace nol_wrapper
             {
                 result = NativeMethods.ClearFilter();
             }
-            catch (Exception exception1)
+            catch (Exception myerr)
             {
                 if (IsDebugMode)
-                    raise_evtEventLog(2, "clsNolWrapper::fRemoveFromFilterAll: " + exception1.ToString());
+                    raise_evtEventLog(2, "clsNolWrapper::fRemoveFromFilterAll: " + myerr.ToString());
             }
 
             return result;
@@ -1119,48 +1089,47 @@ namespace nol_wrapper
                 // String fields are zero-terminated char arrays inside the struct, and each one's
                 // size is the gap to the next offset. OrdID at 12 and OrdID2 at 27 give a 15-byte
                 // array, and Isin at 100 with Name at 113 gives 13 bytes.
-                pOrder.OrdID = Marshal.PtrToStringAnsi(new IntPtr((long)12 + order.ToInt64()));
-                pOrder.OrdID2 = Marshal.PtrToStringAnsi(new IntPtr((long)27 + order.ToInt64()));
-                pOrder.StatReqID = Marshal.PtrToStringAnsi(new IntPtr((long)42 + order.ToInt64()));
-                pOrder.ExecID = Marshal.PtrToStringAnsi(new IntPtr((long)57 + order.ToInt64()));
+                pOrder.OrdID = Marshal.PtrToStringAnsi(order + 12);
+                pOrder.OrdID2 = Marshal.PtrToStringAnsi(order + 27);
+                pOrder.StatReqID = Marshal.PtrToStringAnsi(order + 42);
+                pOrder.ExecID = Marshal.PtrToStringAnsi(order + 57);
                 // ExecTyp and Stat are single bytes at 72 and 73, cast to sbyte, so stored values
                 // above 127 come out negative. RejRsn starts at 76, so bytes 74 and 75 are never
                 // read.
                 pOrder.ExecTyp = (sbyte)Marshal.ReadByte(order, 72);
                 pOrder.Stat = (sbyte)Marshal.ReadByte(order, 73);
                 pOrder.RejRsn = Marshal.ReadInt32(order, 76);
-                pOrder.Acct = Marshal.PtrToStringAnsi(new IntPtr((long)80 + order.ToInt64()));
-                pOrder.ticker.Isin = Marshal.PtrToStringAnsi(new IntPtr((long)100 + order.ToInt64()));
-                pOrder.ticker.Name = Marshal.PtrToStringAnsi(new IntPtr((long)113 + order.ToInt64()));
-                pOrder.ticker.MarketCode = Marshal.PtrToStringAnsi(new IntPtr((long)134 + order.ToInt64()));
-                pOrder.Side = Marshal.PtrToStringAnsi(new IntPtr((long)152 + order.ToInt64()));
+                pOrder.Acct = Marshal.PtrToStringAnsi(order + 80);
+                pOrder.ticker.Isin = Marshal.PtrToStringAnsi(order + 100);
+                pOrder.ticker.Name = Marshal.PtrToStringAnsi(order + 113);
+                pOrder.ticker.MarketCode = Marshal.PtrToStringAnsi(order + 134);
+                pOrder.Side = Marshal.PtrToStringAnsi(order + 152);
                 pOrder.Qty = Marshal.ReadInt32(order, 156);
-                pOrder.OrdTyp = Marshal.PtrToStringAnsi(new IntPtr((long)160 + order.ToInt64()));
-                pOrder.Px = (float)Marshal.PtrToStructure(new IntPtr((long)164 + order.ToInt64()), Type.GetType("System.Single"));
-                pOrder.StopPx = (float)Marshal.PtrToStructure(new IntPtr((long)168 + order.ToInt64()), Type.GetType("System.Single"));
-                pOrder.Ccy = Marshal.PtrToStringAnsi(new IntPtr((long)172 + order.ToInt64()));
-                pOrder.TmInForce = Marshal.PtrToStringAnsi(new IntPtr((long)178 + order.ToInt64()));
-                pOrder.ExpireDt = Marshal.PtrToStringAnsi(new IntPtr((long)180 + order.ToInt64()));
-                pOrder.LastPx = (float)Marshal.PtrToStructure(new IntPtr((long)192 + order.ToInt64()), Type.GetType("System.Single"));
+                pOrder.OrdTyp = Marshal.PtrToStringAnsi(order + 160);
+                pOrder.Px = (float)Marshal.PtrToStructure(order + 164, typeof(float));
+                pOrder.StopPx = (float)Marshal.PtrToStructure(order + 168, typeof(float));
+                pOrder.Ccy = Marshal.PtrToStringAnsi(order + 172);
+                pOrder.TmInForce = Marshal.PtrToStringAnsi(order + 178);
+                pOrder.ExpireDt = Marshal.PtrToStringAnsi(order + 180);
+                pOrder.LastPx = (float)Marshal.PtrToStructure(order + 192, typeof(float));
                 pOrder.LastQty = Marshal.ReadInt32(order, 196);
                 pOrder.LeavesQty = Marshal.ReadInt32(order, 200);
                 pOrder.CumQty = Marshal.ReadInt32(order, 204);
-                pOrder.TxnTm = Marshal.PtrToStringAnsi(new IntPtr((long)208 + order.ToInt64()));
-                pOrder.Comm = (float)Marshal.PtrToStructure(new IntPtr((long)228 + order.ToInt64()), Type.GetType("System.Single"));
-                pOrder.NetMny = (float)Marshal.PtrToStructure(new IntPtr((long)232 + order.ToInt64()), Type.GetType("System.Single"));
+                pOrder.TxnTm = Marshal.PtrToStringAnsi(order + 208);
+                pOrder.Comm = (float)Marshal.PtrToStructure(order + 228, typeof(float));
+                pOrder.NetMny = (float)Marshal.PtrToStructure(order + 232, typeof(float));
                 pOrder.MinQty = Marshal.ReadInt32(order, 236);
                 pOrder.DisplayQty = Marshal.ReadInt32(order, 240);
-                pOrder.TrgrPx = (float)Marshal.PtrToStructure(new IntPtr((long)244 + order.ToInt64()), Type.GetType("System.Single"));
-                pOrder.DefPayTyp = Marshal.PtrToStringAnsi(new IntPtr((long)248 + order.ToInt64()));
+                pOrder.TrgrPx = (float)Marshal.PtrToStructure(order + 244, typeof(float));
+                pOrder.DefPayTyp = Marshal.PtrToStringAnsi(order + 248);
                 pOrder.BizRejRsn = (sbyte)Marshal.ReadByte(order, 250);
-                pOrder.Txt = Marshal.PtrToStringAnsi(new IntPtr((long)251 + order.ToInt64()));
-                pOrder.ExpireTm = Marshal.PtrToStringAnsi(new IntPtr((long)411 + order.ToInt64()));
+                pOrder.Txt = Marshal.PtrToStringAnsi(order + 251);
+                pOrder.ExpireTm = Marshal.PtrToStringAnsi(order + 411);
             }
             catch (Exception myerr)
             {
                 if (IsDebugMode)
                     raise_evtEventLog(2, "clsNolWrapper::fOrderReportUTM: " + myerr.ToString());
-                return;
             }
         }
 
@@ -1171,15 +1140,13 @@ namespace nol_wrapper
         private static unsafe clsNolWrapper.clsNolTickers fTickersListUTM(NOL3Client._NolTickers_* tickersList)
         {
             IntPtr NolTickers = (IntPtr)tickersList;
-            int index = 0;
-            clsNolWrapper.clsNolTicker ticker = null;
             clsNolWrapper.clsNolTickers tickers = new clsNolWrapper.clsNolTickers();
             try
             {
-                index = 0;
+                int index = 0;
                 while (index < Marshal.ReadInt32(NolTickers, IntPtr.Size))
                 {
-                    ticker = new clsNolWrapper.clsNolTicker();
+                    clsNolWrapper.clsNolTicker ticker = new clsNolWrapper.clsNolTicker();
                     // Each entry is 52 bytes: Isin at 0, Name at 13, MarketCode at 34, CFI at 37
                     // and Group at 44. For index 2 the entry starts 104 bytes into the array, so
                     // its Name is read at array + 117.
@@ -1200,14 +1167,13 @@ namespace nol_wrapper
             {
                 if (IsDebugMode)
                     raise_evtEventLog(2, "clsNolWrapper::fTickersListUTM: " + myerr.ToString());
-                return tickers;
             }
             return tickers;
         }
 
         #region IDisposable Members
 
-        protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
+        protected virtual void Dispose(bool disposing)
         {
         }
 
