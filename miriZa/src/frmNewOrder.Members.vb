@@ -10,6 +10,7 @@ Partial Friend Class frmNewOrder
 
     Friend Event evtGetSecuritiesList As evtGetSecuritiesListEventHandler
     Friend Event evtGetSecurityInfo As evtGetSecurityInfoEventHandler
+    Friend Event evtGetActiveOrdersList As evtGetActiveOrdersListEventHandler
 
     Friend Delegate Sub evtGetSecuritiesListEventHandler(ByRef arList As ArrayList)
     Friend Delegate Sub evtGetSecurityInfoEventHandler(ByVal strSecurityName As String, ByRef Security As clsSecurity)

@@ -43,6 +43,4 @@ Partial Class frmNewOrder
     Friend WithEvents cmbTrailingStopOrderType As ComboBox
     Friend WithEvents pnlLimitStopOrderTypeError As Panel
     Friend WithEvents cmbLimitStopOrderType As ComboBox
-
-    Friend Event evtGetActiveOrdersList As evtGetActiveOrdersListEventHandler
 End Class
