@@ -8,7 +8,7 @@ Friend Class clsConfig
     Friend Shared strLogPath As String = Application.StartupPath & "\Log"
     Friend Shared strConfigPath As String = Application.StartupPath & "\Config"
 
-    Friend Shared strSecuritesFile As String = strDataPath & "\securities.xml"
+    Friend Shared strSecuritiesFile As String = strDataPath & "\securities.xml"
     Friend Shared strTransactionsActivePath As String = Application.StartupPath & "\Transactions\Active"
     Friend Shared strTransactionsArchivePath As String = Application.StartupPath & "\Transactions\Archive"
     Friend Shared strOrderCancelConditionsPath As String = Application.StartupPath & "\Transactions\CancelConditions"

@@ -3,7 +3,7 @@ Imports System.Xml
 
 ''' <summary>
 ''' One condition that gates a conditional order. The current value of a quote element, or
-''' another order's state, is compared with Value using ComparisionOperator. The check can run
+''' another order's state, is compared with Value using ComparisonOperator. The check can run
 ''' from a quote update, from an order state change, or on its own.
 ''' </summary>
 Friend Class clsOrderCondition
@@ -60,7 +60,7 @@ Friend Class clsOrderCondition
     'Element cen, z którego zależy cena danego zlecenia
     Friend QuotesElement As enuQuotesElement = enuQuotesElement.UNKNOWN
     'Operator porównania
-    Friend ComparisionOperator As String = ""
+    Friend ComparisonOperator As String = ""
     'Wartość ceny lub statusu, który pociąga za sobą insert
     Friend Value As Decimal = Nothing
 
@@ -74,7 +74,7 @@ Friend Class clsOrderCondition
     ''' For ORDERS only the leading digits of strName are kept in Name, so it can be matched
     ''' against order IDs. NameDisplayed keeps the full text.
     ''' </summary>
-    Friend Sub New(ByVal intType As enuConditionDependency, ByVal strName As String, ByVal intQuotesElement As enuQuotesElement, ByVal strComparisionOperator As String, ByVal decValue As Decimal)
+    Friend Sub New(ByVal intType As enuConditionDependency, ByVal strName As String, ByVal intQuotesElement As enuQuotesElement, ByVal strComparisonOperator As String, ByVal decValue As Decimal)
         Me.Type = intType
         Me.NameDisplayed = strName
         If (Me.Type = enuConditionDependency.ORDERS) Then
@@ -83,7 +83,7 @@ Friend Class clsOrderCondition
             Me.Name = strName
         End If
         Me.QuotesElement = intQuotesElement
-        Me.ComparisionOperator = strComparisionOperator
+        Me.ComparisonOperator = strComparisonOperator
         Me.Value = decValue
     End Sub
 
@@ -223,7 +223,7 @@ Friend Class clsOrderCondition
             ' Reached only for values above 0, so a zero or negative value, such as an element
             ' the handler left unset, is never true. The operator must be exactly one of these
             ' six strings; any other string gives False.
-            Select Case Me.ComparisionOperator
+            Select Case Me.ComparisonOperator
                 Case "="
                     blnOperatorResult = (decElementValue = Me.Value)
                 Case "<>"
@@ -308,7 +308,7 @@ Friend Class clsOrderCondition
         objXML.fAddChildElement(_mstrCondElementTag, Me.Name, Nothing)
         objXML.fAddChildElement(_mstrCondElementDisplayedTag, Me.NameDisplayed, Nothing)
         objXML.fAddChildElement(_mstrCondQuotesElementTag, Me.QuotesElement, Nothing)
-        objXML.fAddChildElement(_mstrCondOperatorTag, Me.ComparisionOperator, Nothing)
+        objXML.fAddChildElement(_mstrCondOperatorTag, Me.ComparisonOperator, Nothing)
         ' Decimal.ToString follows the current culture, so the separator may be a comma or a
         ' dot; fXMLLoad has a fallback for this.
         objXML.fAddChildElement(_mstrCondValueTag, Me.Value.ToString, Nothing)
@@ -363,7 +363,7 @@ Friend Class clsOrderCondition
                     Case _mstrCondQuotesElementTag
                         QuotesElement = CType(objOrderRoot.ChildNodes.Item(intChildIdx).InnerText, Integer)
                     Case _mstrCondOperatorTag
-                        ComparisionOperator = objOrderRoot.ChildNodes.Item(intChildIdx).InnerText
+                        ComparisonOperator = objOrderRoot.ChildNodes.Item(intChildIdx).InnerText
                     Case _mstrCondValueTag
                         ' Parsed with the current culture and no thousands separator, so a value
                         ' written with another culture's separator goes to the fallback parser.
@@ -402,7 +402,7 @@ Friend Class clsOrderCondition
         Dim blnDifferent As Boolean = False
 
         'Mean that they are different
-        If ((Me.Type <> objCondition.Type) OrElse (Me.Name.ToUpper.Trim <> objCondition.Name.ToUpper.Trim) OrElse (Me.Value <> objCondition.Value) OrElse (Me.ComparisionOperator.ToUpper.Trim <> objCondition.ComparisionOperator)) Then
+        If ((Me.Type <> objCondition.Type) OrElse (Me.Name.ToUpper.Trim <> objCondition.Name.ToUpper.Trim) OrElse (Me.Value <> objCondition.Value) OrElse (Me.ComparisonOperator.ToUpper.Trim <> objCondition.ComparisonOperator)) Then
             blnDifferent = True
         End If
 

@@ -120,7 +120,7 @@ Friend Class clsSecurities
         Dim objXML As New clsXML(_strXMLRootName)
         ' Stops LoadXml from resolving external DTDs or entities referenced by the file.
         objXML.XmlResolver = Nothing
-        Dim filReadFile As New IO.FileStream(clsConfig.strSecuritesFile, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim filReadFile As New IO.FileStream(clsConfig.strSecuritiesFile, IO.FileMode.Open, IO.FileAccess.Read)
         Dim strmRead As New IO.StreamReader(filReadFile)
         strmRead.BaseStream.Seek(0, IO.SeekOrigin.Begin)
         Dim strContent As String = strmRead.ReadToEnd
@@ -246,7 +246,7 @@ Friend Class clsSecurities
             New clsAttribute(_strXMLAttrOffersName, Me.pItem(intCount).Offers))
         Next
 
-        filSaveFile = New IO.FileStream(clsConfig.strSecuritesFile, IO.FileMode.Create, IO.FileAccess.Write)
+        filSaveFile = New IO.FileStream(clsConfig.strSecuritiesFile, IO.FileMode.Create, IO.FileAccess.Write)
         Dim strmWrite As New IO.StreamWriter(filSaveFile)
         strmWrite.BaseStream.Seek(0, IO.SeekOrigin.Begin)
         strmWrite.Write(objXML.fToXMLString)

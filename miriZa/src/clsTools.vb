@@ -16,8 +16,8 @@ Friend Class clsTools
     ''' comma culture and yields 12.5. Empty or null input throws.
     ''' </summary>
     Friend Shared Function fStringToDecimal(ByVal strValue As String) As Decimal
-        Dim strPatern As String = "[^0-9]"
-        Dim objRegex As New System.Text.RegularExpressions.Regex(strPatern, System.Text.RegularExpressions.RegexOptions.Compiled _
+        Dim strPattern As String = "[^0-9]"
+        Dim objRegex As New System.Text.RegularExpressions.Regex(strPattern, System.Text.RegularExpressions.RegexOptions.Compiled _
             Or System.Text.RegularExpressions.RegexOptions.RightToLeft)
         Dim decResult As Decimal
 
@@ -46,13 +46,13 @@ Friend Class clsTools
        ByVal dtDefault As DateTime) As DateTime
         Dim dtResult As DateTime = dtDefault
 
-        Dim strPaternDate As String = "[0-9]{2,4}[\.\-\\\/]{1}[0-9]{2}[\.\-\\\/]{1}[0-9]{2,4}"
-        Dim strPaternTime As String = "[0-9]{2}:[0-9]{2}(:[0-9]{2})?"
+        Dim strPatternDate As String = "[0-9]{2,4}[\.\-\\\/]{1}[0-9]{2}[\.\-\\\/]{1}[0-9]{2,4}"
+        Dim strPatternTime As String = "[0-9]{2}:[0-9]{2}(:[0-9]{2})?"
 
         Dim objRegexDate As New System.Text.RegularExpressions.Regex( _
-            strPaternDate, System.Text.RegularExpressions.RegexOptions.Compiled)
+            strPatternDate, System.Text.RegularExpressions.RegexOptions.Compiled)
         Dim objRegexTime As New System.Text.RegularExpressions.Regex( _
-            strPaternTime, System.Text.RegularExpressions.RegexOptions.Compiled)
+            strPatternTime, System.Text.RegularExpressions.RegexOptions.Compiled)
 
         Dim dtResultTemp As DateTime = dtDefault
 

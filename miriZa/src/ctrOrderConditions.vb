@@ -94,16 +94,16 @@ Friend Class ctrOrderConditions
         ' The deactivation block moves up by exactly the distance between the two headers, so its
         ' header takes the hidden activation header's place. For example, headers at 0 and 69 move
         ' everything up 69 px.
-        Dim MoveHight As Integer = _lblDeactivationHeader.Top - _lblActivationHeader.Top
-        _lblDeactivationHeader.Top -= MoveHight
+        Dim intMoveHeight As Integer = _lblDeactivationHeader.Top - _lblActivationHeader.Top
+        _lblDeactivationHeader.Top -= intMoveHeight
         For intRowIndex = 0 To _DeactivationConditionRows.Count - 1
-            _DeactivationConditionRows(intRowIndex).pType.Top -= MoveHight
-            _DeactivationConditionRows(intRowIndex).pElement.Top -= MoveHight
-            _DeactivationConditionRows(intRowIndex).pQuotesElement.Top -= MoveHight
-            _DeactivationConditionRows(intRowIndex).pOperator.Top -= MoveHight
-            _DeactivationConditionRows(intRowIndex).pValue.Top -= MoveHight
-            _DeactivationConditionRows(intRowIndex).pButtonAdd.Top -= MoveHight
-            _DeactivationConditionRows(intRowIndex).pButtonDel.Top -= MoveHight
+            _DeactivationConditionRows(intRowIndex).pType.Top -= intMoveHeight
+            _DeactivationConditionRows(intRowIndex).pElement.Top -= intMoveHeight
+            _DeactivationConditionRows(intRowIndex).pQuotesElement.Top -= intMoveHeight
+            _DeactivationConditionRows(intRowIndex).pOperator.Top -= intMoveHeight
+            _DeactivationConditionRows(intRowIndex).pValue.Top -= intMoveHeight
+            _DeactivationConditionRows(intRowIndex).pButtonAdd.Top -= intMoveHeight
+            _DeactivationConditionRows(intRowIndex).pButtonDel.Top -= intMoveHeight
         Next
     End Sub
 
@@ -387,7 +387,7 @@ Friend Class ctrOrderConditions
 
                 ' The operator goes last so the quotes handler's reset cannot overwrite it. For a
                 ' session status, that handler has already fixed the operator to "=".
-                colControls(intRowIndex).pOperator.Text = colConditions(intRowIndex).ComparisionOperator
+                colControls(intRowIndex).pOperator.Text = colConditions(intRowIndex).ComparisonOperator
             End If
         Next
 
@@ -1072,7 +1072,7 @@ Friend Class ctrOrderConditions
             _Operator.Width = 116
             _Operator.Height = 24
             _Operator.Location = New Point(_QuotesElement.Location.X + _QuotesElement.Width + 6, intY)
-            _Operator.Text = OrderCondition.ComparisionOperator
+            _Operator.Text = OrderCondition.ComparisonOperator
 
             _Value.Name = Choose(ConditionType, _constActivationValueName, _constDeactivationValueName) & intRowIndex
             _Value.Width = 116

@@ -47,7 +47,7 @@ Friend Class frmCancelCondition
                 ' the enum values must match the order of clsConditionDependencyTypes.
                 cmbCancelDependencyType.SelectedIndex = .Type
                 cmbCancelElement.Text = .NameDisplayed
-                cmbCancelOperator.Text = .ComparisionOperator
+                cmbCancelOperator.Text = .ComparisonOperator
                 Select Case .Type
                     Case clsOrderCondition.enuConditionDependency.SECURITY
                         cmbCancelValue.Text = .Value
@@ -207,7 +207,7 @@ Friend Class frmCancelCondition
                             oOrderCancelCondition.Name = cmbCancelElement.Text
                         End If
                         oOrderCancelCondition.NameDisplayed = cmbCancelElement.Text
-                        oOrderCancelCondition.ComparisionOperator = cmbCancelOperator.Text
+                        oOrderCancelCondition.ComparisonOperator = cmbCancelOperator.Text
                         Select Case oOrderCancelCondition.Type
                             Case clsOrderCondition.enuConditionDependency.SECURITY
                                 oOrderCancelCondition.Value = cmbCancelValue.Text

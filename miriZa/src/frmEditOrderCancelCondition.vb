@@ -49,7 +49,7 @@ Friend Class frmEditOrderCancelCondition
             For intCondition As Integer = 0 To CancelCondition.Conditions.Count - 1
                 Dim Condition As clsOrderCondition = CancelCondition.Conditions(intCondition)
                 dgvConditions.Rows(dgvConditions.Rows.Add(CancelCondition.IDOrder, DependencyTypes.pItemById(Condition.Type).Name,
-                                       String.Format("{0} {1} {2}", Condition.NameDisplayed, Condition.ComparisionOperator, Condition.Value),
+                                       String.Format("{0} {1} {2}", Condition.NameDisplayed, Condition.ComparisonOperator, Condition.Value),
                                        If(CancelCondition.OrderNotFound, "Nie znaleziono zlecenia", CancelCondition.State.ToString))).Tag = Condition
             Next
         Next

@@ -26,7 +26,7 @@ Partial Class frmError
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
         Me.lblErrorHeader = New System.Windows.Forms.Label
         Me.txtDescription = New System.Windows.Forms.TextBox
-        Me.txtDetailt = New System.Windows.Forms.TextBox
+        Me.txtDetails = New System.Windows.Forms.TextBox
         Me.lblErrorDescription = New System.Windows.Forms.Label
         Me.lblErrorDetails = New System.Windows.Forms.Label
         Me.btnOK = New System.Windows.Forms.Button
@@ -64,17 +64,17 @@ Partial Class frmError
         Me.txtDescription.Size = New System.Drawing.Size(356, 70)
         Me.txtDescription.TabIndex = 2
         '
-        'txtDetailt
+        'txtDetails
         '
-        Me.txtDetailt.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.txtDetails.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.txtDetailt.Location = New System.Drawing.Point(12, 197)
-        Me.txtDetailt.Multiline = True
-        Me.txtDetailt.Name = "txtDetailt"
-        Me.txtDetailt.ReadOnly = True
-        Me.txtDetailt.ScrollBars = System.Windows.Forms.ScrollBars.Both
-        Me.txtDetailt.Size = New System.Drawing.Size(356, 100)
-        Me.txtDetailt.TabIndex = 3
+        Me.txtDetails.Location = New System.Drawing.Point(12, 197)
+        Me.txtDetails.Multiline = True
+        Me.txtDetails.Name = "txtDetails"
+        Me.txtDetails.ReadOnly = True
+        Me.txtDetails.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.txtDetails.Size = New System.Drawing.Size(356, 100)
+        Me.txtDetails.TabIndex = 3
         '
         'lblErrorDescription
         '
@@ -117,7 +117,7 @@ Partial Class frmError
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.lblErrorDetails)
         Me.Controls.Add(Me.lblErrorDescription)
-        Me.Controls.Add(Me.txtDetailt)
+        Me.Controls.Add(Me.txtDetails)
         Me.Controls.Add(Me.txtDescription)
         Me.Controls.Add(Me.lblErrorHeader)
         Me.Controls.Add(Me.PictureBox1)
@@ -136,7 +136,7 @@ Partial Class frmError
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents lblErrorHeader As System.Windows.Forms.Label
     Friend WithEvents txtDescription As System.Windows.Forms.TextBox
-    Friend WithEvents txtDetailt As System.Windows.Forms.TextBox
+    Friend WithEvents txtDetails As System.Windows.Forms.TextBox
     Friend WithEvents lblErrorDescription As System.Windows.Forms.Label
     Friend WithEvents lblErrorDetails As System.Windows.Forms.Label
     Friend WithEvents btnOK As System.Windows.Forms.Button

@@ -155,7 +155,7 @@ Partial Public Class frmMain
         If _Logger IsNot Nothing Then _Logger.fAddToLog(clsLogger.enuMessageLogType.MSG_ERROR, ex.Message)
         Dim objError As New frmError
         objError.txtDescription.Text = ex.Message
-        objError.txtDetailt.Text = ex.ToString
+        objError.txtDetails.Text = ex.ToString
         objError.ShowDialog(Me)
     End Sub
 

@@ -236,8 +236,8 @@ Partial Public Class frmMain
                 '?adujemy list? aktywnych  instrument?w z pliku XML, 
                 'Zabezpieczenie na wypadek nie za?adowania BTP, gdy nie ma pliku to nie pobieramy z NOL3 aktywnego portfela!!!
                 'To jest powód blokowania podczas startu nie za?adowania pliku na serwerze terminalowym
-                Dim strSecuritesFile As String = clsConfig.strSecuritesFile
-                If IO.File.Exists(strSecuritesFile) Then
+                Dim strSecuritiesFile As String = clsConfig.strSecuritiesFile
+                If IO.File.Exists(strSecuritiesFile) Then
                     'Wczytanie listy b?dzie wymagane tylko w awaryjnym przypadku
                     'W metodzie wszytskie instrumenty za?aduj? si? do dgvSecurities, ma wi?c sens wcze?niej za?adowa? wszystkie
                     Me._Securities.fXMLLoad()

@@ -22,7 +22,7 @@ Partial Class frmNewOrder
     Friend WithEvents lblLastVolume As System.Windows.Forms.Label
     Friend WithEvents lblLastTransTitle As System.Windows.Forms.Label
     Friend WithEvents lblSellTitle As System.Windows.Forms.Label
-    Friend WithEvents lblBuyTitile As System.Windows.Forms.Label
+    Friend WithEvents lblBuyTitle As System.Windows.Forms.Label
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents picSecurityIcon As System.Windows.Forms.PictureBox
     Friend WithEvents lblSecurityName As System.Windows.Forms.Label

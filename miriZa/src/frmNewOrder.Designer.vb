@@ -13,7 +13,7 @@ Partial Class frmNewOrder
         Me.lblRefPrice = New System.Windows.Forms.Label()
         Me.lblLastTransTitle = New System.Windows.Forms.Label()
         Me.lblSellTitle = New System.Windows.Forms.Label()
-        Me.lblBuyTitile = New System.Windows.Forms.Label()
+        Me.lblBuyTitle = New System.Windows.Forms.Label()
         Me.lblLastVolume = New System.Windows.Forms.Label()
         Me.lblPercent = New System.Windows.Forms.Label()
         Me.lblLastPrice = New System.Windows.Forms.Label()
@@ -145,7 +145,7 @@ Partial Class frmNewOrder
         Me.gbxQuotes.Controls.Add(Me.lblRefPrice)
         Me.gbxQuotes.Controls.Add(Me.lblLastTransTitle)
         Me.gbxQuotes.Controls.Add(Me.lblSellTitle)
-        Me.gbxQuotes.Controls.Add(Me.lblBuyTitile)
+        Me.gbxQuotes.Controls.Add(Me.lblBuyTitle)
         Me.gbxQuotes.Controls.Add(Me.lblLastVolume)
         Me.gbxQuotes.Controls.Add(Me.lblPercent)
         Me.gbxQuotes.Controls.Add(Me.lblLastPrice)
@@ -222,17 +222,17 @@ Partial Class frmNewOrder
         Me.lblSellTitle.Text = "Label1"
         Me.lblSellTitle.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'lblBuyTitile
+        'lblBuyTitle
         '
-        Me.lblBuyTitile.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.lblBuyTitile.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.lblBuyTitile.ForeColor = System.Drawing.Color.Black
-        Me.lblBuyTitile.Location = New System.Drawing.Point(3, 20)
-        Me.lblBuyTitile.Name = "lblBuyTitile"
-        Me.lblBuyTitile.Size = New System.Drawing.Size(225, 22)
-        Me.lblBuyTitile.TabIndex = 18
-        Me.lblBuyTitile.Text = "Label1"
-        Me.lblBuyTitile.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblBuyTitle.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblBuyTitle.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.lblBuyTitle.ForeColor = System.Drawing.Color.Black
+        Me.lblBuyTitle.Location = New System.Drawing.Point(3, 20)
+        Me.lblBuyTitle.Name = "lblBuyTitle"
+        Me.lblBuyTitle.Size = New System.Drawing.Size(225, 22)
+        Me.lblBuyTitle.TabIndex = 18
+        Me.lblBuyTitle.Text = "Label1"
+        Me.lblBuyTitle.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'lblLastVolume
         '

@@ -13,7 +13,7 @@ Partial Friend Class frmNewOrder
         Dim _SellColor As Color = Color.FromArgb(255, 230, 230)
         Dim _LastTransColor As Color = Color.FromArgb(230, 230, 255)
 
-        lblBuyTitile.BackColor = _BuyColor
+        lblBuyTitle.BackColor = _BuyColor
         lblSellTitle.BackColor = _SellColor
         lblLastTransTitle.BackColor = _LastTransColor
 
@@ -55,7 +55,7 @@ Partial Friend Class frmNewOrder
         btnSell.Text = _frmNewOrder_btnSell
         btnOrderAccept.Text = _frmNewOrder_btnAccept
 
-        lblBuyTitile.Text = _frmNewOrder_BidTitle
+        lblBuyTitle.Text = _frmNewOrder_BidTitle
         lblSellTitle.Text = _frmNewOrder_AskTitle
         lblLastTransTitle.Text = _frmNewOrder_LastTransTitle
         lblBidCountTitle.Text = _frmNewOrder_BidCount

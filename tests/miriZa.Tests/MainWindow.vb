@@ -21,7 +21,7 @@ Friend Module MainWindow
             "KGHM;150.10;200;3;150.30;150;2;150.20;50;148.00;1200;180240;;5",
             "PKOBP;45.20;1000;7;45.25;800;5;45.22;300;45.00;15000;678300;;5"})
         Environment.SetEnvironmentVariable("NOL3_STUB_DATA", strStubData)
-        IO.File.WriteAllText(clsConfig.strSecuritesFile,
+        IO.File.WriteAllText(clsConfig.strSecuritiesFile,
             "<SECURITIES><STOCK S_ISIN=""PLKGHM000017"" S_NAME=""KGHM"" S_GROUP=""1"" S_SELECTED=""True"" S_OFFERS=""1"" />" &
             "<STOCK S_ISIN=""PLPKO0000016"" S_NAME=""PKOBP"" S_GROUP=""1"" S_SELECTED=""True"" S_OFFERS=""1"" />" &
             "<STOCK S_ISIN=""PLPKN0000018"" S_NAME=""PKNORLEN"" S_GROUP=""1"" S_SELECTED=""False"" S_OFFERS=""1"" /></SECURITIES>")

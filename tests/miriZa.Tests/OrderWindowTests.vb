@@ -110,7 +110,7 @@ Public Class OrderConditionTests
                                                        Return Window.ctrOrderConditionsControl.fGetExecutionCondition()(0)
                                                    End Function)
         Assert.Equal(clsOrderCondition.enuQuotesElement.TRADING_VALUE, Condition.QuotesElement)
-        Assert.Equal(">", Condition.ComparisionOperator)
+        Assert.Equal(">", Condition.ComparisonOperator)
         Assert.Equal(1000D, Condition.Value)
 
         Condition = fOnUi(Function()
@@ -118,9 +118,9 @@ Public Class OrderConditionTests
                               Return Window.ctrOrderConditionsControl.fGetExecutionCondition()(0)
                           End Function)
         Assert.Equal(clsOrderCondition.enuQuotesElement.SESSION_PHASE, Condition.QuotesElement)
-        Assert.Equal("=", Condition.ComparisionOperator)
+        Assert.Equal("=", Condition.ComparisonOperator)
         Dim Conditions As New clsOrderConditions
-        Conditions.fAdd(New clsOrderCondition(Condition.Type, Condition.Name, Condition.QuotesElement, Condition.ComparisionOperator, Condition.Value))
+        Conditions.fAdd(New clsOrderCondition(Condition.Type, Condition.Name, Condition.QuotesElement, Condition.ComparisonOperator, Condition.Value))
         Dim objQuote As New clsNolWrapper.clsRecentInfo
         objQuote.ticker.Name = "KGHM"
         objQuote.BitMask = 16384
@@ -135,7 +135,7 @@ Public Class OrderConditionTests
                               Return Window.ctrOrderConditionsControl.fGetExecutionCondition()(0)
                           End Function)
         Assert.Equal(New Date(1, 1, 1, 10, 30, 0).Ticks, CLng(Condition.Value))
-        Assert.Equal(">", Condition.ComparisionOperator)
+        Assert.Equal(">", Condition.ComparisonOperator)
 
         ' The saved condition shows again in a new order window.
         Dim Reopened As frmNewOrder = fOpenOrderWindow("KGHM")

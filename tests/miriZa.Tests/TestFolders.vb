@@ -11,7 +11,7 @@ Friend Module TestFolders
         clsConfig.strDataPath = IO.Path.Combine(strRoot, "data")
         clsConfig.strConfigPath = IO.Path.Combine(strRoot, "Config")
         clsConfig.strLogPath = IO.Path.Combine(strRoot, "Log")
-        clsConfig.strSecuritesFile = IO.Path.Combine(clsConfig.strDataPath, "securities.xml")
+        clsConfig.strSecuritiesFile = IO.Path.Combine(clsConfig.strDataPath, "securities.xml")
         clsConfig.strTransactionsActivePath = IO.Path.Combine(strRoot, "Active")
         clsConfig.strTransactionsArchivePath = IO.Path.Combine(strRoot, "Archive")
         clsConfig.strOrderCancelConditionsPath = IO.Path.Combine(strRoot, "CancelConditions")
