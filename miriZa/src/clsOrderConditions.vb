@@ -139,20 +139,17 @@ Friend Class clsOrderConditions
     ''' </summary>
     Friend Function fIndexOf(ByVal intID As Long) As Integer
 
-        Dim intRet As Integer = -1
-        Dim intX As Integer = -1
+        Dim intFound As Integer = -1
 
-        Dim intXX As Integer = 0
-        While intXX < Me.List.Count AndAlso intX = -1
-            If Me.pItem(intXX).IDOrder = intID Then
-                intX = intXX
+        Dim intIndex As Integer = 0
+        While intIndex < Me.List.Count AndAlso intFound = -1
+            If Me.pItem(intIndex).IDOrder = intID Then
+                intFound = intIndex
             End If
-            intXX += 1
+            intIndex += 1
         End While
 
-        intRet = intX
-
-        Return intRet
+        Return intFound
 
     End Function
     Friend Function fRemoveById(ByVal intID As Long) As Boolean
