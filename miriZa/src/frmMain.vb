@@ -14,11 +14,11 @@ Partial Public Class frmMain
             dgvSecurities.ReadOnly = True
             dgvSecurities.ShowCellToolTips = False
 
-            'Sprawdzenie czy nie mamy dw?jnej instancji
+            'Sprawdzenie czy nie mamy podwójnej instancji
             If Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Count > 1 Then
-                'Ukrycie poprzez zmianź Visible dla okna - ukrycie poprzez Me.Hide nie ukrywa p?siwcem
+                'Ukrycie poprzez zmianę Visible dla okna - ukrycie poprzez Me.Hide nie ukrywa p?siwcem
                 Me.Visible = False
-                'Wo?anie komunikatu bez owner - uproszczona wersja
+                'Wołanie komunikatu bez owner - uproszczona wersja
                 MessageBox.Show(clsTexts._frmMain_DoubleInstance, clsTexts._ProgramName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ' The process count includes this copy, so more than one means another process
                 ' with the same name is running. Closing here skips all loading, directory
@@ -33,7 +33,7 @@ Partial Public Class frmMain
 
                 Me._OrderExecutor = New clsOrderExecutor(_Logger)
 
-                'Ustawienie nazw zak?adek
+                'Ustawienie nazw zakładek
                 Me.Text = clsTexts._ProgramName
                 lblLog.Text = clsTexts._frmMain_LogName
                 Me.lblOrdersActive.Text = clsTexts._frmMain_OrdersActive
@@ -192,7 +192,7 @@ Partial Public Class frmMain
                 dgvOrders.Columns(19).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
 
-                'Wczytanie bie?acych transakcji
+                'Wczytanie bieżących transakcji
                 Me._OrdersActive.fXMLLoad()
 
                 Dim intIndex As Integer = 0
@@ -223,7 +223,7 @@ Partial Public Class frmMain
                     intIndex += 1
                 End While
 
-                'Pomocnicze po?aczenie do NOL
+                'Pomocnicze połączenie do NOL
                 fNOLConnection()
 
                 'Inicjalizacja kolumn w tabeli dgvSecurities
@@ -233,13 +233,13 @@ Partial Public Class frmMain
                 dgvOrders.RowHeadersWidth = 24
                 dgvOrdersArchive.RowHeadersWidth = 24
 
-                '?adujemy list? aktywnych  instrument?w z pliku XML, 
-                'Zabezpieczenie na wypadek nie za?adowania BTP, gdy nie ma pliku to nie pobieramy z NOL3 aktywnego portfela!!!
-                'To jest powód blokowania podczas startu nie za?adowania pliku na serwerze terminalowym
+                'Ładujemy listę aktywnych  instrumentów z pliku XML, 
+                'Zabezpieczenie na wypadek nie załadowania BTP, gdy nie ma pliku to nie pobieramy z NOL3 aktywnego portfela!!!
+                'To jest powód blokowania podczas startu nie załadowania pliku na serwerze terminalowym
                 Dim strSecuritiesFile As String = clsConfig.strSecuritiesFile
                 If IO.File.Exists(strSecuritiesFile) Then
-                    'Wczytanie listy b?dzie wymagane tylko w awaryjnym przypadku
-                    'W metodzie wszytskie instrumenty za?aduj? si? do dgvSecurities, ma wi?c sens wcze?niej za?adowa? wszystkie
+                    'Wczytanie listy będzie wymagane tylko w awaryjnym przypadku
+                    'W metodzie wszytskie instrumenty załadują się do dgvSecurities, ma więc sens wcześniej załadować wszystkie
                     Me._Securities.fXMLLoad()
                 End If
 
@@ -313,7 +313,7 @@ Partial Public Class frmMain
                 dgvSecurities.Columns(12).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                 dgvSecurities.Columns(12).SortMode = DataGridViewColumnSortMode.NotSortable
 
-                dgvSecurities.Columns.Add("colTransTime", clsTexts._frmMain_dgvQuotes_Time) 'Godzina wyst?pienia ostatniej transakcji
+                dgvSecurities.Columns.Add("colTransTime", clsTexts._frmMain_dgvQuotes_Time) 'Godzina wystąpienia ostatniej transakcji
                 dgvSecurities.Columns(13).Width = 80
                 dgvSecurities.Columns(13).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                 dgvSecurities.Columns(13).SortMode = DataGridViewColumnSortMode.NotSortable
@@ -335,7 +335,7 @@ Partial Public Class frmMain
                 dgvSecurities.Columns(17).Width = 85
                 dgvSecurities.Columns(17).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
-                dgvSecurities.Columns.Add("colPriceClose", clsTexts._frmMain_dgvQuotes_Close) 'Kurs zamkni?cia
+                dgvSecurities.Columns.Add("colPriceClose", clsTexts._frmMain_dgvQuotes_Close) 'Kurs zamknięcia
                 dgvSecurities.Columns(18).Width = 85
                 dgvSecurities.Columns(18).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
@@ -352,7 +352,7 @@ Partial Public Class frmMain
                 dgvSecurities.Columns(21).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                 dgvSecurities.Columns(21).SortMode = DataGridViewColumnSortMode.NotSortable
 
-                dgvSecurities.Columns.Add("colTotalValue", clsTexts._frmMain_dgvQuotes_TotalValue) 'Warto? obrotu
+                dgvSecurities.Columns.Add("colTotalValue", clsTexts._frmMain_dgvQuotes_TotalValue) 'Wartość obrotu
                 dgvSecurities.Columns(22).Width = 115
                 dgvSecurities.Columns(22).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                 dgvSecurities.Columns(22).SortMode = DataGridViewColumnSortMode.NotSortable
@@ -525,14 +525,14 @@ Partial Public Class frmMain
 
 #End Region
 
-#Region "Colorowanie tableli zlece?"
+#Region "Kolorowanie tabeli zleceń"
     Private Sub dgvOrders_CellPainting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles dgvOrders.CellPainting
         Try
 
             ' Only unselected odd rows get the grey shade, and only if their back color is still
             ' the grid default. A color set elsewhere for a row is kept.
             If (e.State And DataGridViewElementStates.Selected) = DataGridViewElementStates.None Then
-                'Szare kolorowanie co drugiego wiersza tabel notowa? i zlece?
+                'Szare kolorowanie co drugiego wiersza tabel notowań i zleceń
                 If ((e.RowIndex Mod 2) = 1) Then
                     If (e.CellStyle.BackColor = Me.dgvOrders.DefaultCellStyle.BackColor) Then e.CellStyle.BackColor = Color.FromArgb(255, 230, 230, 230)
                 End If
