@@ -236,8 +236,7 @@ Partial Public Class frmMain
                 'Ładujemy listę aktywnych  instrumentów z pliku XML, 
                 'Zabezpieczenie na wypadek nie załadowania BTP, gdy nie ma pliku to nie pobieramy z NOL3 aktywnego portfela!!!
                 'To jest powód blokowania podczas startu nie załadowania pliku na serwerze terminalowym
-                Dim strSecuritiesFile As String = clsConfig.strSecuritiesFile
-                If IO.File.Exists(strSecuritiesFile) Then
+                If IO.File.Exists(clsConfig.strSecuritiesFile) Then
                     'Wczytanie listy będzie wymagane tylko w awaryjnym przypadku
                     'W metodzie wszytskie instrumenty załadują się do dgvSecurities, ma więc sens wcześniej załadować wszystkie
                     Me._Securities.fXMLLoad()
