@@ -109,87 +109,86 @@ Partial Public Class frmMain
 
                 'Wszystkie definicje kolumn
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colID.ToString, "ID")
-                ' Columns are addressed by position from here on, so each index must match the
-                ' order of the Add calls (colID = 0 ... colDateEnd = 19). Inserting a column
-                ' shifts every later index.
-                dgvOrders.Columns(0).Visible = False
+                ' Columns are addressed by enuDgvOrdersColumns from here on, so its order must match
+                ' the order of the Add calls.
+                dgvOrders.Columns(enuDgvOrdersColumns.colID).Visible = False
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colOrderType.ToString, "OrderType")
-                dgvOrders.Columns(1).Visible = False
+                dgvOrders.Columns(enuDgvOrdersColumns.colOrderType).Visible = False
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colIcon.ToString, clsTexts._frmMain_dgvOrdersActive_Icon)
                 ' The narrow 24-pixel columns (icon, execution condition, cancel condition) fit a
                 ' single glyph.
-                dgvOrders.Columns(2).Width = 24
-                dgvOrders.Columns(2).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colIcon).Width = 24
+                dgvOrders.Columns(enuDgvOrdersColumns.colIcon).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colName.ToString, clsTexts._frmMain_dgvOrdersActive_Name)
-                dgvOrders.Columns(3).Width = 120
-                dgvOrders.Columns(3).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colName).Width = 120
+                dgvOrders.Columns(enuDgvOrdersColumns.colName).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colCurrentPrice.ToString, clsTexts._frmMain_dgvOrdersActive_CurrentPrice)
-                dgvOrders.Columns(4).Width = 75
-                dgvOrders.Columns(4).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colCurrentPrice).Width = 75
+                dgvOrders.Columns(enuDgvOrdersColumns.colCurrentPrice).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colExecutionCondition.ToString, clsTexts._frmMain_dgvOrdersActive_ExecCondition)
-                dgvOrders.Columns(5).Width = 24
+                dgvOrders.Columns(enuDgvOrdersColumns.colExecutionCondition).Width = 24
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colCancelCondition.ToString, clsTexts._frmMain_dgvOrdersActive_CancelCondition)
-                dgvOrders.Columns(6).Width = 24
+                dgvOrders.Columns(enuDgvOrdersColumns.colCancelCondition).Width = 24
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colSide.ToString, clsTexts._frmMain_dgvOrdersActive_Side)
-                dgvOrders.Columns(7).Width = 28
-                dgvOrders.Columns(7).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colSide).Width = 28
+                dgvOrders.Columns(enuDgvOrdersColumns.colSide).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colStopLoss.ToString, clsTexts._frmMain_dgvOrdersActive_StopLoss)
-                dgvOrders.Columns(8).Width = 75
-                dgvOrders.Columns(8).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colStopLoss).Width = 75
+                dgvOrders.Columns(enuDgvOrdersColumns.colStopLoss).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colTakeProfit.ToString, clsTexts._frmMain_dgvOrdersActive_TakeProfit)
-                dgvOrders.Columns(9).Width = 75
-                dgvOrders.Columns(9).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colTakeProfit).Width = 75
+                dgvOrders.Columns(enuDgvOrdersColumns.colTakeProfit).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colPriceLimit.ToString, clsTexts._frmMain_dgvOrdersActive_Limit)
-                dgvOrders.Columns(10).Width = 75
-                dgvOrders.Columns(10).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colPriceLimit).Width = 75
+                dgvOrders.Columns(enuDgvOrdersColumns.colPriceLimit).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colPriceAct.ToString, clsTexts._frmMain_dgvOrdersActive_LimitAct)
-                dgvOrders.Columns(11).Width = 75
-                dgvOrders.Columns(11).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colPriceAct).Width = 75
+                dgvOrders.Columns(enuDgvOrdersColumns.colPriceAct).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 'FORMER AmountAll
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colAmountAll.ToString, clsTexts._frmMain_dgvOrdersActive_AmountAll)
-                dgvOrders.Columns(12).Width = 65
-                dgvOrders.Columns(12).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colAmountAll).Width = 65
+                dgvOrders.Columns(enuDgvOrdersColumns.colAmountAll).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 'NEW colAmountRest
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colAmountRest.ToString, clsTexts._frmMain_dgvOrdersActive_AmountRest)
-                dgvOrders.Columns(13).Width = 65
-                dgvOrders.Columns(13).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colAmountRest).Width = 65
+                dgvOrders.Columns(enuDgvOrdersColumns.colAmountRest).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colAmountMin.ToString, clsTexts._frmMain_dgvOrdersActive_AmountMin)
-                dgvOrders.Columns(14).Width = 65
-                dgvOrders.Columns(14).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colAmountMin).Width = 65
+                dgvOrders.Columns(enuDgvOrdersColumns.colAmountMin).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colAmountDisplay.ToString, clsTexts._frmMain_dgvOrdersActive_AmountDisplay)
-                dgvOrders.Columns(15).Width = 65
-                dgvOrders.Columns(15).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colAmountDisplay).Width = 65
+                dgvOrders.Columns(enuDgvOrdersColumns.colAmountDisplay).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colPackageAmount.ToString, clsTexts._frmMain_dgvOrdersActive_Package)
-                dgvOrders.Columns(16).Width = 55
-                dgvOrders.Columns(16).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colPackageAmount).Width = 55
+                dgvOrders.Columns(enuDgvOrdersColumns.colPackageAmount).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colDelay.ToString, clsTexts._frmMain_dgvOrdersActive_Delay)
-                dgvOrders.Columns(17).Width = 45
-                dgvOrders.Columns(17).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colDelay).Width = 45
+                dgvOrders.Columns(enuDgvOrdersColumns.colDelay).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colDateBegin.ToString, clsTexts._frmMain_dgvOrdersActive_DateBegin)
-                dgvOrders.Columns(18).Width = 150
-                dgvOrders.Columns(18).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colDateBegin).Width = 150
+                dgvOrders.Columns(enuDgvOrdersColumns.colDateBegin).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
                 dgvOrders.Columns.Add(enuDgvOrdersColumns.colDateEnd.ToString, clsTexts._frmMain_dgvOrdersActive_DateEnd)
-                dgvOrders.Columns(19).Width = 150
-                dgvOrders.Columns(19).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgvOrders.Columns(enuDgvOrdersColumns.colDateEnd).Width = 150
+                dgvOrders.Columns(enuDgvOrdersColumns.colDateEnd).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
 
                 'Wczytanie bieżących transakcji
