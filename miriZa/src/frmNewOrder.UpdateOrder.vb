@@ -1,7 +1,6 @@
 Imports IRemoteBTPRO
 Imports System.Runtime.Remoting
 
-Imports Nol.frw
 Partial Friend Class frmNewOrder
     Inherits System.Windows.Forms.Form
 
