@@ -42,18 +42,6 @@ Partial Friend Class frmNewOrder
     Dim _decTrailingStopLvl As Decimal
     Dim _decPriceLimit As Decimal 'El precio figurado que se pone en los parámetros de TP y SL y que se arrastra al TS
 
-#Region "Fonts, Brushes & Pens"
-
-#Region "Brushes"
-
-#End Region
-
-#Region "Pens"
-
-#End Region
-
-#End Region
-
 #Region "New Order Form handling"
 
     Private Sub frmNewOrder_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
