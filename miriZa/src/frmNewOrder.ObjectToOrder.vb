@@ -1,7 +1,7 @@
 Partial Friend Class frmNewOrder
     Inherits System.Windows.Forms.Form
 
-#Region "Matematyka i algorytm"
+#Region " fObjectToOrder() "
 
     ''' <summary>
     ''' Builds the order to submit from one of three sources. objOrderParams with ID 0 creates a new
