@@ -247,13 +247,13 @@ Partial Friend Class frmNewOrder
             ' pokaż stan portfela jako ilościowy = czyli z uwzględnieniem transakcji
             ' oczekujących na wykonanie, np. SL1
             '-----------------------------------------------------
-            Dim _intActSecAm As Integer = _intRealSecuritiesAmount
-            Dim _intLckSecAm As Integer = _intLockedSecuritiesAmount
+            Dim intShownAmount As Integer = _intRealSecuritiesAmount
+            Dim intShownLockedAmount As Integer = _intLockedSecuritiesAmount
 
             i = 0
             ' The loop stops as soon as the adjusted amount reaches zero, so orders after that
             ' point are not added to the locked count either.
-            While i < _Orders.Count AndAlso _intActSecAm <> 0
+            While i < _Orders.Count AndAlso intShownAmount <> 0
                 ' This match relies on the label text having been upper-cased in the constructor.
                 If (_Orders(i)).pName.ToUpper.Trim = Me.lblSecurityName.Text.Trim Then
                     Select Case _Orders(i).pOrderType
@@ -262,15 +262,15 @@ Partial Friend Class frmNewOrder
                         ' size. For example, holding 100 with a 30-share trailing stop shows 70
                         ' and adds 30 to locked.
                         Case clsOrder.enuOrderType.TRAILING_STOP, clsOrder.enuOrderType.OCO
-                            If _intActSecAm > 0 Then
+                            If intShownAmount > 0 Then
                                 ' A short position (negative amount) is raised toward zero instead
                                 ' of lowered.
-                                _intActSecAm = _intActSecAm - _Orders(i).pTransactionAmount
+                                intShownAmount = intShownAmount - _Orders(i).pTransactionAmount
                             Else
-                                _intActSecAm = _intActSecAm + _Orders(i).pTransactionAmount
+                                intShownAmount = intShownAmount + _Orders(i).pTransactionAmount
                             End If
 
-                            _intLckSecAm = _intLckSecAm + _Orders(i).pTransactionAmount
+                            intShownLockedAmount = intShownLockedAmount + _Orders(i).pTransactionAmount
 
                         Case clsOrder.enuOrderType.DDA
                             Select Case _Orders(i).pDirection
@@ -281,26 +281,26 @@ Partial Friend Class frmNewOrder
                                     ' it never crosses zero: real -50 with a long DDA of 80 gives
                                     ' -50 + 80 = 30, which is clamped to 0.
                                     If _intRealSecuritiesAmount < 0 Then
-                                        _intActSecAm = _intActSecAm + _Orders(i).pTransactionAmount
-                                        _intActSecAm = Math.Min(0, _intActSecAm)
+                                        intShownAmount = intShownAmount + _Orders(i).pTransactionAmount
+                                        intShownAmount = Math.Min(0, intShownAmount)
                                     End If
                                 Case clsOrder.enuTransactionDirection.T_SHORT
                                     If _intRealSecuritiesAmount > 0 Then
-                                        _intActSecAm = _intActSecAm - _Orders(i).pTransactionAmount
-                                        _intActSecAm = Math.Max(0, _intActSecAm)
+                                        intShownAmount = intShownAmount - _Orders(i).pTransactionAmount
+                                        intShownAmount = Math.Max(0, intShownAmount)
                                     End If
                             End Select
 
                             ' A DDA order's size is added to locked whether or not it changed the
                             ' shown amount.
-                            _intLckSecAm = _intLckSecAm + _Orders(i).pTransactionAmount
+                            intShownLockedAmount = intShownLockedAmount + _Orders(i).pTransactionAmount
                     End Select
                 End If
                 i = i + 1
             End While
-            Me.lblSecurityAmountValue.Text = _intActSecAm
+            Me.lblSecurityAmountValue.Text = intShownAmount
             ' The locked count is never shown as negative.
-            Me.lblLockedSecAmountValue.Text = Math.Max(0, _intLckSecAm)
+            Me.lblLockedSecAmountValue.Text = Math.Max(0, intShownLockedAmount)
         End If
     End Sub
 
