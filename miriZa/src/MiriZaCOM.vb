@@ -674,8 +674,7 @@ Public Class MiriZaCOM
 
             With objParams
                 .ID = CLng(strID)
-                ' Raw type code with no enuTypZleceniaCOM member.
-                .OrderType = 3
+                .OrderType = clsOrder.enuOrderType.STOP_LOSS
                 .Direction = intOperacjaTyp
                 .Account = strRachunekNr
                 .Name = strNazwa
@@ -724,8 +723,7 @@ Public Class MiriZaCOM
 
             With objParams
                 .ID = CLng(strID)
-                ' Raw type code with no enuTypZleceniaCOM member.
-                .OrderType = 4
+                .OrderType = clsOrder.enuOrderType.STOP_LIMIT
                 .Direction = intOperacjaTyp
                 .Account = strRachunekNr
                 .Name = strNazwa

@@ -270,7 +270,7 @@ Partial Friend Class frmNewOrder
                         strErrorMessage = strError
                     End If
 
-                ElseIf (objOrder.pTimeInForce <> 0) AndAlso (objOrder.pTimeInForce <> clsOrder.enuTimeInForce.RANGE) Then
+                ElseIf (objOrder.pTimeInForce <> clsOrder.enuTimeInForce.ONE_DAY) AndAlso (objOrder.pTimeInForce <> clsOrder.enuTimeInForce.RANGE) Then
                     blnParamsOK = False
                     strError = "Zlecenie PEG może być ważne tylko na sesję lub do określonego dnia."
                     If Not blnSilentMode Then

@@ -147,8 +147,8 @@ Partial Friend Class frmNewOrder
             _blnOrderWarset = True
         End If
 
-        ' This builds 1 scaled by 10^-4, which is 0.0001, the step used by every price field.
-        Dim stepDec As Decimal = New Decimal(1, 0, 0, False, 4)
+        ' 0.0001 is the step used by every price field.
+        Dim stepDec As Decimal = 0.0001D
         Me.numPriceLimit.Increment = stepDec
         Me.numPriceActivation.Increment = stepDec
         Me.numStopLoss.Increment = stepDec
@@ -315,8 +315,8 @@ Partial Friend Class frmNewOrder
 
         If Not OrderParams Is Nothing Then
             ' dostosuj kierunek zlecenia JSLS do faktycznego kierunku portfela
-            If OrderParams.OrderType = 100 OrElse OrderParams.OrderType = 101 Then
-                ' For types 100 and 101 the direction is taken from the displayed amount written
+            If OrderParams.OrderType = clsOrder.enuOrderType.TRAILING_STOP OrElse OrderParams.OrderType = clsOrder.enuOrderType.OCO Then
+                ' For trailing stop and OCO orders the direction is taken from the displayed amount written
                 ' by fGetAccountInfo. A positive amount gives T_LONG, while zero or negative gives
                 ' T_SHORT.
                 OrderParams.Direction = _
