@@ -51,8 +51,8 @@ Friend Class clsOrder
     Friend Event evtUpdateOrderParams(ByRef Order As clsOrder)
     ''' <summary>Event triggered to send Order</summary>
     ''' <param name="Order">clsOrder with order parameters</param>
-    ''' <param name="blnExeduted">Order execution status. Need to be set from event handler</param>
-    Friend Event evtOrderSend(ByVal Order As clsOrder, ByRef blnExeduted As Boolean)
+    ''' <param name="blnExecuted">Order execution status. Need to be set from event handler</param>
+    Friend Event evtOrderSend(ByVal Order As clsOrder, ByRef blnExecuted As Boolean)
     ''' <summary>
     ''' The handler writes the amount back through intOrderAmount.
     ''' </summary>
@@ -196,7 +196,7 @@ Friend Class clsOrder
 
 #End Region
 
-#Region "Contructors"
+#Region "Constructors"
 
     Public Sub New()
     End Sub
@@ -256,11 +256,11 @@ Friend Class clsOrder
         Dim lngLoop As Integer = 0
 
         Dim itemStream As New IO.FileStream(strFilePath, IO.FileMode.Open, IO.FileAccess.Read)
-        Dim itemStreamW As New IO.StreamReader(itemStream)
-        itemStreamW.BaseStream.Seek(0, IO.SeekOrigin.Begin)
+        Dim itemStreamR As New IO.StreamReader(itemStream)
+        itemStreamR.BaseStream.Seek(0, IO.SeekOrigin.Begin)
         Dim strTemp As String
-        strTemp = itemStreamW.ReadToEnd()
-        itemStreamW.Close()
+        strTemp = itemStreamR.ReadToEnd()
+        itemStreamR.Close()
         itemStream.Close()
         itemStream = Nothing
 
@@ -280,7 +280,6 @@ Friend Class clsOrder
                 Select Case elmItem.ChildNodes.Item(lngLoop).Name.ToUpper.Trim
                     Case _mstrXMLIdTag
                         Me.ID = CLng(elmItem.ChildNodes.Item(lngLoop).InnerText)
-                        elmItem.ChildNodes.Item(lngLoop)
                     Case _mstrXMLISINTag
                         pIsin = elmItem.ChildNodes.Item(lngLoop).InnerText
                     Case _mstrXMLSymbolTag
@@ -689,7 +688,7 @@ Friend Class clsOrder
         End If
         ' This block must run after the STOP_PX block. For types 3 and 4 the reported stop price
         ' becomes the activation price, and for G it becomes the price limit. pStopLossLevel is
-        ' then cleared; Nothing on a Decimal is 0.
+        ' then cleared.
         If (OrderReport.BitMask And nol_wrapper.clsNolWrapper.eOrderReportMask.ORDER_TYPE) <> 0 Then
             Select Case OrderReport.OrdTyp
                 Case "1"
@@ -699,11 +698,11 @@ Friend Class clsOrder
                 Case "3"
                     pOrderType = enuOrderType.STOP_LOSS
                     pPriceActivation = pStopLossLevel
-                    pStopLossLevel = Nothing
+                    pStopLossLevel = 0
                 Case "4"
                     pOrderType = enuOrderType.STOP_LIMIT
                     pPriceActivation = pStopLossLevel
-                    pStopLossLevel = Nothing
+                    pStopLossLevel = 0
                 Case "K"
                     pOrderType = enuOrderType.PCR
                 Case "E"
@@ -711,7 +710,7 @@ Friend Class clsOrder
                 Case "G"
                     pOrderType = enuOrderType.PEG
                     pPriceLimit = pStopLossLevel
-                    pStopLossLevel = Nothing
+                    pStopLossLevel = 0
             End Select
         End If
         ' Without an ORDER_TYPE bit, a report that still carries a stop price above 0 is treated
@@ -721,7 +720,7 @@ Friend Class clsOrder
                 If pStopLossLevel > 0 Then
                     pOrderType = enuOrderType.PEG
                     pPriceLimit = pStopLossLevel
-                    pStopLossLevel = Nothing
+                    pStopLossLevel = 0
                 End If
             End If
         End If
@@ -776,7 +775,7 @@ Friend Class clsOrder
                 If IsNumeric(strTimes(1)) Then
                     intMinutes = CInt(strTimes(1))
                 End If
-                intSeconds = Nothing
+                intSeconds = 0
                 intYear = Date.Today.Year
                 intMonth = Date.Today.Month
                 intDay = Date.Today.Day
@@ -929,8 +928,6 @@ Friend Class clsOrder
                         _pExecutionTime = Date.Now
                         blnStopChanged = True
                     End If
-                Catch ex As Exception
-                    Throw ex
                 Finally
                     _pOrderSending = False
                 End Try
@@ -1026,8 +1023,6 @@ Friend Class clsOrder
                     Me.fXMLSave()
                     RaiseEvent evtUpdateOrderParams(Me)
                 End If
-            Catch ex As Exception
-                Throw ex
             Finally
                 _pOrderSending = False
             End Try
@@ -1086,8 +1081,6 @@ Friend Class clsOrder
                     Me.fXMLSave()
                     RaiseEvent evtUpdateOrderParams(Me)
                 End If
-            Catch ex As Exception
-                Throw ex
             Finally
                 _pOrderSending = False
             End Try
@@ -1138,8 +1131,6 @@ Friend Class clsOrder
                     Me.fXMLSave()
                     RaiseEvent evtUpdateOrderParams(Me)
                 End If
-            Catch ex As Exception
-                Throw ex
             Finally
                 _pOrderSending = False
             End Try
