@@ -248,7 +248,6 @@ Friend Class clsOrder
 
     Friend Function fXMLLoad(ByVal strFilePath As String) As Boolean
 
-        Dim blnReturn As Boolean = False
         Dim blnTPTypeRead, blnSLTypeRead As Boolean
         blnTPTypeRead = False
         blnSLTypeRead = False
@@ -435,15 +434,12 @@ Friend Class clsOrder
             End If
         End If
 
-        blnReturn = True
-
-        Return blnReturn
+        Return True
 
     End Function
 
     Friend Function fXMLSave() As Boolean
 
-        Dim blnReturn As Boolean = False
         ' The ID is also the file name, so an order saved without an ID gets one from the current
         ' tick count.
         If Me.ID = 0 Then
@@ -508,9 +504,7 @@ Friend Class clsOrder
             End If
         End If
 
-        blnReturn = True
-
-        Return blnReturn
+        Return True
 
     End Function
 
@@ -536,11 +530,9 @@ Friend Class clsOrder
     ''' Only marks the order cancelled. The file moves to the archive folder on the next fXMLSave.
     ''' </summary>
     Friend Function fCancel() As Boolean
-        Dim blnReturn As Boolean = False
         _pExecutionTime = Date.Now
         _pArchive = enuArchiveReason.CANCELLED
-        blnReturn = True
-        Return blnReturn
+        Return True
     End Function
 
     ''' <summary>
@@ -548,25 +540,18 @@ Friend Class clsOrder
     ''' </summary>
     Friend Function fSetExecuted(ByVal decPrice As Decimal, ByVal dtExecutionTime As Date) As Boolean
 
-        Dim blnReturn As Boolean = False
-
         _pCurrentPrice = decPrice
         _pExecutionTime = dtExecutionTime
 
-        blnReturn = True
-
-        Return blnReturn
+        Return True
 
     End Function
 
     Friend Function fSetState(ByVal intNolState As Integer, ByVal intExecTyp As Integer) As Boolean
-        Dim blnReturn As Boolean = False
         _pArchive = fGetState(intNolState, intExecTyp)
-        blnReturn = True
-        Return blnReturn
+        Return True
     End Function
     Friend Shared Function fGetState(ByVal intNolState As Integer, ByVal intExecTyp As Integer) As enuArchiveReason
-        Dim intReturn As enuArchiveReason = enuArchiveReason.NOT_ARCHIVE
         Dim intState As enuArchiveReason = enuArchiveReason.NOT_ARCHIVE
         ' States 51, 53, 55 and any code not listed leave the order active (NOT_ARCHIVE).
         Select Case intNolState
@@ -600,8 +585,7 @@ Friend Class clsOrder
             End If
         End If
 
-        intReturn = intState
-        Return intReturn
+        Return intState
     End Function
 
     ''' <summary>
