@@ -58,7 +58,6 @@ Friend Class clsOrderCancelCondition
     ''' missing. Returns True only when the cancel handler set blnResult.
     ''' </summary>
     Friend Function fReceiveQuotes(ByVal RecentInfo As nol_wrapper.clsNolWrapper.clsRecentInfo) As Boolean
-        Dim blnRet As Boolean = False
         Dim blnResult As Boolean = False
 
         If State = enuState.ACTIVE Then
@@ -80,8 +79,7 @@ Friend Class clsOrderCancelCondition
             End If
         End If
 
-        blnRet = blnResult
-        Return blnRet
+        Return blnResult
     End Function
     ''' <summary>
     ''' Cancels are only requested from fReceiveQuotes. This call only passes the status on to the
@@ -91,8 +89,6 @@ Friend Class clsOrderCancelCondition
         _Conditions.fCheckCondition(intID, Status)
     End Sub
     Friend Function fXMLLoadFromFile(ByVal strFilePath As String) As Boolean
-        Dim blnRet As Boolean = False
-
         ' FileMode.Open throws when the file does not exist.
         Dim fsReader As New System.IO.FileStream(strFilePath, System.IO.FileMode.Open, IO.FileAccess.Read)
         Dim srReader As New System.IO.StreamReader(fsReader)
@@ -104,17 +100,13 @@ Friend Class clsOrderCancelCondition
         fsReader.Close()
         fsReader = Nothing
 
-        blnRet = fXMLLoad(strXML)
-
-        Return blnRet
+        Return fXMLLoad(strXML)
     End Function
     ''' <summary>
     ''' Returns True even when the root tag is absent. In that case IDOrder and the conditions keep
     ''' their current values.
     ''' </summary>
     Friend Function fXMLLoad(ByVal strXML As String) As Boolean
-        Dim blnRet As Boolean = False
-
         Dim clsXML As New clsXML(_mstrXMLRootTag)
 
         clsXML.LoadXml(strXML)
@@ -139,13 +131,9 @@ Friend Class clsOrderCancelCondition
             Next
         End If
 
-        blnRet = True
-
-        Return blnRet
+        Return True
     End Function
     Friend Function fXMLSaveToFile() As Boolean
-        Dim blnRet As Boolean = False
-
         ' FileMode.Create overwrites any earlier file. The "<IDOrder>.xml" name is the one the
         ' collection deletes on removal.
         Dim fsWrite As New System.IO.FileStream(clsConfig.strOrderCancelConditionsPath & "\" & IDOrder.ToString & ".xml", System.IO.FileMode.Create, System.IO.FileAccess.Write)
@@ -158,13 +146,9 @@ Friend Class clsOrderCancelCondition
         fsWrite.Close()
         fsWrite = Nothing
 
-        blnRet = True
-
-        Return blnRet
+        Return True
     End Function
     Friend Function fXMLSave() As String
-        Dim strRet As String = ""
-
         Dim clsXML As New clsXML(_mstrXMLRootTag)
 
         clsXML.fAddChildElement(_mstrConditionOrderIDTag, IDOrder, Nothing)
@@ -172,9 +156,7 @@ Friend Class clsOrderCancelCondition
         ' InnerText.
         clsXML.fAddChildElement(_mstrConditionElementsTag, _Conditions.fXMLSave, Nothing)
 
-        strRet = clsXML.fToXMLString
-
-        Return strRet
+        Return clsXML.fToXMLString
     End Function
 
     Friend Sub fGetConditionElementValue(ByVal ElementType As clsOrderCondition.enuConditionDependency, ByVal strElementName As String, ByVal QuotesElement As clsOrderCondition.enuQuotesElement, ByRef decElementValue As Decimal) Handles _Conditions.evtGetConditionElementValue

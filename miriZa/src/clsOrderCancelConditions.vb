@@ -80,7 +80,6 @@ Friend Class clsOrderCancelConditions
     ''' False when no rule matches.
     ''' </summary>
     Friend Function fRemoveById(ByVal intID As Long) As Boolean
-        Dim blnRet As Boolean = False
         Dim intX As Integer = 0
 
         Dim blnFind As Boolean = False
@@ -96,9 +95,7 @@ Friend Class clsOrderCancelConditions
             intX += 1
         End While
 
-        blnRet = blnFind
-
-        Return blnRet
+        Return blnFind
     End Function
     ''' <summary>
     ''' The list is cleared first, so a missing directory leaves it empty and returns False. Every
@@ -122,16 +119,13 @@ Friend Class clsOrderCancelConditions
         Return blnRet
     End Function
     Friend Function fRemoveAt(ByVal intIndex As Long) As Boolean
-        Dim blnRet As Boolean = False
-
         ' The file is deleted before the list entry, because the name comes from the item's
         ' IDOrder.
         Dim strFileName As String = clsConfig.strOrderCancelConditionsPath & "\" & Me.pItem(intIndex).IDOrder.ToString & ".xml"
         If IO.File.Exists(strFileName) Then IO.File.Delete(strFileName)
 
         RemoveAt(intIndex)
-        blnRet = True
-        Return blnRet
+        Return True
     End Function
 
     Friend Sub fGetConditionElementValue(ByVal ElementType As clsOrderCondition.enuConditionDependency, ByVal strElementName As String, ByVal QuotesElement As clsOrderCondition.enuQuotesElement, ByRef decElementValue As Decimal)

@@ -36,7 +36,6 @@ Friend Class clsOrderConditions
     ''' True gives False.
     ''' </summary>
     Friend Function fCheckCondition() As Boolean
-        Dim blnRet As Boolean = False
         Dim blnResult As Boolean = False
         Dim blnLinkResult As Boolean = False
 
@@ -57,14 +56,12 @@ Friend Class clsOrderConditions
             Next
         End If
 
-        blnRet = blnResult
-        Return blnRet
+        Return blnResult
     End Function
     ''' <summary>
     ''' Same combining rule as the overload without parameters, applied to a quote.
     ''' </summary>
     Friend Function fCheckCondition(ByVal RecentInfo As nol_wrapper.clsNolWrapper.clsRecentInfo) As Boolean
-        Dim blnRet As Boolean = False
         Dim blnResult As Boolean = False
         Dim blnLinkResult As Boolean = False
 
@@ -82,14 +79,12 @@ Friend Class clsOrderConditions
             Next
         End If
 
-        blnRet = blnResult
-        Return blnRet
+        Return blnResult
     End Function
     ''' <summary>
     ''' Same combining rule, applied to an order status update.
     ''' </summary>
     Friend Function fCheckCondition(ByVal intID As Long, ByVal Status As clsOrder.enuArchiveReason) As Boolean
-        Dim blnRet As Boolean = False
         Dim blnResult As Boolean = False
         Dim blnLinkResult As Boolean = False
 
@@ -107,8 +102,7 @@ Friend Class clsOrderConditions
             Next
         End If
 
-        blnRet = blnResult
-        Return blnRet
+        Return blnResult
     End Function
     ''' <summary>
     ''' Wires value requests up to this collection before adding the condition.
@@ -153,7 +147,6 @@ Friend Class clsOrderConditions
 
     End Function
     Friend Function fRemoveById(ByVal intID As Long) As Boolean
-        Dim blnRet As Boolean = False
         Dim intX As Integer = 0
 
         Dim blnFind As Boolean = False
@@ -169,9 +162,7 @@ Friend Class clsOrderConditions
             intX += 1
         End While
 
-        blnRet = blnFind
-
-        Return blnRet
+        Return blnFind
     End Function
 
     ''' <summary>
@@ -196,8 +187,6 @@ Friend Class clsOrderConditions
         Return blnRet
     End Function
     Friend Function fXMLLoad(ByVal strXML As String) As Boolean
-        Dim blnRet As Boolean = False
-
         Dim clsXML As New clsXML(_mstrRootTag)
 
         clsXML.LoadXml(strXML)
@@ -222,12 +211,9 @@ Friend Class clsOrderConditions
             Next
         End If
 
-        blnRet = True
-
-        Return blnRet
+        Return True
     End Function
     Friend Function fXMLSave() As String
-        Dim strRet As String = ""
         Dim intX As Integer = 0
 
         Dim clsXML As New clsXML(_mstrRootTag)
@@ -237,9 +223,7 @@ Friend Class clsOrderConditions
             clsXML.fAddChildElement(_mstrConditionElementTag, Me.pItem(intX).fXMLSave, Nothing)
         Next
 
-        strRet = clsXML.fToXMLString
-
-        Return strRet
+        Return clsXML.fToXMLString
     End Function
     Friend Sub fGetConditionElementValue(ByVal ElementType As clsOrderCondition.enuConditionDependency, ByVal strElementName As String, ByVal QuotesElement As clsOrderCondition.enuQuotesElement, ByRef decElementValue As Decimal)
         RaiseEvent evtGetConditionElementValue(ElementType, strElementName, QuotesElement, decElementValue)

@@ -38,11 +38,7 @@ Friend Class clsOrderExecutorConfig
         'Dodaje element do kolekcji
         '-------------------------------------------------------------------------------
 
-        Dim intResult As Integer = False
-
-        intResult = List.Add(Item)
-
-        Return intResult
+        Return List.Add(Item)
 
     End Function
 
@@ -67,8 +63,7 @@ Friend Class clsOrderExecutorConfig
     ''' </summary>
     Friend Function fIndexOf(ByVal intID As Integer) As Integer
 
-        Dim intResult As Integer = -1
-        Dim i As Integer = False
+        Dim i As Integer = 0
         Dim intIndex As Integer = -1
 
         For i = 0 To List.Count - 1 Step 1
@@ -79,9 +74,7 @@ Friend Class clsOrderExecutorConfig
             End If
         Next i
 
-        intResult = intIndex
-
-        Return intResult
+        Return intIndex
 
     End Function
 
@@ -136,7 +129,7 @@ Friend Class clsOrderExecutorConfig
         Dim blnResult As Boolean = False
         Dim str As String = ""
         Dim strFullPath As String = clsConfig.strExecutorConfigFile
-        Dim i As Integer = False
+        Dim i As Integer = 0
 
         If File.Exists(strFullPath) Then
 
@@ -209,7 +202,6 @@ Friend Class clsOrderExecutorConfig
     ''' </summary>
     Friend Function fXMLSave() As Boolean
 
-        Dim blnResult As Boolean = False
         Dim strFullPath As String = clsConfig.strExecutorConfigFile
         Dim objXML As New clsXML(_mstrXMLRootTag)
 
@@ -233,9 +225,7 @@ Friend Class clsOrderExecutorConfig
 
         objStreamWriter.Close()
         fileStream.Close()
-        blnResult = True
-
-        Return blnResult
+        Return True
 
     End Function
 

@@ -2,7 +2,7 @@ Class clsOrderExecutorElement
 
     'Klasa opisuje elementy Egzekutora zleceń
 
-    Friend ID As Integer = False
+    Friend ID As Integer = 0
     Friend Name As String = ""
 
     Friend Sub New(ByVal intID As Integer, _

@@ -26,11 +26,7 @@ Class clsOrderExecutorElements
         'Dodaje element do kolekcji
         '-------------------------------------------------------------------------------
 
-        Dim intResult As Integer = False
-
-        intResult = List.Add(Item)
-
-        Return intResult
+        Return List.Add(Item)
 
     End Function
 

@@ -122,7 +122,6 @@ Friend Class clsOrders
     'Aggiunge un elemento alla collezione
     'Restituisce l'indice in cui è stato inserito l'ordine oppure -1 se non inserito
     Friend Function fAdd(ByVal Item As clsOrder, ByRef blnWarsetSent As Boolean) As Integer
-        Dim intRet As Integer = -1
         Dim intRow As Integer = -1
 
         'Ordine inserito o inviato
@@ -141,8 +140,7 @@ Friend Class clsOrders
             intRow = fSaveOrder(Item)
         End If
 
-        intRet = intRow
-        Return intRet
+        Return intRow
     End Function
 
     'Salva l'ordine in active e inizializza i parametri utili
@@ -150,7 +148,6 @@ Friend Class clsOrders
     Private Function fSaveOrder(ByVal Item As clsOrder) As Integer
         ' The file is written before the order is listed, so a failed save leaves the list
         ' unchanged. No event handlers are attached here.
-        Dim intRet As Integer = -1
         Dim intRow As Integer = -1
 
         If Item.fXMLSave() Then
@@ -158,8 +155,7 @@ Friend Class clsOrders
             intRow = List.Add(Item)
         End If
 
-        intRet = intRow
-        Return intRet
+        Return intRow
     End Function
 
     'Indexes
@@ -206,8 +202,6 @@ Friend Class clsOrders
     ''' First index with this ID, or -1; a linear scan.
     ''' </summary>
     Friend Function fIndexOf(ByVal intID As Long) As Integer
-        Dim intRet As Integer = -1
-
         Dim intRow As Integer = -1
         Dim intI As Integer = 0
 
@@ -216,8 +210,7 @@ Friend Class clsOrders
             intI += 1
         End While
 
-        intRet = intRow
-        Return intRet
+        Return intRow
     End Function
 
     ''' <summary>
@@ -225,8 +218,6 @@ Friend Class clsOrders
     ''' event.
     ''' </summary>
     Friend Function fRemoveById(ByVal intID As Long) As Boolean
-        Dim blnRet As Boolean = False
-
         Dim intI As Integer = 0
         Dim blnFound As Boolean = False
 
@@ -239,8 +230,7 @@ Friend Class clsOrders
             intI += 1
         End While
 
-        blnRet = blnFound
-        Return blnRet
+        Return blnFound
     End Function
 
     ''' <summary>
@@ -248,8 +238,6 @@ Friend Class clsOrders
     ''' are skipped, and the result is always True. GetFiles throws if the folder does not exist.
     ''' </summary>
     Friend Function fXMLLoad() As Boolean
-        Dim blnRet As Boolean = False
-
         'Pulisco la lista
         List.Clear()
 
@@ -280,15 +268,11 @@ Friend Class clsOrders
             intI += 1
         End While
 
-        blnRet = True
-
-        Return blnRet
+        Return True
     End Function
 
     Friend Function fXMLSave() As Boolean
-        Dim blnRet As Boolean = False
-
-        Return blnRet
+        Return False
     End Function
 
     ''' <summary>
@@ -296,15 +280,12 @@ Friend Class clsOrders
     ''' An invalid index throws in pItem before any file is deleted.
     ''' </summary>
     Friend Function fRemoveAt(ByVal intIndex As Long) As Boolean
-        Dim blnRet As Boolean = False
-
         'Elimino il file in cartella actives
         Dim strFile As String = clsConfig.strTransactionsActivePath & "\" & pItem(intIndex).ID.ToString & ".xml"
         If IO.File.Exists(strFile) Then IO.File.Delete(strFile)
         RemoveAt(intIndex)
 
-        blnRet = True
-        Return blnRet
+        Return True
     End Function
 
 

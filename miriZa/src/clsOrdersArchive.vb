@@ -50,8 +50,6 @@ Friend Class clsOrdersArchive
     ''' Removes only the first order with this ID.
     ''' </summary>
     Friend Function fRemoveById(ByVal intID As Long) As Boolean
-        Dim blnRet As Boolean = False
-
         Dim intI As Integer = 0
         Dim blnFound As Boolean = False
 
@@ -64,8 +62,7 @@ Friend Class clsOrdersArchive
             intI += 1
         End While
 
-        blnRet = blnFound
-        Return blnRet
+        Return blnFound
     End Function
 
 
@@ -74,8 +71,6 @@ Friend Class clsOrdersArchive
     ''' the result is always True.
     ''' </summary>
     Friend Function fXMLLoad() As Boolean
-        Dim blnRet As Boolean = False
-
         'Svuoto la lista dell'archivio
         Me.List.Clear()
 
@@ -93,9 +88,7 @@ Friend Class clsOrdersArchive
             intI += 1
         End While
 
-        blnRet = True
-
-        Return blnRet
+        Return True
     End Function
 
 End Class

@@ -15,8 +15,6 @@ Friend Class clsOrdersUTP
     'Aggiorna gli ordini in seguito alla ricezione di un report d'ordine
     'Restituisce l'indice in cui è stato inserito il dato
     Friend Function fUpdateOrder(ByVal OrderReport As nol_wrapper.clsNolWrapper.clsOrderReport) As Integer
-        Dim intRet As Integer = -1
-
         Dim intRow As Integer = -1
 
         Dim intI As Integer = 0
@@ -81,8 +79,7 @@ Friend Class clsOrdersUTP
             End If
         End If
 
-        intRet = intRow
-        Return intRet
+        Return intRow
     End Function
 
     Friend Default ReadOnly Property pItem(ByVal intIndex As Integer) As clsOrder
@@ -105,7 +102,6 @@ Friend Class clsOrdersUTP
     End Property
 
     Friend Function fIndexOf(ByVal intID As Long) As Integer
-        Dim intRet As Integer = -1
         Dim intI As Integer = 0, intRow As Integer = -1
 
         While intI < Me.List.Count And intRow = -1
@@ -115,7 +111,6 @@ Friend Class clsOrdersUTP
 
             intI += 1
         End While
-        intRet = intRow
-        Return intRet
+        Return intRow
     End Function
 End Class

@@ -166,14 +166,11 @@ Friend Class clsSecListUpdate
     End Sub
 
     Private Function fDownloadFile(ByVal strFileLink As String) As String
-        Dim strReturn As String = ""
         Dim clsWebClient As New System.Net.WebClient
         Dim ByteArray As Byte()
 
         ByteArray = clsWebClient.DownloadData(strFileLink)
-        strReturn = System.Text.ASCIIEncoding.ASCII.GetString(ByteArray).ToUpper
-
-        Return strReturn
+        Return System.Text.ASCIIEncoding.ASCII.GetString(ByteArray).ToUpper
     End Function
 
 End Class
