@@ -4,10 +4,7 @@ Friend Class clsTools
     ''' gives "12,5" under a Polish culture.
     ''' </summary>
     Friend Shared Function fDecimalToString(ByVal decValue As Decimal) As String
-        Dim strResult As String
-        strResult = decValue.ToString
-
-        Return strResult
+        Return decValue.ToString
     End Function
 
     ''' <summary>
@@ -19,22 +16,15 @@ Friend Class clsTools
         Dim strPattern As String = "[^0-9]"
         Dim objRegex As New System.Text.RegularExpressions.Regex(strPattern, System.Text.RegularExpressions.RegexOptions.Compiled _
             Or System.Text.RegularExpressions.RegexOptions.RightToLeft)
-        Dim decResult As Decimal
 
-        decResult = CDec(objRegex.Replace( _
+        Return CDec(objRegex.Replace( _
             strValue, System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
-
-        Return decResult
     End Function
 
     'na razie: jedna z 2 metod typu overloading
     Friend Shared Function fStringToDate(ByVal strValue As String) As DateTime
-        Dim dtResult As DateTime
-
         'domyślna wartość: 1900-1-1 00:00:00
-        dtResult = fStringToDate(strValue, New DateTime(1900, 1, 1, 0, 0, 0))
-
-        Return dtResult
+        Return fStringToDate(strValue, New DateTime(1900, 1, 1, 0, 0, 0))
     End Function
 
     ''' <summary>
@@ -44,8 +34,6 @@ Friend Class clsTools
     ''' </summary>
     Friend Shared Function fStringToDate(ByVal strValue As String, _
        ByVal dtDefault As DateTime) As DateTime
-        Dim dtResult As DateTime = dtDefault
-
         Dim strPatternDate As String = "[0-9]{2,4}[\.\-\\\/]{1}[0-9]{2}[\.\-\\\/]{1}[0-9]{2,4}"
         Dim strPatternTime As String = "[0-9]{2}:[0-9]{2}(:[0-9]{2})?"
 
@@ -72,8 +60,6 @@ Friend Class clsTools
             'nic nie rób
         End Try
 
-        dtResult = dtResultTemp
-
-        Return dtResult
+        Return dtResultTemp
     End Function
 End Class

@@ -22,7 +22,6 @@ Public Class clsXML
         End Get
     End Property
     Friend Function fAddChildElement(ByVal strName As String, ByVal strValue As String, ByVal ParamArray Attributes() As clsAttribute) As XmlElement
-        Dim _XmlElement As Xml.XmlElement = Nothing
         ' Element names are uppercased but attribute names are not, so fCountTag needs the
         ' uppercase name because tag lookup is case-sensitive.
         Dim _xmlChildElement As Xml.XmlElement = CreateElement(strName.ToUpper)
@@ -35,8 +34,7 @@ Public Class clsXML
         _xmlChildElement.InnerText = strValue
         _xmlCurrentElement.AppendChild(_xmlChildElement)
         _xmlLastAppend = _xmlChildElement
-        _XmlElement = _xmlChildElement
-        Return _XmlElement
+        Return _xmlChildElement
     End Function
     Friend Sub fStepInElement()
         _xmlCurrentElement = _xmlLastAppend
@@ -49,13 +47,11 @@ Public Class clsXML
         _xmlCurrentElement = _xmlCurrentElement.ParentNode
     End Sub
     Friend Function fCountTag(ByVal strTagName As String) As Integer
-        Dim intTagCount As Integer = GetElementsByTagName(strTagName).Count
-        Return intTagCount
+        Return GetElementsByTagName(strTagName).Count
     End Function
     Friend Function fToXMLString() As String
         ' No XML declaration is ever added, so the text begins at the root element.
-        Dim strXMLString As String = Me.InnerXml
-        Return strXMLString
+        Return Me.InnerXml
     End Function
 End Class
 Friend Class clsAttribute
