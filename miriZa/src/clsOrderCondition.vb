@@ -62,7 +62,7 @@ Friend Class clsOrderCondition
     'Operator porównania
     Friend ComparisonOperator As String = ""
     'Wartość ceny lub statusu, który pociąga za sobą insert
-    Friend Value As Decimal = Nothing
+    Friend Value As Decimal = 0
 
     ''' <summary>
     ''' The handler writes the current value into decElementValue. If there is no handler, or it
@@ -99,7 +99,6 @@ Friend Class clsOrderCondition
     ''' local clock.
     ''' </summary>
     Friend Function fCheckCondition() As Boolean
-        Dim blnRes As Boolean = False
         'Aktualna wartość elementu
         Dim decElementValue As Decimal = 0
         If (Me.QuotesElement <> enuQuotesElement.TIME) Then
@@ -111,9 +110,7 @@ Friend Class clsOrderCondition
             Dim dtNow As Date = Date.Now
             decElementValue = New Date(1, 1, 1, dtNow.Hour, dtNow.Minute, dtNow.Second).Ticks
         End If
-        blnRes = fCheckCondition(decElementValue)
-
-        Return blnRes
+        Return fCheckCondition(decElementValue)
     End Function
 
     ''' <summary>
@@ -215,7 +212,6 @@ Friend Class clsOrderCondition
     ''' The comparison step shared by all overloads.
     ''' </summary>
     Friend Function fCheckCondition(decElementValue As Decimal) As Boolean
-        Dim blnRes As Boolean = False
         Dim blnOperatorResult As Boolean = False
 
         'Kontynuowaniesprawdzania
@@ -240,9 +236,7 @@ Friend Class clsOrderCondition
 
         End If
 
-        blnRes = blnOperatorResult
-
-        Return blnRes
+        Return blnOperatorResult
     End Function
 
     ''' <summary>
@@ -250,8 +244,6 @@ Friend Class clsOrderCondition
     ''' starting with a non-digit gives "".
     ''' </summary>
     Friend Shared Function fGetOrderNo(ByVal strOrderText As String) As String
-        Dim strRes As String = ""
-
         Dim strTmpRes As String = ""
         Dim intIndex As Integer = 0
         Dim blnN_A_Found As Boolean = False
@@ -266,9 +258,7 @@ Friend Class clsOrderCondition
             intIndex += 1
         Loop
 
-        strRes = strTmpRes
-
-        Return strRes
+        Return strTmpRes
     End Function
 
     ''' <summary>
@@ -277,8 +267,6 @@ Friend Class clsOrderCondition
     ''' returned as False.
     ''' </summary>
     Friend Function fXMLSaveToFile() As Boolean
-        Dim blnRes As Boolean = False
-
         Dim oStream As New FileStream(clsConfig.strOrderCancelConditionsPath & "\" & Me.IDOrder.ToString & ".xml", FileMode.Create, FileAccess.Write)
         Dim oWriter As New StreamWriter(oStream)
         oWriter.BaseStream.Seek(0, SeekOrigin.Begin)
@@ -286,8 +274,7 @@ Friend Class clsOrderCondition
         oWriter.Close()
         oStream.Close()
         oStream = Nothing
-        blnRes = True
-        Return blnRes
+        Return True
     End Function
 
     '        < EXECUTE_CONDITION >
@@ -319,8 +306,6 @@ Friend Class clsOrderCondition
     End Function
 
     Friend Function fXMLLoadFromFile(ByVal strFilePath As String) As Boolean
-        Dim blnRes As Boolean = False
-
         Dim oStream As New FileStream(strFilePath, FileMode.Open, FileAccess.Read)
         Dim oReader As New StreamReader(oStream)
         oReader.BaseStream.Seek(0, SeekOrigin.Begin)
@@ -329,9 +314,7 @@ Friend Class clsOrderCondition
         oStream.Close()
         oStream = Nothing
 
-        blnRes = fXMLLoad(strXML)
-
-        Return blnRes
+        Return fXMLLoad(strXML)
     End Function
 
     ''' <summary>
@@ -340,7 +323,6 @@ Friend Class clsOrderCondition
     ''' type text that cannot be parsed throws.
     ''' </summary>
     Friend Function fXMLLoad(ByVal strXML As String) As Boolean
-        Dim blnRes As Boolean = False
         Dim objXmlDoc As New clsXML(_mstrXMLRootTag)
         objXmlDoc.LoadXml(strXML)
         Dim objOrderRoot As XmlElement = Nothing
@@ -379,9 +361,7 @@ Friend Class clsOrderCondition
             Next
         End If
 
-        blnRes = True
-
-        Return blnRes
+        Return True
     End Function
 
     ''' <summary>
@@ -398,7 +378,6 @@ Friend Class clsOrderCondition
     ''' QuotesElement are ignored.
     ''' </summary>
     Friend Function fIsDifferent(ByRef objCondition As clsOrderCondition)
-        Dim blnRes As Object = False
         Dim blnDifferent As Boolean = False
 
         'Mean that they are different
@@ -406,7 +385,6 @@ Friend Class clsOrderCondition
             blnDifferent = True
         End If
 
-        blnRes = blnDifferent
-        Return blnRes
+        Return blnDifferent
     End Function
 End Class

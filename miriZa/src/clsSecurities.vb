@@ -105,8 +105,6 @@ Friend Class clsSecurities
     ''' XML throws before the list is cleared, so the old entries survive.
     ''' </summary>
     Friend Function fXMLLoad() As Boolean
-        Dim blnRes As Boolean = False
-
         Dim strISIN As String = ""
         Dim strSymbol As String = ""
         Dim strName As String = ""
@@ -220,8 +218,7 @@ Friend Class clsSecurities
         'is futures need save
         If flagUpdate Then Me.fXMLSave()
 
-        blnRes = True
-        Return blnRes
+        Return True
     End Function
 
     ''' <summary>
@@ -229,8 +226,6 @@ Friend Class clsSecurities
     ''' existing file. Always returns True; I/O errors throw.
     ''' </summary>
     Friend Function fXMLSave() As Boolean
-        Dim blnRes As Boolean = False
-
         Dim filSaveFile As IO.FileStream
         Dim objXML As New clsXML(_strXMLRootName)
         Dim intCount As Integer = 0
@@ -253,8 +248,7 @@ Friend Class clsSecurities
         strmWrite.Close()
         filSaveFile.Close()
 
-        blnRes = True
-        Return blnRes
+        Return True
     End Function
 
     ''' <summary>
