@@ -329,9 +329,9 @@ Friend Class clsOrder
                             pTakeProfitLevel = clsTools.fStringToDecimal(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         End Try
                     Case _mstrXMLTPasPKCTag
-                        pTPasPKC = IIf(elmItem.ChildNodes.Item(lngLoop).InnerText.ToUpper.Trim = "TRUE", True, False)
+                        pTPasPKC = (elmItem.ChildNodes.Item(lngLoop).InnerText.ToUpper.Trim = "TRUE")
                     Case _mstrXMLSLasPKCTag
-                        pSLasPKC = IIf(elmItem.ChildNodes.Item(lngLoop).InnerText.ToUpper.Trim = "TRUE", True, False)
+                        pSLasPKC = (elmItem.ChildNodes.Item(lngLoop).InnerText.ToUpper.Trim = "TRUE")
                     Case _mstrXMLTPOrderTypeTag
                         Me.pTPOrderType = CInt(elmItem.ChildNodes.Item(lngLoop).InnerText)
                         blnTPTypeRead = True
