@@ -1,11 +1,9 @@
-Imports System.Math
 Partial Friend Class frmNewOrder
     Inherits System.Windows.Forms.Form
 
 #Region " Enviar Orden "
     Private Function fSendOrder(ByRef Order As clsOrder) As Boolean
 
-        Dim fRes As Boolean = False
         Dim fOrderAdded As Boolean = False
 
         Dim intIndex As Integer
@@ -70,16 +68,12 @@ Partial Friend Class frmNewOrder
             End If
         End If
 
-        fRes = fOrderAdded
-
-        Return (fRes)
+        Return fOrderAdded
 
     End Function
 
     Private Function fUpdateOrderCOM(ByRef Order As clsOrder) As Boolean
 
-        Dim fRes As Boolean = False
-        Dim fOrderUpdated As Boolean = False
         Dim fConditionPassed, fSendToMQ As Boolean
         Dim intIndex As Integer
 
@@ -140,10 +134,7 @@ Partial Friend Class frmNewOrder
             End If
         End If
 
-
-        fRes = fSendToMQ
-
-        Return (fRes)
+        Return fSendToMQ
 
     End Function
 
