@@ -5,9 +5,7 @@ Friend Class clsPriceSteps
     ''' Returns the zero-based position the step was stored at, so it can be read back through Item.
     ''' </summary>
     Friend Function fAdd(ByVal Item As clsPriceStep) As Integer
-        Dim numItemNumber As Integer
-        numItemNumber = List.Add(Item)
-        Return numItemNumber
+        Return List.Add(Item)
     End Function
     Default Friend ReadOnly Property Item(ByVal intIndex As Integer) As clsPriceStep
         Get
