@@ -3,10 +3,10 @@ Imports System.IO
 Class clsOrderExecutor
 
     ''' <summary>
-    ''' A handler sets blnExeduted to True once the order is accepted. Otherwise the event is raised
+    ''' A handler sets blnExecuted to True once the order is accepted. Otherwise the event is raised
     ''' again, up to three times in all.
     ''' </summary>
-    Friend Event evtOrderSend(ByVal Order As clsOrder, ByRef blnExeduted As Boolean)
+    Friend Event evtOrderSend(ByVal Order As clsOrder, ByRef blnExecuted As Boolean)
 
     Private _ExecutorConfig As New clsOrderExecutorConfig
     Private _Logger As clsLogger
