@@ -1,8 +1,8 @@
 /*
  * Stand-in for NOL3's native client library (libnol3client.so), which belongs to the broker's
  * desktop client NOL3 and can't be had here. It exports the functions that nolwrapper's
- * NativeMethods declares, with the layouts of its NOL3Client structures, and does the work from files
- * that a tester writes in the folder named by NOL3_STUB_DATA (stubs/sample-data is a small set):
+ * NativeMethods declares, with the layouts of its NOL3Client structures, and does the work from
+ * files that a tester writes in the folder named by NOL3_STUB_DATA (stubs/sample-data is a small set):
  *
  *   instruments.txt  ISIN;Name;MarketCode;CFI;Group
  *   accounts.txt     A;account;cash            and   P;account;ISIN;held;locked
